@@ -71,7 +71,7 @@ Partial Public Class FarmsSettingsForm
 
         For Each farmsOverlayLayer In
                 FarmsLayers.Values
-            If (farmsOverlayLayer.LayerType = FarmsLayerType.SoilLayer) Then
+            If (farmsOverlayLayer.LayerType = FarmsLayerType.SoilsLayer) Then
                 soilLayerFound = True
                 Exit For
             End If

@@ -196,7 +196,7 @@ Partial Public Class FarmsSettingsForm
                 serializer.Serialize(strWriter, overlayLayer)
                 ' Decryption needs the same key string passed here. Changing the product code used
                 ' as the key makes existing per-user entries unreadable.
-                strEncryptedXml = SolvofenEncryption.Encrypt(strWriter.ToString, SolvofenProductCode.MDM.ToString)
+                strEncryptedXml = SolvofenEncryption.Encrypt(strWriter.ToString, SolvofenProductCode.FARMS.ToString)
                 strWriter.Close()
                 FarmsProject.SetupTable.InsertSetting("FARMS", strUserName, "OverlayLayers", overlayLayer.LayerIdentifier, "String", strEncryptedXml)
             End If

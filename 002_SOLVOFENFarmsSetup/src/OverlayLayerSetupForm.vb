@@ -154,7 +154,7 @@ Public Class OverlayLayerSetupForm
         layerClone = layer.Clone
 
         ' State and drainage district layers keep their identifier.
-        Me.ComboBoxLayerIdentifier.Enabled = Not (layerClone.LayerType = FarmsLayerType.Type_04_State OrElse layerClone.LayerType = FarmsLayerType.Type_05_DrainageDistrict)
+        Me.ComboBoxLayerIdentifier.Enabled = Not (layerClone.LayerType = FarmsLayerType.StateLayer OrElse layerClone.LayerType = FarmsLayerType.DrainageDistrictsLayer)
         Me.ComboBoxLayerIdentifier.Text = layerClone.LayerIdentifier
 
         ' ConnectionSetup branches on IsConnectionOpen and reads Workspace, so the feature class

@@ -23,6 +23,8 @@ Namespace Farms
     FloodLayer = 7
     LandcoverLayer = 8
     CRPLayer = 9
+    StateLayer = 10
+    PbaProjectLayer = 11
     ''' <summary>
     ''' Values 0 to 9 are consecutive. Other is 99, so the highest value is not a count of layer
     ''' types.
