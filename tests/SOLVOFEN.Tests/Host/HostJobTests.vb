@@ -1,0 +1,213 @@
+Imports ESRI.ArcGIS.Carto
+Imports ESRI.ArcGIS.Display
+Imports ESRI.ArcGIS.Geodatabase
+Imports ESRI.ArcGIS.Geometry
+Imports SOLVOFEN.AO.Framework
+
+Namespace AOHost
+
+    ''' <summary>
+    ''' Jobs A4, A7, A8, A9, A12, A14, A16, A17 and A18 of the AO framework, run with the stand-in
+    ''' playing ArcMap (see HostScene).
+    ''' </summary>
+    Public Class HostJobTests
+        Implements IDisposable
+
+        Private ReadOnly _scene As New HostScene
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            _scene.Dispose()
+        End Sub
+
+        Private Shared Function NewPoint(x As Double, y As Double) As IPoint
+            Dim point As IPoint = New PointClass
+            point.PutCoords(x, y)
+            Return point
+        End Function
+
+        Private Shared Function NewPolyline(x1 As Double, y1 As Double, x2 As Double, y2 As Double) As IPolyline
+            Dim line As ILine2 = New LineClass
+            line.PutCoords(NewPoint(x1, y1), NewPoint(x2, y2))
+            Dim polyline As IGeometryCollection = New PolylineClass
+            Dim path As ISegmentCollection = New PathClass
+            path.AddSegment(line)
+            polyline.AddGeometry(path)
+            Return DirectCast(polyline, IPolyline)
+        End Function
+
+#Region "A4 SolvofenEnabling"
+
+        <Fact>
+        Public Sub EnablingFindsTheFocusMapsLayersByShape()
+            Assert.True(SolvofenEnabling.HasAnnotationLayer(_scene.Application))
+            Assert.True(SolvofenEnabling.HasPointLayer(_scene.Application))
+            Assert.True(SolvofenEnabling.HasPolylineLayer(_scene.Application))
+            Assert.True(SolvofenEnabling.HasPolygonLayer(_scene.Application))
+            Assert.True(SolvofenEnabling.HasPolygonPolylineLayer(_scene.Application))
+        End Sub
+
+        <Fact>
+        Public Sub EnablingCountsAnnotationAsPolygonOnlyWhenAskedAndSkipsInvalidLayers()
+            _scene.Map.DeleteLayer(_scene.Parcels)
+            _scene.Map.DeleteLayer(_scene.Lines)
+            Assert.False(SolvofenEnabling.HasPolygonLayer(_scene.Application))
+            Assert.True(SolvofenEnabling.HasPolygonLayer(_scene.Application, True))
+            Assert.False(SolvofenEnabling.HasPolygonPolylineLayer(_scene.Application))
+            Assert.True(SolvofenEnabling.HasPolygonPolylineLayer(_scene.Application, True))
+
+            _scene.Points.FeatureClass = Nothing
+            Assert.False(SolvofenEnabling.HasPointLayer(_scene.Application))
+            _scene.Document.NewDocument()
+            Assert.False(SolvofenEnabling.HasAnnotationLayer(_scene.Application))
+        End Sub
+
+#End Region
+
+#Region "A7 SolvofenArcDisplay"
+
+        <Fact>
+        Public Sub DisplayFlashesTwiceAndInvalidatesTheGrownEnvelope()
+            Dim display As ScreenDisplayClass = DirectCast(_scene.Map.ScreenDisplay, ScreenDisplayClass)
+            SolvofenArcDisplay.FlashGeometry(NewPolyline(0, 0, 10, 0), display)
+
+            Assert.Equal(2, display.Drawings.Count)
+            Assert.All(display.Drawings, Sub(d) Assert.Equal("Polyline", d.Kind))
+            Dim color As IRgbColor = DirectCast(DirectCast(display.Drawings(0).Symbol, ISimpleLineSymbol).Color, IRgbColor)
+            Assert.Equal(128, color.Green)
+            ' a line of length 10 grown by half on each axis' extent
+            Assert.Equal(-5, display.InvalidatedAreas(0).XMin, 6)
+            Assert.Equal(15, display.InvalidatedAreas(0).XMax, 6)
+
+            Dim feature As IFeature = _scene.Parcels.Search(Nothing, False).NextFeature
+            SolvofenArcDisplay.FlashFeature(feature, display)
+            Assert.Equal("Polygon", display.Drawings(2).Kind)
+        End Sub
+
+        <Fact>
+        Public Sub DisplaySetsTheSelectionSymbolOfLineLayersOnly()
+            Dim symbol As New SimpleLineSymbolClass
+            SolvofenArcDisplay.SetSelectionSymbol(_scene.Document, symbol, True)
+
+            Assert.Same(symbol, _scene.Lines.SelectionSymbol)
+            Assert.True(_scene.Lines.SetSelectionSymbol)
+            Assert.Null(_scene.Parcels.SelectionSymbol)
+            ' refreshed before and after, the whole view each time
+            Assert.Equal(2, DirectCast(_scene.Map.ScreenDisplay, ScreenDisplayClass).InvalidatedAreas.Count)
+
+            Dim balloon As IFormattedTextSymbol = SolvofenArcDisplay.SetupToolTipBalloon()
+            Assert.Equal("Arial", balloon.Font.Name)
+            Assert.IsAssignableFrom(Of IBalloonCallout)(balloon.Background)
+        End Sub
+
+#End Region
+
+#Region "A8 SolvofenArcEditing"
+
+        <Fact>
+        Public Sub EditingTransfersEditableValuesButNotOIDOrShape()
+            _scene.Execute("INSERT INTO Lines VALUES (2, 'L2', 5, '0 5, 10 5')")
+            Dim cursor As IFeatureCursor = _scene.Lines.Search(Nothing, False)
+            Dim source As IFeature = cursor.NextFeature
+            Dim target As IFeature = cursor.NextFeature
+
+            SolvofenArcEditing.TransferFeatureValues(source, target)
+
+            Assert.Equal("L1", target.Value(1))
+            Assert.Equal(100.0, CDbl(target.Value(2)))
+            Assert.Equal(2, target.OID)
+            Assert.Equal(5.0, DirectCast(target.Shape, IPolyline).FromPoint.Y)
+        End Sub
+
+        <Fact>
+        Public Sub EditingCreatesNothingOutsideAnEditOperation()
+            Dim editing As New SolvofenArcEditing(_scene.Editor)
+            Dim lines As IFeatureClass = _scene.Lines.FeatureClass
+            Assert.Null(editing.CreateFeatures(lines, DirectCast(NewPolyline(0, 0, 1, 1), IGeometryCollection)))
+
+            _scene.Editor.StartEditing(DirectCast(_scene.Workspace, IWorkspace))
+            Assert.Null(editing.CreateFeatures(lines, DirectCast(NewPolyline(0, 0, 1, 1), IGeometryCollection)))
+        End Sub
+
+#End Region
+
+#Region "A9 SolvofenCogo"
+
+        <Fact>
+        Public Sub CogoUpdatesAttributesThroughTheHostCommandWhenAllFieldsExist()
+            Dim command As New CountingCommand
+            DirectCast(_scene.Document.CommandBars, ESRI.ArcGIS.Framework.CommandBarsClass).RegisterCommand("esriEditor.UpdateCOGOAttributesCommand", command)
+            Dim cogoLayer As New FeatureLayerClass With {.FeatureClass = _scene.Workspace.OpenFeatureClass("Cogo")}
+            cogoLayer.SelectionSet.Add(1)
+
+            Dim cogo As New SolvofenCogo(cogoLayer)
+            cogo.UpdateCogoAttributes(_scene.Application)
+
+            Assert.True(cogo.HasCogoFields)
+            Assert.Equal(1, command.Clicks)
+            Assert.Equal(4, SolvofenCogo.GetCogoDistanceFieldIndex(cogoLayer.FeatureClass))
+        End Sub
+
+        <Fact>
+        Public Sub CogoDoesNothingWithoutAllFieldsOrSelection()
+            Dim command As New CountingCommand
+            DirectCast(_scene.Document.CommandBars, ESRI.ArcGIS.Framework.CommandBarsClass).RegisterCommand("esriEditor.UpdateCOGOAttributesCommand", command)
+            Dim lines As New SolvofenCogo(_scene.Lines)
+            lines.UpdateCogoAttributes(_scene.Application)
+            Dim cogo As New SolvofenCogo(New FeatureLayerClass With {.FeatureClass = _scene.Workspace.OpenFeatureClass("Cogo")})
+            cogo.UpdateCogoAttributes(_scene.Application)
+
+            Assert.False(lines.HasCogoFields)
+            Assert.Equal(2, SolvofenCogo.GetCogoDistanceFieldIndex(_scene.Lines.FeatureClass))
+            Assert.Equal(0, command.Clicks)
+        End Sub
+
+#End Region
+
+#Region "A12 SolvofenSnapping"
+
+        <Fact>
+        Public Sub SnappingMovesThePointToTheNearVertexAndShowsIt()
+            _scene.Snapping.Tolerance = 2
+            Dim snapping As New SolvofenSnapping
+            snapping.Initialize(_scene.Application)
+            Dim near As IPoint = NewPoint(99, 1)
+            Dim far As IPoint = NewPoint(50, 50)
+
+            snapping.GetSnapLocation(near)
+            snapping.GetSnapLocation(far)
+
+            Assert.Equal(100, near.X)
+            Assert.Equal(0, near.Y)
+            Assert.Equal(50, far.X)
+            Dim display As AppDisplayClass = DirectCast(_scene.Application.Display, AppDisplayClass)
+            Assert.Single(display.Drawings)
+            snapping.Refresh(0)
+            Assert.Single(display.Drawings)
+
+            snapping.Uninitialize()
+            Dim after As IPoint = NewPoint(99, 1)
+            snapping.GetSnapLocation(after)
+            Assert.Equal(99, after.X)
+        End Sub
+
+        <Fact>
+        Public Sub SnappingShowsTheHiddenSnappingToolbarWhenNoEnvironmentIsFound()
+            Dim application As New ESRI.ArcGIS.ArcMapUI.MxApplicationClass
+            If True Then
+                Dim bar As ESRI.ArcGIS.Framework.CommandBarClass = DirectCast(application.Document.CommandBars, ESRI.ArcGIS.Framework.CommandBarsClass).CreateBar("esriArcMapUI.SnappingToolBar", False)
+                Dim snapping As New SolvofenSnapping
+                snapping.Initialize(application)
+                Dim point As IPoint = NewPoint(1, 1)
+                snapping.GetSnapLocation(point)
+
+                Assert.True(bar.IsVisible)
+                Assert.Equal(ESRI.ArcGIS.Framework.esriDockFlags.esriDockFloat, bar.DockFlags)
+                Assert.Equal(1, point.X)
+            End If
+        End Sub
+
+#End Region
+
+    End Class
+
+End Namespace
