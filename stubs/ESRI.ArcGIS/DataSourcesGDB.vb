@@ -14,8 +14,11 @@ Namespace ESRI.ArcGIS.DataSourcesGDB
 
         Protected MustOverride ReadOnly Property WorkspaceType() As esriWorkspaceType
 
+        ''' <summary>The connection properties then hold the file as DATABASE.</summary>
         Public Function OpenFromFile(ByVal fileName As String, ByVal hWnd As Integer) As IWorkspace Implements IWorkspaceFactory.OpenFromFile
-            Return New Workspace(fileName, WorkspaceType, Nothing)
+            Dim properties As ESRI.ArcGIS.esriSystem.IPropertySet = New ESRI.ArcGIS.esriSystem.PropertySetClass
+            properties.SetProperty("DATABASE", fileName)
+            Return New Workspace(fileName, WorkspaceType, properties)
         End Function
 
         Public Function Open(ByVal connectionProperties As ESRI.ArcGIS.esriSystem.IPropertySet, ByVal hWnd As Integer) As IWorkspace Implements IWorkspaceFactory.Open

@@ -1,0 +1,60 @@
+Imports System.Data.Common
+Imports System.IO
+Imports ESRI.ArcGIS.Geodatabase
+
+Namespace AOGeodatabase
+
+    ''' <summary>
+    ''' A geodatabase file the tests write: a parcels feature class with a coded-value domain, subtypes and a
+    ''' subtype domain, a feature dataset holding a roads class, and a plain table. Deleted on Dispose.
+    ''' </summary>
+    Public Class GeodatabaseTestData
+        Implements IDisposable
+
+        Friend ReadOnly Property FileName As String = Path.Combine(Path.GetTempPath, "gdb" & Guid.NewGuid.ToString("N") & ".mdb")
+
+        Public Sub New()
+            Execute("CREATE TABLE Parcels (OBJECTID INTEGER PRIMARY KEY, PIN VARCHAR(12), Acres DOUBLE, Kind SMALLINT, Landuse VARCHAR(4), Surveyed DATETIME, Shape POLYGON)",
+                    "INSERT INTO Parcels VALUES (1, 'A-1', 2.5, 1, 'AG', '2020-01-02', '0 0, 10 0, 10 10, 0 10')",
+                    "INSERT INTO Parcels VALUES (2, 'A-2', 3.5, NULL, 'RS', NULL, '20 20, 30 20, 30 30, 20 30')",
+                    "CREATE TABLE Roads (OBJECTID INTEGER PRIMARY KEY, Name VARCHAR(30), Kind INTEGER, Shape POLYLINE)",
+                    "CREATE TABLE Owners (OBJECTID INTEGER PRIMARY KEY, Name VARCHAR(30))",
+                    "CREATE TABLE GDB_FeatureDatasets (DatasetName TEXT, ClassName TEXT)",
+                    "INSERT INTO GDB_FeatureDatasets VALUES ('Transport', 'Roads')",
+                    "CREATE TABLE GDB_CodedDomains (DomainName TEXT, Code, CodeName TEXT)",
+                    "INSERT INTO GDB_CodedDomains VALUES ('LanduseCodes', 'AG', 'Agriculture'), ('LanduseCodes', 'RS', 'Residential'), ('FarmUse', 'AG', 'Cropland'), ('FarmUse', 'PA', 'Pasture')",
+                    "CREATE TABLE GDB_FieldDomains (TableName TEXT, FieldName TEXT, DomainName TEXT, SubtypeCode INTEGER)",
+                    "INSERT INTO GDB_FieldDomains VALUES ('Parcels', 'Landuse', 'LanduseCodes', NULL), ('Parcels', 'Landuse', 'FarmUse', 1)",
+                    "CREATE TABLE GDB_Subtypes (TableName TEXT, SubtypeField TEXT, SubtypeCode INTEGER, SubtypeName TEXT, IsDefault INTEGER)",
+                    "INSERT INTO GDB_Subtypes VALUES ('Parcels', 'Kind', 1, 'Farm', 0), ('Parcels', 'Kind', 2, 'Town', 1)")
+        End Sub
+
+        ''' <summary>Runs statements on the file with a connection of its own.</summary>
+        Friend Sub Execute(ParamArray statements() As String)
+            Using connection As DbConnection = DbProviderFactories.GetFactory("Mono.Data.Sqlite").CreateConnection()
+                connection.ConnectionString = "Data Source=" & FileName
+                connection.Open()
+                For Each statement As String In statements
+                    Using command As DbCommand = connection.CreateCommand()
+                        command.CommandText = statement
+                        command.ExecuteNonQuery()
+                    End Using
+                Next
+            End Using
+        End Sub
+
+        ''' <summary>The file opened as a personal geodatabase.</summary>
+        Friend Function Open() As IFeatureWorkspace
+            Return DirectCast(New ESRI.ArcGIS.DataSourcesGDB.AccessWorkspaceFactoryClass().OpenFromFile(FileName, 0), IFeatureWorkspace)
+        End Function
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Try
+                File.Delete(FileName)
+            Catch ex As Exception
+            End Try
+        End Sub
+
+    End Class
+
+End Namespace

@@ -1,0 +1,122 @@
+Imports ESRI.ArcGIS.Geodatabase
+Imports SOLVOFEN.AO.Framework
+
+Namespace AOGeodatabase
+
+    ''' <summary>
+    ''' A15 (SolvofenWorkspace) and the geodatabase side of A10 (SolvofenSchema) on a geodatabase file.
+    ''' </summary>
+    Public Class WorkspaceSchemaTests
+        Implements IDisposable
+
+        Private ReadOnly _data As New GeodatabaseTestData
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            _data.Dispose()
+        End Sub
+
+        <Fact>
+        Public Sub NameExistsFindsTablesAtTopLevelAndInsideFeatureDatasets()
+            _data.Execute("CREATE TABLE ""gis.Wells"" (OBJECTID INTEGER PRIMARY KEY, Shape POINT)")
+            Dim workspace As New SolvofenWorkspace(DirectCast(_data.Open(), IWorkspace))
+
+            Assert.True(workspace.NameExists("Parcels"))
+            Assert.True(workspace.NameExists("Roads"))
+            ' Case and the owner prefix of the stored name are ignored.
+            Assert.True(workspace.NameExists("WELLS"))
+            ' A feature dataset's own name is not a table name.
+            Assert.False(workspace.NameExists("Transport"))
+            Assert.False(workspace.NameExists("Hydrants"))
+            Assert.False(workspace.NameExists("  "))
+        End Sub
+
+        <Fact>
+        Public Sub ValidateTableNameCorrectsTheNameAndGivesTheChecksCode()
+            Dim workspace As New SolvofenWorkspace(DirectCast(_data.Open(), IWorkspace))
+            Dim name As String = "Select"
+
+            Assert.Equal(esriTableNameErrorType.esriIsSQLReservedWord, CType(workspace.ValidateTableName(name), esriTableNameErrorType))
+            Assert.Equal("Select_", name)
+
+            name = "2nd parcels"
+            Assert.Equal(esriTableNameErrorType.esriHasInvalidCharacter Or esriTableNameErrorType.esriHasInvalidStartingCharacter, CType(workspace.ValidateTableName(name), esriTableNameErrorType))
+            Assert.Equal("T2nd_parcels", name)
+
+            ' Without a workspace the name stays as it is.
+            name = "Select"
+            Assert.Equal(-99, New SolvofenWorkspace(Nothing).ValidateTableName(name))
+            Assert.Equal("Select", name)
+        End Sub
+
+        <Fact>
+        Public Sub ExportSubtypesCopiesSubtypesToTheTargetsIntegerField()
+            Dim featureWorkspace As IFeatureWorkspace = _data.Open()
+            SolvofenSchema.ExportSubtypes(featureWorkspace.OpenFeatureClass("Parcels"), featureWorkspace.OpenFeatureClass("Roads"))
+
+            ' The file keeps them: a new workspace reads them back.
+            Dim target As ISubtypes = DirectCast(_data.Open().OpenFeatureClass("Roads"), ISubtypes)
+            Assert.True(target.HasSubtype)
+            Assert.Equal("Kind", target.SubtypeFieldName)
+            Assert.Equal(2, target.DefaultSubtypeCode)
+            Dim code As Integer = 0
+            Dim subtypes As IEnumSubtype = target.Subtypes
+            Assert.Equal("Farm", subtypes.Next(code))
+            Assert.Equal(1, code)
+            Assert.Equal("Town", subtypes.Next(code))
+            Assert.Equal("", subtypes.Next(code))
+        End Sub
+
+        <Fact>
+        Public Sub ExportSubtypesLeavesATargetWhoseFieldOfThatNameIsNotInteger()
+            _data.Execute("CREATE TABLE Wells (OBJECTID INTEGER PRIMARY KEY, Kind VARCHAR(10), Shape POINT)")
+            Dim featureWorkspace As IFeatureWorkspace = _data.Open()
+
+            SolvofenSchema.ExportSubtypes(featureWorkspace.OpenFeatureClass("Parcels"), featureWorkspace.OpenFeatureClass("Wells"))
+
+            Assert.False(DirectCast(_data.Open().OpenTable("Wells"), ISubtypes).HasSubtype)
+        End Sub
+
+        ''' <summary>The annotation extension ArcMap gives an annotation class: symbols and reference scale.</summary>
+        Private Class AnnotationExtension
+            Implements ESRI.ArcGIS.Carto.IAnnotationClassExtension
+
+            Public ReadOnly Property SymbolCollection As ESRI.ArcGIS.Display.ISymbolCollection = New ESRI.ArcGIS.Display.SymbolCollectionClass Implements ESRI.ArcGIS.Carto.IAnnotationClassExtension.SymbolCollection
+            Public ReadOnly Property ReferenceScale As Double = 1200 Implements ESRI.ArcGIS.Carto.IAnnotationClassExtension.ReferenceScale
+            Public ReadOnly Property ReferenceScaleUnits As ESRI.ArcGIS.esriSystem.esriUnits = ESRI.ArcGIS.esriSystem.esriUnits.esriFeet Implements ESRI.ArcGIS.Carto.IAnnotationClassExtension.ReferenceScaleUnits
+            Public ReadOnly Property AnnoProperties As ESRI.ArcGIS.Carto.IAnnotateLayerPropertiesCollection = Nothing Implements ESRI.ArcGIS.Carto.IAnnotationClassExtension.AnnoProperties
+        End Class
+
+        <Fact>
+        Public Sub ExportAnnotationSchemaCreatesAnEmptyAnnotationClassInTheTargetDataset()
+            _data.Execute("CREATE TABLE ParcelAnno (OBJECTID INTEGER PRIMARY KEY, TextString VARCHAR(80), AnnotationClassID INTEGER, Shape ANNOTATION)",
+                          "INSERT INTO ParcelAnno VALUES (1, 'A-1', 0, '1 1, 4 1, 4 2, 1 2')")
+            Dim featureWorkspace As IFeatureWorkspace = _data.Open()
+            Dim source As IFeatureClass = featureWorkspace.OpenFeatureClass("ParcelAnno")
+            CType(source, FeatureClass).ClassExtension = New AnnotationExtension
+
+            Dim target As IFeatureClass = SolvofenSchema.ExportAnnotationSchema(source, featureWorkspace.OpenFeatureDataset("Transport"), "RoadAnno")
+
+            Assert.Equal(esriFeatureType.esriFTAnnotation, target.FeatureType)
+            Assert.Equal(New String() {"OBJECTID", "TextString", "AnnotationClassID", "Shape"}, Enumerable.Range(0, target.Fields.FieldCount).Select(Function(i) target.Fields.Field(i).Name).ToArray)
+            Assert.Equal(0, DirectCast(target, ITable).RowCount(Nothing))
+            Assert.Equal(1200.0, CType(CType(target, FeatureClass).ReferenceScale, ESRI.ArcGIS.Carto.IGraphicsLayerScale).ReferenceScale)
+            ' The new class is inside the feature dataset.
+            Dim transport As IDatasetName = DirectCast(featureWorkspace, IWorkspace).DatasetNames(esriDatasetType.esriDTFeatureDataset).Next
+            Dim subsets As IEnumDatasetName = transport.SubsetNames
+            Assert.Equal("Roads", subsets.Next.Name)
+            Assert.Equal("RoadAnno", subsets.Next.Name)
+        End Sub
+
+        <Fact>
+        Public Sub ExportAnnotationSchemaRefusesASimpleSourceOrABlankName()
+            Dim featureWorkspace As IFeatureWorkspace = _data.Open()
+            Dim transport As IFeatureDataset = featureWorkspace.OpenFeatureDataset("Transport")
+
+            Assert.Null(SolvofenSchema.ExportAnnotationSchema(featureWorkspace.OpenFeatureClass("Parcels"), transport, "ParcelAnno"))
+            Assert.Null(SolvofenSchema.ExportAnnotationSchema(featureWorkspace.OpenFeatureClass("Parcels"), transport, " "))
+            Assert.False(New SolvofenWorkspace(DirectCast(featureWorkspace, IWorkspace)).NameExists("ParcelAnno"))
+        End Sub
+
+    End Class
+
+End Namespace
