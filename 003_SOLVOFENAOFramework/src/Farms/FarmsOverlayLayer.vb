@@ -144,8 +144,7 @@ Namespace Farms
         End If
       Catch ex As Exception
         _workspace = Nothing
-        Dim logging As New SOLVOFEN.solvofenSystem.Net.SolvofenLogging(SOLVOFEN.solvofenSystem.SolvofenProductCode.FARMS)
-        logging.LogError(ex, Nothing, False)
+        LogError(ex)
       End Try
     End Sub
 
@@ -161,8 +160,7 @@ Namespace Farms
         ReadFields(DirectCast(_workspace, IFeatureWorkspace).OpenFeatureClass(FeatureclassName))
       Catch ex As Exception
         CloseConnection()
-        Dim logging As New SOLVOFEN.solvofenSystem.Net.SolvofenLogging(SOLVOFEN.solvofenSystem.SolvofenProductCode.FARMS)
-        logging.LogError(ex, Nothing, False)
+        LogError(ex)
       End Try
     End Sub
 
@@ -217,6 +215,15 @@ Namespace Farms
 #End Region
 
 #Region "Private Methods"
+    ''' <summary>
+    ''' A connection failure is written to the FARMS log without a message: the callers show the
+    ''' closed connection themselves.
+    ''' </summary>
+    Private Shared Sub LogError(ByVal ex As Exception)
+      Dim logging As New SOLVOFEN.solvofenSystem.Net.SolvofenLogging(SOLVOFEN.solvofenSystem.SolvofenProductCode.FARMS)
+      logging.LogError(ex, Nothing, False)
+    End Sub
+
     ''' <summary>
     ''' Takes the fields usable in an overlay (not OID, geometry, blob or raster) from
     ''' featureClass, keeping IncludeInOverlay and OverlayColumnName of fields already known.
