@@ -8,7 +8,6 @@ Namespace ESRI.ArcGIS.Catalog
 
     Public Interface IGxObject
         ReadOnly Property Name() As String
-        ReadOnly Property FullName() As String
     End Interface
 
     Public Interface IGxDataset
@@ -34,24 +33,15 @@ Namespace ESRI.ArcGIS.Catalog
 
         Private _dataset As IDataset
         Private _type As esriDatasetType
-        Private _fullName As String
 
-        Friend Sub New(ByVal dataset As IDataset, ByVal type As esriDatasetType, ByVal fullName As String)
+        Friend Sub New(ByVal dataset As IDataset, ByVal type As esriDatasetType)
             _dataset = dataset
             _type = type
-            _fullName = fullName
         End Sub
 
         Public ReadOnly Property Name() As String Implements IGxObject.Name
             Get
                 Return _dataset.Name
-            End Get
-        End Property
-
-        ''' <summary>The geodatabase file's path and the dataset's name.</summary>
-        Public ReadOnly Property FullName() As String Implements IGxObject.FullName
-            Get
-                Return _fullName
             End Get
         End Property
 
@@ -68,32 +58,15 @@ Namespace ESRI.ArcGIS.Catalog
         End Property
     End Class
 
-    Public Class EnumGxObject
-        Implements IEnumGxObject
-
-        Private _items As List(Of IGxObject)
-        Private _index As Integer = 0
-
-        Friend Sub New(ByVal items As List(Of IGxObject))
-            _items = items
-        End Sub
-
-        Public Sub Reset() Implements IEnumGxObject.Reset
-            _index = 0
-        End Sub
-
-        Public Function [Next]() As IGxObject Implements IEnumGxObject.Next
-            If _index >= _items.Count Then Return Nothing
-            _index += 1
-            Return _items(_index - 1)
-        End Function
-    End Class
-
     ''' <summary>Lets the dialog show the feature classes of a workspace of one type.</summary>
     Public MustInherit Class GxFeatureClassFilter
         Implements IGxObjectFilter
 
-        Friend MustOverride ReadOnly Property WorkspaceType() As esriWorkspaceType
+        Friend ReadOnly WorkspaceType As esriWorkspaceType
+
+        Protected Sub New(ByVal workspaceType As esriWorkspaceType)
+            Me.WorkspaceType = workspaceType
+        End Sub
 
         Friend Function CanChoose(ByVal workspaceType As esriWorkspaceType, ByVal datasetType As esriDatasetType) As Boolean
             Return workspaceType = Me.WorkspaceType AndAlso datasetType = esriDatasetType.esriDTFeatureClass
@@ -104,22 +77,18 @@ Namespace ESRI.ArcGIS.Catalog
     Public Class GxFilterPGDBFeatureClassesClass
         Inherits GxFeatureClassFilter
 
-        Friend Overrides ReadOnly Property WorkspaceType() As esriWorkspaceType
-            Get
-                Return esriWorkspaceType.esriLocalDatabaseWorkspace
-            End Get
-        End Property
+        Public Sub New()
+            MyBase.New(esriWorkspaceType.esriLocalDatabaseWorkspace)
+        End Sub
     End Class
 
     ''' <summary>Feature classes of SDE (remote) geodatabases.</summary>
     Public Class GxFilterSDEFeatureClassesClass
         Inherits GxFeatureClassFilter
 
-        Friend Overrides ReadOnly Property WorkspaceType() As esriWorkspaceType
-            Get
-                Return esriWorkspaceType.esriRemoteDatabaseWorkspace
-            End Get
-        End Property
+        Public Sub New()
+            MyBase.New(esriWorkspaceType.esriRemoteDatabaseWorkspace)
+        End Sub
     End Class
 
 End Namespace

@@ -14,24 +14,16 @@ Namespace ESRI.ArcGIS.CatalogUI
     Public Interface IGxApplication
     End Interface
 
-    Public Interface IGxDialog
-        Property AllowMultiSelect() As Boolean
-        Property ButtonCaption() As String
-        Property RememberLocation() As Boolean
-        Property Title() As String
-        Function DoModalOpen(ByVal parentWindow As Integer, ByRef selection As IEnumGxObject) As Boolean
-    End Interface
-
     Public Class GxDialog
-        Implements IGxDialog, IGxObjectFilterCollection
+        Implements IGxObjectFilterCollection
 
         Private Shared _lastLocation As String = ""
         Private _filters As New List(Of GxFeatureClassFilter)
 
-        Public Property AllowMultiSelect() As Boolean = False Implements IGxDialog.AllowMultiSelect
-        Public Property ButtonCaption() As String = "Open" Implements IGxDialog.ButtonCaption
-        Public Property RememberLocation() As Boolean = False Implements IGxDialog.RememberLocation
-        Public Property Title() As String = "" Implements IGxDialog.Title
+        Public Property AllowMultiSelect() As Boolean = False
+        Public Property ButtonCaption() As String = "Open"
+        Public Property RememberLocation() As Boolean = False
+        Public Property Title() As String = ""
 
         Public Sub AddFilter(ByVal filter As IGxObjectFilter, ByVal defaultFilter As Boolean) Implements IGxObjectFilterCollection.AddFilter
             Dim featureClassFilter As GxFeatureClassFilter = TryCast(filter, GxFeatureClassFilter)
@@ -39,7 +31,7 @@ Namespace ESRI.ArcGIS.CatalogUI
         End Sub
 
         ''' <summary>False when the user cancels either step; otherwise the chosen datasets.</summary>
-        Public Function DoModalOpen(ByVal parentWindow As Integer, ByRef selection As IEnumGxObject) As Boolean Implements IGxDialog.DoModalOpen
+        Public Function DoModalOpen(ByVal parentWindow As Integer, ByRef selection As IEnumGxObject) As Boolean
             selection = Nothing
             Dim owner As IWin32Window = Control.FromHandle(New IntPtr(parentWindow))
             Do
@@ -61,7 +53,7 @@ Namespace ESRI.ArcGIS.CatalogUI
                 Dim items As List(Of GxDataset) = Candidates(workspace, path)
                 Dim chosen As List(Of IGxObject) = ChooseItems(owner, items)
                 If chosen Is Nothing Then Return False
-                selection = New EnumGxObject(chosen)
+                selection = New ESRI.ArcGIS.esriSystem.ListEnumerator(chosen)
                 Return True
             Loop
         End Function
@@ -100,7 +92,7 @@ Namespace ESRI.ArcGIS.CatalogUI
             For Each name As IDatasetName In names
                 If _filters.Count > 0 AndAlso Not _filters.Exists(Function(f) f.CanChoose(workspace.Type, name.Type)) Then Continue For
                 Dim dataset As IDataset = CType(CType(workspace, IFeatureWorkspace).OpenTable(name.Name), IDataset)
-                result.Add(New GxDataset(dataset, name.Type, IO.Path.Combine(path, name.Name)))
+                result.Add(New GxDataset(dataset, name.Type))
             Next
             Return result
         End Function

@@ -13,24 +13,13 @@ Namespace ESRI.ArcGIS.Controls
     ''' of the application's focus map, within Tolerance (map units).
     ''' </summary>
     Public Class SnappingEnvironment
-        Implements ISnappingEnvironment, ESRI.ArcGIS.esriSystem.IExtension
-
-        Private _application As ESRI.ArcGIS.Framework.IApplication = Nothing
+        Inherits ESRI.ArcGIS.Framework.HostExtension
+        Implements ISnappingEnvironment
 
         Public Property Tolerance As Double = 10
 
-        Public ReadOnly Property Name As String Implements ESRI.ArcGIS.esriSystem.IExtension.Name
-            Get
-                Return "ESRI Snapping"
-            End Get
-        End Property
-
-        Public Sub Startup(ByRef initializationData As Object) Implements ESRI.ArcGIS.esriSystem.IExtension.Startup
-            _application = TryCast(initializationData, ESRI.ArcGIS.Framework.IApplication)
-        End Sub
-
-        Public Sub Shutdown() Implements ESRI.ArcGIS.esriSystem.IExtension.Shutdown
-            _application = Nothing
+        Public Sub New()
+            MyBase.New("ESRI Snapping")
         End Sub
 
         Public ReadOnly Property PointSnapper As IPointSnapper Implements ISnappingEnvironment.PointSnapper
@@ -41,8 +30,8 @@ Namespace ESRI.ArcGIS.Controls
 
         ''' <summary>The vertices of the features of the visible feature layers of the focus map.</summary>
         Friend Iterator Function Vertices() As IEnumerable(Of IPoint)
-            If _application Is Nothing Then Return
-            Dim map As IMap = DirectCast(_application.Document, ESRI.ArcGIS.ArcMapUI.IMxDocument).FocusMap
+            If Application Is Nothing Then Return
+            Dim map As IMap = DirectCast(Application.Document, ESRI.ArcGIS.ArcMapUI.IMxDocument).FocusMap
             Dim layers As IEnumLayer = map.Layers(Nothing, True)
             layers.Reset()
             Dim layer As ILayer = layers.Next

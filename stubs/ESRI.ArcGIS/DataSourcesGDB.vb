@@ -10,18 +10,20 @@ Namespace ESRI.ArcGIS.DataSourcesGDB
 
     ''' <summary>Opens a workspace of one type from a file path or from the DATABASE connection property.</summary>
     Public MustInherit Class SqliteWorkspaceFactory
-        Implements IWorkspaceFactory
+        Private ReadOnly WorkspaceType As esriWorkspaceType
 
-        Protected MustOverride ReadOnly Property WorkspaceType() As esriWorkspaceType
+        Protected Sub New(ByVal workspaceType As esriWorkspaceType)
+            Me.WorkspaceType = workspaceType
+        End Sub
 
         ''' <summary>The connection properties then hold the file as DATABASE.</summary>
-        Public Function OpenFromFile(ByVal fileName As String, ByVal hWnd As Integer) As IWorkspace Implements IWorkspaceFactory.OpenFromFile
+        Public Function OpenFromFile(ByVal fileName As String, ByVal hWnd As Integer) As IWorkspace
             Dim properties As ESRI.ArcGIS.esriSystem.IPropertySet = New ESRI.ArcGIS.esriSystem.PropertySetClass
             properties.SetProperty("DATABASE", fileName)
             Return New Workspace(fileName, WorkspaceType, properties)
         End Function
 
-        Public Function Open(ByVal connectionProperties As ESRI.ArcGIS.esriSystem.IPropertySet, ByVal hWnd As Integer) As IWorkspace Implements IWorkspaceFactory.Open
+        Public Function Open(ByVal connectionProperties As ESRI.ArcGIS.esriSystem.IPropertySet, ByVal hWnd As Integer) As IWorkspace
             Dim database As Object = Nothing
             If connectionProperties IsNot Nothing Then database = connectionProperties.GetProperty("DATABASE")
             Return New Workspace(If(database Is Nothing, "", database.ToString), WorkspaceType, connectionProperties)
@@ -31,21 +33,17 @@ Namespace ESRI.ArcGIS.DataSourcesGDB
     Public Class AccessWorkspaceFactoryClass
         Inherits SqliteWorkspaceFactory
 
-        Protected Overrides ReadOnly Property WorkspaceType() As esriWorkspaceType
-            Get
-                Return esriWorkspaceType.esriLocalDatabaseWorkspace
-            End Get
-        End Property
+        Public Sub New()
+            MyBase.New(esriWorkspaceType.esriLocalDatabaseWorkspace)
+        End Sub
     End Class
 
     Public Class SdeWorkspaceFactoryClass
         Inherits SqliteWorkspaceFactory
 
-        Protected Overrides ReadOnly Property WorkspaceType() As esriWorkspaceType
-            Get
-                Return esriWorkspaceType.esriRemoteDatabaseWorkspace
-            End Get
-        End Property
+        Public Sub New()
+            MyBase.New(esriWorkspaceType.esriRemoteDatabaseWorkspace)
+        End Sub
     End Class
 
 End Namespace

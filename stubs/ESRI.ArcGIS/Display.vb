@@ -103,7 +103,6 @@ Namespace ESRI.ArcGIS.Display
 
     ''' <summary>Symbols with their names and ids, walked with Reset and Next.</summary>
     Public Interface ISymbolCollection2
-        Sub AddSymbol(Symbol As ISymbol, Name As String, ByRef symbolID As Integer)
         Sub Reset()
         Function [Next]() As ISymbolIdentifier2
     End Interface
@@ -129,7 +128,6 @@ Namespace ESRI.ArcGIS.Display
     Public Interface IScreenDisplay
         Inherits IDisplay
         Sub Invalidate(rect As IEnvelope, bErase As Boolean, cacheIndex As Short)
-        Sub UpdateWindow()
     End Interface
 
     ''' <summary>The application's display.</summary>
@@ -204,38 +202,13 @@ Namespace ESRI.ArcGIS.Display
         Public Property Background As ITextBackground Implements IFormattedTextSymbol.Background
     End Class
 
-    Friend Class SymbolIdentifier
-        Implements ISymbolIdentifier2
-
-        Public Property ID As Integer Implements ISymbolIdentifier2.ID
-        Public Property Name As String Implements ISymbolIdentifier2.Name
-        Public Property Symbol As ISymbol Implements ISymbolIdentifier2.Symbol
-    End Class
-
-    ''' <summary>Symbols kept in the order added; each gets the next free id.</summary>
+    ''' <summary>Symbols with their names and ids (none are added here), walked with Reset and Next.</summary>
     Public Class SymbolCollectionClass
-        Implements ISymbolCollection, ISymbolCollection2
+        Inherits ListEnumerator
 
-        Private ReadOnly _items As New List(Of ISymbolIdentifier2)
-        Private _position As Integer = 0
-
-        Public Sub AddSymbol(Symbol As ISymbol, Name As String, ByRef symbolID As Integer) Implements ISymbolCollection2.AddSymbol
-            symbolID = 0
-            For Each item As ISymbolIdentifier2 In _items
-                symbolID = Math.Max(symbolID, item.ID + 1)
-            Next
-            _items.Add(New SymbolIdentifier With {.ID = symbolID, .Name = Name, .Symbol = Symbol})
+        Public Sub New()
+            MyBase.New(New Object() {})
         End Sub
-
-        Public Sub Reset() Implements ISymbolCollection2.Reset
-            _position = 0
-        End Sub
-
-        Public Function [Next]() As ISymbolIdentifier2 Implements ISymbolCollection2.Next
-            If _position >= _items.Count Then Return Nothing
-            _position += 1
-            Return _items(_position - 1)
-        End Function
     End Class
 #End Region
 
@@ -261,7 +234,7 @@ Namespace ESRI.ArcGIS.Display
     ''' <summary>
     ''' A window display. Drawing is allowed only between StartDrawing and FinishDrawing, and
     ''' needs a symbol. Draw calls go to Drawings, invalidated rectangles (copies; Nothing for
-    ''' the whole window) to InvalidatedAreas, and UpdateWindow counts in WindowUpdates.
+    ''' the whole window) to InvalidatedAreas.
     ''' </summary>
     Public Class ScreenDisplayClass
         Implements IScreenDisplay
@@ -271,7 +244,6 @@ Namespace ESRI.ArcGIS.Display
 
         Public ReadOnly Property Drawings As New List(Of DisplayDrawing)
         Public ReadOnly Property InvalidatedAreas As New List(Of IEnvelope)
-        Public Property WindowUpdates As Integer
         Public Property IsDrawing As Boolean
         Public Property hDC As Integer Implements IDisplay.hDC
 
@@ -322,10 +294,6 @@ Namespace ESRI.ArcGIS.Display
             Else
                 InvalidatedAreas.Add(CType(CType(rect, IClone).Clone(), IEnvelope))
             End If
-        End Sub
-
-        Public Sub UpdateWindow() Implements IScreenDisplay.UpdateWindow
-            WindowUpdates += 1
         End Sub
     End Class
 

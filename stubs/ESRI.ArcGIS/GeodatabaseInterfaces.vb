@@ -58,11 +58,6 @@ Namespace ESRI.ArcGIS.Geodatabase
 #End Region
 
 #Region "Workspaces"
-    Public Interface IWorkspaceFactory
-        Function OpenFromFile(ByVal fileName As String, ByVal hWnd As Integer) As IWorkspace
-        Function Open(ByVal connectionProperties As ESRI.ArcGIS.esriSystem.IPropertySet, ByVal hWnd As Integer) As IWorkspace
-    End Interface
-
     Public Interface IWorkspace
         ReadOnly Property Type() As esriWorkspaceType
         ReadOnly Property PathName() As String

@@ -10,10 +10,9 @@ Namespace ESRI.ArcGIS.Geodatabase
 #Region "ObjectClass (a table)"
     ''' <summary>A table of the file: its columns are the fields, its rows are read and written through SQL.</summary>
     Public Class ObjectClass
-        Implements ITable, IObjectClass, IDataset, ISubtypes, IDatasetEdit
+        Inherits DatasetBase
+        Implements ITable, IObjectClass, ISubtypes, IDatasetEdit
 
-        Friend _workspace As Workspace
-        Friend _name As String
         Friend _fields As Global.ESRI.ArcGIS.Geodatabase.Fields
         Friend _oidIndex As Integer = -1
         Private _subtypeFieldName As String = ""
@@ -24,8 +23,7 @@ Namespace ESRI.ArcGIS.Geodatabase
         Public Property ClassExtension() As Object = Nothing
 
         Friend Sub New(ByVal workspace As Workspace, ByVal name As String)
-            _workspace = workspace
-            _name = name
+            MyBase.New(name, workspace)
             Dim columns As List(Of Object()) = workspace.Columns(name)
             Dim oidName As String = Nothing
             For Each column As Object() In columns
@@ -168,7 +166,7 @@ Namespace ESRI.ArcGIS.Geodatabase
         End Property
 
         Public Function Search(ByVal queryFilter As IQueryFilter, ByVal recycling As Boolean) As ICursor Implements ITable.Search
-            Return New FeatureCursor(ReadRows(queryFilter, Nothing))
+            Return New ESRI.ArcGIS.esriSystem.ListEnumerator(ReadRows(queryFilter, Nothing))
         End Function
 
         Public Function RowCount(ByVal queryFilter As IQueryFilter) As Integer Implements ITable.RowCount
@@ -176,19 +174,7 @@ Namespace ESRI.ArcGIS.Geodatabase
         End Function
 #End Region
 
-#Region "IDataset, IDatasetEdit"
-        Public ReadOnly Property Name() As String Implements IDataset.Name
-            Get
-                Return _name
-            End Get
-        End Property
-
-        Public ReadOnly Property Workspace() As IWorkspace Implements IDataset.Workspace
-            Get
-                Return _workspace
-            End Get
-        End Property
-
+#Region "IDatasetEdit"
         Public Function IsBeingEdited() As Boolean Implements IDatasetEdit.IsBeingEdited
             Return _workspace.IsBeingEdited
         End Function
@@ -219,7 +205,7 @@ Namespace ESRI.ArcGIS.Geodatabase
 
         Public ReadOnly Property Subtypes() As IEnumSubtype Implements ISubtypes.Subtypes
             Get
-                Return New EnumSubtype(_subtypes)
+                Return New ESRI.ArcGIS.esriSystem.ListEnumerator(_subtypes)
             End Get
         End Property
 
@@ -324,7 +310,7 @@ Namespace ESRI.ArcGIS.Geodatabase
         End Property
 
         Public Function SearchFeatures(ByVal filter As IQueryFilter, ByVal recycling As Boolean) As IFeatureCursor Implements IFeatureClass.Search
-            Return New FeatureCursor(ReadRows(filter, Nothing))
+            Return New ESRI.ArcGIS.esriSystem.ListEnumerator(ReadRows(filter, Nothing))
         End Function
 
         ''' <summary>Inserts a new row at once, as the geodatabase does, so the feature has its OID.</summary>
@@ -436,27 +422,6 @@ Namespace ESRI.ArcGIS.Geodatabase
         End Property
     End Class
 
-    ''' <summary>A cursor over rows read when the search ran.</summary>
-    Public Class FeatureCursor
-        Implements ICursor, IFeatureCursor
-
-        Private _rows As List(Of Row)
-        Private _index As Integer = 0
-
-        Friend Sub New(ByVal rows As List(Of Row))
-            _rows = rows
-        End Sub
-
-        Public Function NextRow() As IRow Implements ICursor.NextRow
-            If _index >= _rows.Count Then Return Nothing
-            _index += 1
-            Return _rows(_index - 1)
-        End Function
-
-        Public Function NextFeature() As IFeature Implements IFeatureCursor.NextFeature
-            Return TryCast(NextRow(), IFeature)
-        End Function
-    End Class
 #End Region
 
 #Region "Filters and selection sets"
@@ -505,36 +470,15 @@ Namespace ESRI.ArcGIS.Geodatabase
 
         Public ReadOnly Property IDs() As IEnumIDs Implements ISelectionSet.IDs
             Get
-                Return New EnumIDs(_oids)
+                Return New ESRI.ArcGIS.esriSystem.ListEnumerator(_oids)
             End Get
         End Property
 
         Public Sub Search(ByVal queryFilter As IQueryFilter, ByVal recycling As Boolean, ByRef cursor As ICursor) Implements ISelectionSet2.Search
-            cursor = New FeatureCursor(_table.ReadRows(queryFilter, _oids))
+            cursor = New ESRI.ArcGIS.esriSystem.ListEnumerator(_table.ReadRows(queryFilter, _oids))
         End Sub
     End Class
 
-    Public Class EnumIDs
-        Implements IEnumIDs
-
-        Private _ids As List(Of Integer)
-        Private _index As Integer = 0
-
-        Friend Sub New(ByVal ids As List(Of Integer))
-            _ids = New List(Of Integer)(ids)
-        End Sub
-
-        Public Sub Reset() Implements IEnumIDs.Reset
-            _index = 0
-        End Sub
-
-        ''' <summary>-1 at the end, as the geodatabase gives.</summary>
-        Public Function [Next]() As Integer Implements IEnumIDs.Next
-            If _index >= _ids.Count Then Return -1
-            _index += 1
-            Return _ids(_index - 1)
-        End Function
-    End Class
 #End Region
 
 #Region "Fields, domains, subtypes"
@@ -770,28 +714,6 @@ Namespace ESRI.ArcGIS.Geodatabase
         End Property
     End Class
 
-    Public Class EnumSubtype
-        Implements IEnumSubtype
-
-        Private _items As List(Of KeyValuePair(Of Integer, String))
-        Private _index As Integer = 0
-
-        Friend Sub New(ByVal items As List(Of KeyValuePair(Of Integer, String)))
-            _items = New List(Of KeyValuePair(Of Integer, String))(items)
-        End Sub
-
-        Public Sub Reset() Implements IEnumSubtype.Reset
-            _index = 0
-        End Sub
-
-        ''' <summary>The next subtype's name and code; "" at the end.</summary>
-        Public Function [Next](ByRef subtypeCode As Integer) As String Implements IEnumSubtype.Next
-            If _index >= _items.Count Then Return ""
-            _index += 1
-            subtypeCode = _items(_index - 1).Key
-            Return _items(_index - 1).Value
-        End Function
-    End Class
 #End Region
 
 End Namespace

@@ -138,13 +138,6 @@ Namespace ESRI.ArcGIS.Geodatabase
             Return result
         End Function
 
-        Friend Function DatasetOf(ByVal className As String) As String
-            For Each entry As String() In ClassDatasets()
-                If entry(1).Equals(className, StringComparison.OrdinalIgnoreCase) Then Return entry(0)
-            Next
-            Return ""
-        End Function
-
         Friend Function FindTableName(ByVal name As String) As String
             Dim dbName As String = "", ownerName As String = "", tableName As String = ""
             ParseTableName(name, dbName, ownerName, tableName)
@@ -239,7 +232,7 @@ Namespace ESRI.ArcGIS.Geodatabase
                     Dim kind As esriDatasetType = If(IsSpatialTable(table), esriDatasetType.esriDTFeatureClass, esriDatasetType.esriDTTable)
                     If datasetType = esriDatasetType.esriDTAny OrElse datasetType = kind Then names.Add(New DatasetName(table, kind, Nothing))
                 Next
-                Return New EnumDatasetName(names)
+                Return New ESRI.ArcGIS.esriSystem.ListEnumerator(names)
             End Get
         End Property
 #End Region
@@ -383,7 +376,7 @@ Namespace ESRI.ArcGIS.Geodatabase
                         result.Add(New VersionInfo(CStr(row(0)), access, user <> "" AndAlso owner.Equals(user, StringComparison.OrdinalIgnoreCase)))
                     Next
                 End If
-                Return New EnumVersionInfo(result)
+                Return New ESRI.ArcGIS.esriSystem.ListEnumerator(result)
             End Get
         End Property
 #End Region
@@ -426,37 +419,17 @@ Namespace ESRI.ArcGIS.Geodatabase
 
         Public ReadOnly Property SubsetNames() As IEnumDatasetName Implements IDatasetName.SubsetNames
             Get
-                Return New EnumDatasetName(_subsets)
+                Return New ESRI.ArcGIS.esriSystem.ListEnumerator(_subsets)
             End Get
         End Property
     End Class
 
-    Public Class EnumDatasetName
-        Implements IEnumDatasetName
+    ''' <summary>A named dataset of a workspace (a feature dataset, or a table's base).</summary>
+    Public Class DatasetBase
+        Implements IDataset
 
-        Private _items As List(Of IDatasetName)
-        Private _index As Integer = 0
-
-        Friend Sub New(ByVal items As List(Of IDatasetName))
-            _items = items
-        End Sub
-
-        Public Sub Reset() Implements IEnumDatasetName.Reset
-            _index = 0
-        End Sub
-
-        Public Function [Next]() As IDatasetName Implements IEnumDatasetName.Next
-            If _index >= _items.Count Then Return Nothing
-            _index += 1
-            Return _items(_index - 1)
-        End Function
-    End Class
-
-    Public Class FeatureDataset
-        Implements IFeatureDataset
-
-        Private _name As String
-        Private _workspace As Workspace
+        Friend _name As String
+        Friend _workspace As Workspace
 
         Friend Sub New(ByVal name As String, ByVal workspace As Workspace)
             _name = name
@@ -474,6 +447,15 @@ Namespace ESRI.ArcGIS.Geodatabase
                 Return _workspace
             End Get
         End Property
+    End Class
+
+    Public Class FeatureDataset
+        Inherits DatasetBase
+        Implements IFeatureDataset
+
+        Friend Sub New(ByVal name As String, ByVal workspace As Workspace)
+            MyBase.New(name, workspace)
+        End Sub
     End Class
 
     Public Class VersionInfo
@@ -506,26 +488,6 @@ Namespace ESRI.ArcGIS.Geodatabase
         End Function
     End Class
 
-    Public Class EnumVersionInfo
-        Implements IEnumVersionInfo
-
-        Private _items As List(Of IVersionInfo)
-        Private _index As Integer = 0
-
-        Friend Sub New(ByVal items As List(Of IVersionInfo))
-            _items = items
-        End Sub
-
-        Public Sub Reset() Implements IEnumVersionInfo.Reset
-            _index = 0
-        End Sub
-
-        Public Function [Next]() As IVersionInfo Implements IEnumVersionInfo.Next
-            If _index >= _items.Count Then Return Nothing
-            _index += 1
-            Return _items(_index - 1)
-        End Function
-    End Class
 #End Region
 
 #Region "FieldChecker"

@@ -8,20 +8,6 @@ Imports ESRI.ArcGIS.esriSystem
 Namespace ESRI.ArcGIS.Geometry
 
 #Region "Shared work"
-    ''' <summary>The work each segment class does for the paths and rings holding it.</summary>
-    Friend Interface ISegmentWork
-        Function Copy() As ISegment
-        Function Reversed() As ISegment
-        ''' <summary>Distance from (x, y) to the segment; the nearest point, its distance along and the side.</summary>
-        Function Nearest(x As Double, y As Double, ByRef along As Double, ByRef nx As Double, ByRef ny As Double, ByRef rightSide As Boolean) As Double
-        ''' <summary>The point at a distance along and the unit tangent there.</summary>
-        Sub PointAt(along As Double, ByRef x As Double, ByRef y As Double, ByRef tx As Double, ByRef ty As Double)
-        ''' <summary>The segment's part of the signed area (counterclockwise positive) of a ring.</summary>
-        Function AreaTerm() As Double
-        Sub AddBounds(bounds As EnvelopeClass)
-        Sub Snap(resolution As Double)
-    End Interface
-
     Friend Module GeometryWork
         Friend Const Tolerance As Double = 0.000000001
 
@@ -44,21 +30,6 @@ Namespace ESRI.ArcGIS.Geometry
             Return Math.Round(value / resolution) * resolution
         End Function
 
-        Friend Function ResolutionOf(spatialReference As ISpatialReference) As Double
-            Dim sr As SpatialReferenceWork = TryCast(spatialReference, SpatialReferenceWork)
-            If sr Is Nothing Then Return 0
-            Return sr.XYResolution
-        End Function
-
-        ''' <summary>Total length of segments.</summary>
-        Friend Function LengthOf(segments As IEnumerable(Of ISegment)) As Double
-            Dim total As Double = 0
-            For Each seg As ISegment In segments
-                total += seg.Length
-            Next
-            Return total
-        End Function
-
         ''' <summary>Nearest point over segments in order; along is counted from the first segment's start.</summary>
         Friend Function NearestOn(segments As IList(Of ISegment), inPoint As IPoint, ByRef along As Double, ByRef nx As Double, ByRef ny As Double,
                                   ByRef rightSide As Boolean, ByRef segmentIndex As Integer) As Double
@@ -67,7 +38,7 @@ Namespace ESRI.ArcGIS.Geometry
             segmentIndex = -1
             For i As Integer = 0 To segments.Count - 1
                 Dim a As Double = 0, x As Double = 0, y As Double = 0, r As Boolean = False
-                Dim d As Double = CType(segments(i), ISegmentWork).Nearest(inPoint.X, inPoint.Y, a, x, y, r)
+                Dim d As Double = CType(segments(i), SegmentBase).Nearest(inPoint.X, inPoint.Y, a, x, y, r)
                 If d < best Then
                     best = d : along = walked + a : nx = x : ny = y : rightSide = r : segmentIndex = i
                 End If
@@ -82,150 +53,123 @@ Namespace ESRI.ArcGIS.Geometry
             Dim along As Double = 0, x As Double = 0, y As Double = 0, index As Integer = -1
             distanceFromCurve = NearestOn(segments, inPoint, along, x, y, bRightSide, index)
             If index < 0 Then Return
-            Dim total As Double = LengthOf(segments)
+            Dim total As Double = 0
+            For Each seg As ISegment In segments
+                total += seg.Length
+            Next
             distanceAlongCurve = If(asRatio AndAlso total > 0, along / total, along)
             If outPoint IsNot Nothing Then outPoint.PutCoords(x, y)
         End Sub
-
-        Friend Function BoundsOf(segments As IEnumerable(Of ISegment)) As EnvelopeClass
-            Dim bounds As New EnvelopeClass
-            For Each seg As ISegment In segments
-                CType(seg, ISegmentWork).AddBounds(bounds)
-            Next
-            Return bounds
-        End Function
 
         ''' <summary>Signed area enclosed by segments (counterclockwise positive).</summary>
         Friend Function SignedArea(segments As IEnumerable(Of ISegment)) As Double
             Dim area As Double = 0
             For Each seg As ISegment In segments
-                area += CType(seg, ISegmentWork).AreaTerm()
+                area += CType(seg, SegmentBase).AreaTerm()
             Next
             Return area
         End Function
 
-        ''' <summary>Adds a segment at the end, or before/after the given index.</summary>
-        Friend Sub InsertSegment(segments As List(Of ISegment), inSegment As ISegment, before As Object, after As Object)
+        ''' <summary>Adds an item at the end, or before/after the given index.</summary>
+        Friend Sub InsertAt(Of T)(items As List(Of T), item As T, before As Object, after As Object)
             If IsGiven(before) Then
-                segments.Insert(CInt(before), inSegment)
+                items.Insert(CInt(before), item)
             ElseIf IsGiven(after) Then
-                segments.Insert(CInt(after) + 1, inSegment)
+                items.Insert(CInt(after) + 1, item)
             Else
-                segments.Add(inSegment)
+                items.Add(item)
             End If
         End Sub
     End Module
-#End Region
 
-#Region "Point"
-    ''' <summary>A point; empty until its coordinates are put.</summary>
-    Public Class PointClass
-        Implements IPoint, IGeometry5, IZAware, IClone
+    ''' <summary>What every geometry class shares: its type, dimension and spatial reference, and snapping to it.</summary>
+    Public MustInherit Class GeometryBase
+        Implements IGeometry5
 
-        Private _x As Double = Double.NaN
-        Private _y As Double = Double.NaN
-        Private _z As Double = Double.NaN
-        Private _zAware As Boolean = False
-        Private _spatialReference As ISpatialReference = Nothing
+        Private ReadOnly _geometryType As esriGeometryType
+        Private ReadOnly _dimension As esriGeometryDimension
 
-        Public Property X As Double Implements IPoint.X
-            Get
-                Return _x
-            End Get
-            Set(value As Double)
-                _x = value
-            End Set
-        End Property
-
-        Public Property Y As Double Implements IPoint.Y
-            Get
-                Return _y
-            End Get
-            Set(value As Double)
-                _y = value
-            End Set
-        End Property
-
-        Public Property Z As Double Implements IPoint.Z
-            Get
-                Return _z
-            End Get
-            Set(value As Double)
-                _z = value
-            End Set
-        End Property
-
-        Public Sub PutCoords(X As Double, Y As Double) Implements IPoint.PutCoords
-            _x = X
-            _y = Y
+        Protected Sub New(geometryType As esriGeometryType, dimension As esriGeometryDimension)
+            _geometryType = geometryType
+            _dimension = dimension
         End Sub
 
         Public ReadOnly Property GeometryType As esriGeometryType Implements IGeometry.GeometryType
             Get
-                Return esriGeometryType.esriGeometryPoint
+                Return _geometryType
             End Get
         End Property
 
         Public ReadOnly Property Dimension As esriGeometryDimension Implements IGeometry.Dimension
             Get
-                Return esriGeometryDimension.esriGeometry0Dimension
-            End Get
-        End Property
-
-        Public ReadOnly Property Envelope As IEnvelope Implements IGeometry.Envelope
-            Get
-                Dim result As New EnvelopeClass
-                If Not IsEmpty Then result.PutCoords(_x, _y, _x, _y)
-                result.SpatialReference = _spatialReference
-                Return result
-            End Get
-        End Property
-
-        Public ReadOnly Property IsEmpty As Boolean Implements IGeometry.IsEmpty
-            Get
-                Return Double.IsNaN(_x) OrElse Double.IsNaN(_y)
+                Return _dimension
             End Get
         End Property
 
         Public Property SpatialReference As ISpatialReference Implements IGeometry.SpatialReference
-            Get
-                Return _spatialReference
-            End Get
-            Set(value As ISpatialReference)
-                _spatialReference = value
-            End Set
-        End Property
 
+        Public MustOverride ReadOnly Property Envelope As IEnvelope Implements IGeometry.Envelope
+
+        Public MustOverride ReadOnly Property IsEmpty As Boolean Implements IGeometry.IsEmpty
+
+        ''' <summary>Rounds the coordinates to the resolution of a spatial reference that has one.</summary>
         Public Sub SnapToSpatialReference() Implements IGeometry.SnapToSpatialReference
-            Dim resolution As Double = ResolutionOf(_spatialReference)
-            If resolution <= 0 OrElse IsEmpty Then Return
-            _x = SnapValue(_x, resolution)
-            _y = SnapValue(_y, resolution)
+            Dim sr As SpatialReferenceWork = TryCast(SpatialReference, SpatialReferenceWork)
+            If sr IsNot Nothing AndAlso sr.XYResolution > 0 AndAlso Not IsEmpty Then Snap(sr.XYResolution)
         End Sub
 
+        Friend MustOverride Sub Snap(resolution As Double)
+    End Class
+#End Region
+
+#Region "Point"
+    ''' <summary>A point; empty until its coordinates are put.</summary>
+    Public Class PointClass
+        Inherits GeometryBase
+        Implements IPoint, IZAware, IClone
+
+        Public Sub New()
+            MyBase.New(esriGeometryType.esriGeometryPoint, esriGeometryDimension.esriGeometry0Dimension)
+        End Sub
+
+        Public Property X As Double = Double.NaN Implements IPoint.X
+        Public Property Y As Double = Double.NaN Implements IPoint.Y
+        Public Property Z As Double = Double.NaN Implements IPoint.Z
         Public Property ZAware As Boolean Implements IZAware.ZAware
+
+        Public Sub PutCoords(X As Double, Y As Double) Implements IPoint.PutCoords
+            Me.X = X
+            Me.Y = Y
+        End Sub
+
+        Public Overrides ReadOnly Property Envelope As IEnvelope
             Get
-                Return _zAware
+                Dim result As New EnvelopeClass
+                If Not IsEmpty Then result.PutCoords(X, Y, X, Y)
+                result.SpatialReference = SpatialReference
+                Return result
             End Get
-            Set(value As Boolean)
-                _zAware = value
-            End Set
         End Property
 
+        Public Overrides ReadOnly Property IsEmpty As Boolean
+            Get
+                Return Double.IsNaN(X) OrElse Double.IsNaN(Y)
+            End Get
+        End Property
+
+        Friend Overrides Sub Snap(resolution As Double)
+            PutCoords(SnapValue(X, resolution), SnapValue(Y, resolution))
+        End Sub
+
         Public Function Clone() As IClone Implements IClone.Clone
-            Dim result As New PointClass
-            result.PutCoords(_x, _y)
-            result.Z = _z
-            result.ZAware = _zAware
-            result.SpatialReference = _spatialReference
-            Return result
+            Return CType(MemberwiseClone(), IClone)
         End Function
 
         Public Function IsEqual(other As IClone) As Boolean Implements IClone.IsEqual
             Dim otherPoint As IPoint = TryCast(other, IPoint)
             If otherPoint Is Nothing Then Return False
             If IsEmpty OrElse otherPoint.IsEmpty Then Return IsEmpty = otherPoint.IsEmpty
-            Return otherPoint.X = _x AndAlso otherPoint.Y = _y
+            Return otherPoint.X = X AndAlso otherPoint.Y = Y
         End Function
     End Class
 
@@ -238,66 +182,34 @@ Namespace ESRI.ArcGIS.Geometry
 #Region "Envelope"
     ''' <summary>A rectangle with sides parallel to the axes; empty until its coordinates are put.</summary>
     Public Class EnvelopeClass
-        Implements IEnvelope2, IGeometry5, IRelationalOperator2, IClone
+        Inherits GeometryBase
+        Implements IEnvelope2, IRelationalOperator2, IClone
 
-        Private _xMin As Double = Double.NaN
-        Private _yMin As Double = Double.NaN
-        Private _xMax As Double = Double.NaN
-        Private _yMax As Double = Double.NaN
-        Private _spatialReference As ISpatialReference = Nothing
+        Public Sub New()
+            MyBase.New(esriGeometryType.esriGeometryEnvelope, esriGeometryDimension.esriGeometry2Dimension)
+        End Sub
 
-        Public Property XMin As Double Implements IEnvelope.XMin
-            Get
-                Return _xMin
-            End Get
-            Set(value As Double)
-                _xMin = value
-            End Set
-        End Property
-
-        Public Property YMin As Double Implements IEnvelope.YMin
-            Get
-                Return _yMin
-            End Get
-            Set(value As Double)
-                _yMin = value
-            End Set
-        End Property
-
-        Public Property XMax As Double Implements IEnvelope.XMax
-            Get
-                Return _xMax
-            End Get
-            Set(value As Double)
-                _xMax = value
-            End Set
-        End Property
-
-        Public Property YMax As Double Implements IEnvelope.YMax
-            Get
-                Return _yMax
-            End Get
-            Set(value As Double)
-                _yMax = value
-            End Set
-        End Property
+        Public Property XMin As Double = Double.NaN Implements IEnvelope.XMin
+        Public Property YMin As Double = Double.NaN Implements IEnvelope.YMin
+        Public Property XMax As Double = Double.NaN Implements IEnvelope.XMax
+        Public Property YMax As Double = Double.NaN Implements IEnvelope.YMax
 
         Public Sub PutCoords(XMin As Double, YMin As Double, XMax As Double, YMax As Double) Implements IEnvelope.PutCoords
-            _xMin = Math.Min(XMin, XMax)
-            _xMax = Math.Max(XMin, XMax)
-            _yMin = Math.Min(YMin, YMax)
-            _yMax = Math.Max(YMin, YMax)
+            Me.XMin = Math.Min(XMin, XMax)
+            Me.XMax = Math.Max(XMin, XMax)
+            Me.YMin = Math.Min(YMin, YMax)
+            Me.YMax = Math.Max(YMin, YMax)
         End Sub
 
         ''' <summary>With asRatio the size is scaled about the centre, otherwise dx and dy are added on each side.</summary>
         Public Sub Expand(dx As Double, dy As Double, asRatio As Boolean) Implements IEnvelope.Expand
             If IsEmpty Then Return
             If asRatio Then
-                Dim cx As Double = (_xMin + _xMax) / 2, cy As Double = (_yMin + _yMax) / 2
-                Dim halfWidth As Double = (_xMax - _xMin) * dx / 2, halfHeight As Double = (_yMax - _yMin) * dy / 2
+                Dim cx As Double = (XMin + XMax) / 2, cy As Double = (YMin + YMax) / 2
+                Dim halfWidth As Double = (XMax - XMin) * dx / 2, halfHeight As Double = (YMax - YMin) * dy / 2
                 PutCoords(cx - halfWidth, cy - halfHeight, cx + halfWidth, cy + halfHeight)
             Else
-                PutCoords(_xMin - dx, _yMin - dy, _xMax + dx, _yMax + dy)
+                PutCoords(XMin - dx, YMin - dy, XMax + dx, YMax + dy)
             End If
         End Sub
 
@@ -306,8 +218,8 @@ Namespace ESRI.ArcGIS.Geometry
             If IsEmpty Then
                 PutCoords(inEnvelope.XMin, inEnvelope.YMin, inEnvelope.XMax, inEnvelope.YMax)
             Else
-                PutCoords(Math.Min(_xMin, inEnvelope.XMin), Math.Min(_yMin, inEnvelope.YMin),
-                          Math.Max(_xMax, inEnvelope.XMax), Math.Max(_yMax, inEnvelope.YMax))
+                PutCoords(Math.Min(XMin, inEnvelope.XMin), Math.Min(YMin, inEnvelope.YMin),
+                          Math.Max(XMax, inEnvelope.XMax), Math.Max(YMax, inEnvelope.YMax))
             End If
         End Sub
 
@@ -316,7 +228,7 @@ Namespace ESRI.ArcGIS.Geometry
             If IsEmpty Then
                 PutCoords(x, y, x, y)
             Else
-                PutCoords(Math.Min(_xMin, x), Math.Min(_yMin, y), Math.Max(_xMax, x), Math.Max(_yMax, y))
+                PutCoords(Math.Min(XMin, x), Math.Min(YMin, y), Math.Max(XMax, x), Math.Max(YMax, y))
             End If
         End Sub
 
@@ -324,60 +236,34 @@ Namespace ESRI.ArcGIS.Geometry
         Public Function Contains(other As IGeometry) As Boolean Implements IRelationalOperator.Contains
             If other Is Nothing OrElse IsEmpty OrElse other.IsEmpty Then Return False
             Dim box As IEnvelope = other.Envelope
-            Return box.XMin >= _xMin AndAlso box.XMax <= _xMax AndAlso box.YMin >= _yMin AndAlso box.YMax <= _yMax
+            Return box.XMin >= XMin AndAlso box.XMax <= XMax AndAlso box.YMin >= YMin AndAlso box.YMax <= YMax
         End Function
 
-        Public ReadOnly Property GeometryType As esriGeometryType Implements IGeometry.GeometryType
-            Get
-                Return esriGeometryType.esriGeometryEnvelope
-            End Get
-        End Property
-
-        Public ReadOnly Property Dimension As esriGeometryDimension Implements IGeometry.Dimension
-            Get
-                Return esriGeometryDimension.esriGeometry2Dimension
-            End Get
-        End Property
-
-        Public ReadOnly Property Envelope As IEnvelope Implements IGeometry.Envelope
+        Public Overrides ReadOnly Property Envelope As IEnvelope
             Get
                 Return CType(Clone(), IEnvelope)
             End Get
         End Property
 
-        Public ReadOnly Property IsEmpty As Boolean Implements IGeometry.IsEmpty
+        Public Overrides ReadOnly Property IsEmpty As Boolean
             Get
-                Return Double.IsNaN(_xMin) OrElse Double.IsNaN(_yMin) OrElse Double.IsNaN(_xMax) OrElse Double.IsNaN(_yMax)
+                Return Double.IsNaN(XMin) OrElse Double.IsNaN(YMin) OrElse Double.IsNaN(XMax) OrElse Double.IsNaN(YMax)
             End Get
         End Property
 
-        Public Property SpatialReference As ISpatialReference Implements IGeometry.SpatialReference
-            Get
-                Return _spatialReference
-            End Get
-            Set(value As ISpatialReference)
-                _spatialReference = value
-            End Set
-        End Property
-
-        Public Sub SnapToSpatialReference() Implements IGeometry.SnapToSpatialReference
-            Dim resolution As Double = ResolutionOf(_spatialReference)
-            If resolution <= 0 OrElse IsEmpty Then Return
-            PutCoords(SnapValue(_xMin, resolution), SnapValue(_yMin, resolution), SnapValue(_xMax, resolution), SnapValue(_yMax, resolution))
+        Friend Overrides Sub Snap(resolution As Double)
+            PutCoords(SnapValue(XMin, resolution), SnapValue(YMin, resolution), SnapValue(XMax, resolution), SnapValue(YMax, resolution))
         End Sub
 
         Public Function Clone() As IClone Implements IClone.Clone
-            Dim result As New EnvelopeClass
-            If Not IsEmpty Then result.PutCoords(_xMin, _yMin, _xMax, _yMax)
-            result.SpatialReference = _spatialReference
-            Return result
+            Return CType(MemberwiseClone(), IClone)
         End Function
 
         Public Function IsEqual(other As IClone) As Boolean Implements IClone.IsEqual
             Dim box As IEnvelope = TryCast(other, IEnvelope)
             If box Is Nothing Then Return False
             If IsEmpty OrElse box.IsEmpty Then Return IsEmpty = box.IsEmpty
-            Return box.XMin = _xMin AndAlso box.YMin = _yMin AndAlso box.XMax = _xMax AndAlso box.YMax = _yMax
+            Return box.XMin = XMin AndAlso box.YMin = YMin AndAlso box.XMax = XMax AndAlso box.YMax = YMax
         End Function
     End Class
 
@@ -388,37 +274,20 @@ Namespace ESRI.ArcGIS.Geometry
 #End Region
 
 #Region "Segments"
-    ''' <summary>A straight segment between two points.</summary>
-    Public Class LineClass
-        Implements ILine2, IGeometry5, IClone, ISegmentWork
+    ''' <summary>What the segment classes share, and the work each does for the paths and rings holding it.</summary>
+    Public MustInherit Class SegmentBase
+        Inherits GeometryBase
+        Implements ISegment, IClone
 
-        Private _fromX As Double = Double.NaN, _fromY As Double = Double.NaN
-        Private _toX As Double = Double.NaN, _toY As Double = Double.NaN
-        Private _spatialReference As ISpatialReference = Nothing
-
-        Public Sub PutCoords(from As IPoint, [to] As IPoint) Implements ILine.PutCoords
-            _fromX = from.X : _fromY = from.Y
-            _toX = [to].X : _toY = [to].Y
+        Protected Sub New(geometryType As esriGeometryType)
+            MyBase.New(geometryType, esriGeometryDimension.esriGeometry1Dimension)
         End Sub
 
-        Public ReadOnly Property FromPoint As IPoint Implements ICurve.FromPoint
-            Get
-                Return NewPoint(_fromX, _fromY)
-            End Get
-        End Property
+        Public MustOverride ReadOnly Property FromPoint As IPoint Implements ICurve.FromPoint
 
-        Public ReadOnly Property ToPoint As IPoint Implements ICurve.ToPoint
-            Get
-                Return NewPoint(_toX, _toY)
-            End Get
-        End Property
+        Public MustOverride ReadOnly Property ToPoint As IPoint Implements ICurve.ToPoint
 
-        Public ReadOnly Property Length As Double Implements ICurve.Length
-            Get
-                If IsEmpty Then Return 0
-                Return Math.Sqrt((_toX - _fromX) ^ 2 + (_toY - _fromY) ^ 2)
-            End Get
-        End Property
+        Public MustOverride ReadOnly Property Length As Double Implements ICurve.Length
 
         Public ReadOnly Property IsClosed As Boolean Implements ICurve.IsClosed
             Get
@@ -431,15 +300,75 @@ Namespace ESRI.ArcGIS.Geometry
             QueryNearest(New ISegment() {Me}, inPoint, asRatio, outPoint, distanceAlongCurve, distanceFromCurve, bRightSide)
         End Sub
 
-        ''' <summary>The tangent of a line is the line's own direction, starting at the given distance.</summary>
+        ''' <summary>The tangent line of the given length starting at the given distance along the segment.</summary>
         Public Sub QueryTangent(extension As esriSegmentExtension, distanceAlongCurve As Double, asRatio As Boolean, length As Double, tangent As ILine) Implements ISegment.QueryTangent
             Dim along As Double = If(asRatio, distanceAlongCurve * Me.Length, distanceAlongCurve)
             Dim x As Double = 0, y As Double = 0, tx As Double = 0, ty As Double = 0
-            CType(Me, ISegmentWork).PointAt(along, x, y, tx, ty)
+            PointAt(along, x, y, tx, ty)
             tangent.PutCoords(NewPoint(x, y), NewPoint(x + tx * length, y + ty * length))
         End Sub
 
-        Private Function Nearest(x As Double, y As Double, ByRef along As Double, ByRef nx As Double, ByRef ny As Double, ByRef rightSide As Boolean) As Double Implements ISegmentWork.Nearest
+        Public Overrides ReadOnly Property Envelope As IEnvelope
+            Get
+                Dim bounds As New EnvelopeClass
+                AddBounds(bounds)
+                Return bounds
+            End Get
+        End Property
+
+        Public Function Clone() As IClone Implements IClone.Clone
+            Return CType(MemberwiseClone(), IClone)
+        End Function
+
+        Public MustOverride Function IsEqual(other As IClone) As Boolean Implements IClone.IsEqual
+
+        ''' <summary>Distance from (x, y) to the segment; the nearest point, its distance along and the side.</summary>
+        Friend MustOverride Function Nearest(x As Double, y As Double, ByRef along As Double, ByRef nx As Double, ByRef ny As Double, ByRef rightSide As Boolean) As Double
+        ''' <summary>The point at a distance along and the unit tangent there.</summary>
+        Friend MustOverride Sub PointAt(along As Double, ByRef x As Double, ByRef y As Double, ByRef tx As Double, ByRef ty As Double)
+        ''' <summary>The segment's part of the signed area (counterclockwise positive) of a ring.</summary>
+        Friend MustOverride Function AreaTerm() As Double
+        Friend MustOverride Sub AddBounds(bounds As EnvelopeClass)
+        Friend MustOverride Function Reversed() As ISegment
+    End Class
+
+    ''' <summary>A straight segment between two points.</summary>
+    Public Class LineClass
+        Inherits SegmentBase
+        Implements ILine2
+
+        Private _fromX As Double = Double.NaN, _fromY As Double = Double.NaN
+        Private _toX As Double = Double.NaN, _toY As Double = Double.NaN
+
+        Public Sub New()
+            MyBase.New(esriGeometryType.esriGeometryLine)
+        End Sub
+
+        Public Sub PutCoords(from As IPoint, [to] As IPoint) Implements ILine.PutCoords
+            _fromX = from.X : _fromY = from.Y
+            _toX = [to].X : _toY = [to].Y
+        End Sub
+
+        Public Overrides ReadOnly Property FromPoint As IPoint
+            Get
+                Return NewPoint(_fromX, _fromY)
+            End Get
+        End Property
+
+        Public Overrides ReadOnly Property ToPoint As IPoint
+            Get
+                Return NewPoint(_toX, _toY)
+            End Get
+        End Property
+
+        Public Overrides ReadOnly Property Length As Double
+            Get
+                If IsEmpty Then Return 0
+                Return Math.Sqrt((_toX - _fromX) ^ 2 + (_toY - _fromY) ^ 2)
+            End Get
+        End Property
+
+        Friend Overrides Function Nearest(x As Double, y As Double, ByRef along As Double, ByRef nx As Double, ByRef ny As Double, ByRef rightSide As Boolean) As Double
             Dim dx As Double = _toX - _fromX, dy As Double = _toY - _fromY
             Dim lengthSquared As Double = dx * dx + dy * dy
             Dim t As Double = 0
@@ -451,7 +380,7 @@ Namespace ESRI.ArcGIS.Geometry
             Return Math.Sqrt((x - nx) ^ 2 + (y - ny) ^ 2)
         End Function
 
-        Private Sub PointAt(along As Double, ByRef x As Double, ByRef y As Double, ByRef tx As Double, ByRef ty As Double) Implements ISegmentWork.PointAt
+        Friend Overrides Sub PointAt(along As Double, ByRef x As Double, ByRef y As Double, ByRef tx As Double, ByRef ty As Double)
             Dim total As Double = Length
             If total = 0 Then
                 x = _fromX : y = _fromY : tx = 0 : ty = 0
@@ -463,80 +392,34 @@ Namespace ESRI.ArcGIS.Geometry
             y = _fromY + ty * along
         End Sub
 
-        Private Function AreaTerm() As Double Implements ISegmentWork.AreaTerm
+        Friend Overrides Function AreaTerm() As Double
             Return (_fromX * _toY - _toX * _fromY) / 2
         End Function
 
-        Private Sub AddBounds(bounds As EnvelopeClass) Implements ISegmentWork.AddBounds
+        Friend Overrides Sub AddBounds(bounds As EnvelopeClass)
             If IsEmpty Then Return
             bounds.Include(_fromX, _fromY)
             bounds.Include(_toX, _toY)
         End Sub
 
-        Private Sub Snap(resolution As Double) Implements ISegmentWork.Snap
+        Friend Overrides Sub Snap(resolution As Double)
             _fromX = SnapValue(_fromX, resolution) : _fromY = SnapValue(_fromY, resolution)
             _toX = SnapValue(_toX, resolution) : _toY = SnapValue(_toY, resolution)
         End Sub
 
-        Private Function Copy() As ISegment Implements ISegmentWork.Copy
-            Return CType(Clone(), ISegment)
-        End Function
-
-        Private Function Reversed() As ISegment Implements ISegmentWork.Reversed
+        Friend Overrides Function Reversed() As ISegment
             Dim result As New LineClass
             result.PutCoords(ToPoint, FromPoint)
             Return result
         End Function
 
-        Public ReadOnly Property GeometryType As esriGeometryType Implements IGeometry.GeometryType
-            Get
-                Return esriGeometryType.esriGeometryLine
-            End Get
-        End Property
-
-        Public ReadOnly Property Dimension As esriGeometryDimension Implements IGeometry.Dimension
-            Get
-                Return esriGeometryDimension.esriGeometry1Dimension
-            End Get
-        End Property
-
-        Public ReadOnly Property Envelope As IEnvelope Implements IGeometry.Envelope
-            Get
-                Dim bounds As New EnvelopeClass
-                AddBounds(bounds)
-                Return bounds
-            End Get
-        End Property
-
-        Public ReadOnly Property IsEmpty As Boolean Implements IGeometry.IsEmpty
+        Public Overrides ReadOnly Property IsEmpty As Boolean
             Get
                 Return Double.IsNaN(_fromX) OrElse Double.IsNaN(_fromY) OrElse Double.IsNaN(_toX) OrElse Double.IsNaN(_toY)
             End Get
         End Property
 
-        Public Property SpatialReference As ISpatialReference Implements IGeometry.SpatialReference
-            Get
-                Return _spatialReference
-            End Get
-            Set(value As ISpatialReference)
-                _spatialReference = value
-            End Set
-        End Property
-
-        Public Sub SnapToSpatialReference() Implements IGeometry.SnapToSpatialReference
-            Dim resolution As Double = ResolutionOf(_spatialReference)
-            If resolution > 0 AndAlso Not IsEmpty Then Snap(resolution)
-        End Sub
-
-        Public Function Clone() As IClone Implements IClone.Clone
-            Dim result As New LineClass
-            result._fromX = _fromX : result._fromY = _fromY
-            result._toX = _toX : result._toY = _toY
-            result.SpatialReference = _spatialReference
-            Return result
-        End Function
-
-        Public Function IsEqual(other As IClone) As Boolean Implements IClone.IsEqual
+        Public Overrides Function IsEqual(other As IClone) As Boolean
             Dim otherLine As ILine = TryCast(other, ILine)
             If otherLine Is Nothing Then Return False
             Return CType(FromPoint, IClone).IsEqual(CType(otherLine.FromPoint, IClone)) AndAlso CType(ToPoint, IClone).IsEqual(CType(otherLine.ToPoint, IClone))
@@ -553,13 +436,17 @@ Namespace ESRI.ArcGIS.Geometry
     ''' central angle (counterclockwise positive). A full circle has a central angle of 2 pi.
     ''' </summary>
     Public Class CircularArcClass
-        Implements ICircularArc, IConstructCircularArc2, IGeometry5, IClone, ISegmentWork
+        Inherits SegmentBase
+        Implements ICircularArc, IConstructCircularArc2
 
         Private _centerX As Double = Double.NaN, _centerY As Double = Double.NaN
         Private _radius As Double = 0
         Private _fromAngle As Double = 0
         Private _centralAngle As Double = 0
-        Private _spatialReference As ISpatialReference = Nothing
+
+        Public Sub New()
+            MyBase.New(esriGeometryType.esriGeometryCircularArc)
+        End Sub
 
         ''' <summary>A full circle about the centre, starting and ending east of it.</summary>
         Public Sub ConstructCircle(cp As IPoint, r As Double, isCCW As Boolean) Implements IConstructCircularArc2.ConstructCircle
@@ -631,13 +518,13 @@ Namespace ESRI.ArcGIS.Geometry
             Return NewPoint(_centerX + _radius * Math.Cos(angle), _centerY + _radius * Math.Sin(angle))
         End Function
 
-        Public ReadOnly Property FromPoint As IPoint Implements ICurve.FromPoint
+        Public Overrides ReadOnly Property FromPoint As IPoint
             Get
                 Return PointAtAngle(_fromAngle)
             End Get
         End Property
 
-        Public ReadOnly Property ToPoint As IPoint Implements ICurve.ToPoint
+        Public Overrides ReadOnly Property ToPoint As IPoint
             Get
                 ' A full circle ends where it starts.
                 If Math.Abs(Math.Abs(_centralAngle) - 2 * Math.PI) < Tolerance Then Return PointAtAngle(_fromAngle)
@@ -645,29 +532,11 @@ Namespace ESRI.ArcGIS.Geometry
             End Get
         End Property
 
-        Public ReadOnly Property Length As Double Implements ICurve.Length
+        Public Overrides ReadOnly Property Length As Double
             Get
                 Return _radius * Math.Abs(_centralAngle)
             End Get
         End Property
-
-        Public ReadOnly Property IsClosed As Boolean Implements ICurve.IsClosed
-            Get
-                Return Not IsEmpty AndAlso SamePlace(FromPoint, ToPoint)
-            End Get
-        End Property
-
-        Public Sub QueryPointAndDistance(extension As esriSegmentExtension, inPoint As IPoint, asRatio As Boolean, outPoint As IPoint,
-                                         ByRef distanceAlongCurve As Double, ByRef distanceFromCurve As Double, ByRef bRightSide As Boolean) Implements ICurve.QueryPointAndDistance
-            QueryNearest(New ISegment() {Me}, inPoint, asRatio, outPoint, distanceAlongCurve, distanceFromCurve, bRightSide)
-        End Sub
-
-        Public Sub QueryTangent(extension As esriSegmentExtension, distanceAlongCurve As Double, asRatio As Boolean, length As Double, tangent As ILine) Implements ISegment.QueryTangent
-            Dim along As Double = If(asRatio, distanceAlongCurve * Me.Length, distanceAlongCurve)
-            Dim x As Double = 0, y As Double = 0, tx As Double = 0, ty As Double = 0
-            PointAt(along, x, y, tx, ty)
-            tangent.PutCoords(NewPoint(x, y), NewPoint(x + tx * length, y + ty * length))
-        End Sub
 
         ''' <summary>How far round from the start, in the arc's direction, an angle lies (0 to 2 pi).</summary>
         Private Function SweepTo(angle As Double) As Double
@@ -677,7 +546,7 @@ Namespace ESRI.ArcGIS.Geometry
             Return offset
         End Function
 
-        Private Function Nearest(x As Double, y As Double, ByRef along As Double, ByRef nx As Double, ByRef ny As Double, ByRef rightSide As Boolean) As Double Implements ISegmentWork.Nearest
+        Friend Overrides Function Nearest(x As Double, y As Double, ByRef along As Double, ByRef nx As Double, ByRef ny As Double, ByRef rightSide As Boolean) As Double
             Dim fromCentre As Double = Math.Sqrt((x - _centerX) ^ 2 + (y - _centerY) ^ 2)
             ' Right of a counterclockwise arc is outside the circle, right of a clockwise one inside.
             rightSide = If(_centralAngle >= 0, fromCentre > _radius, fromCentre < _radius)
@@ -699,7 +568,7 @@ Namespace ESRI.ArcGIS.Geometry
             Return toEnd
         End Function
 
-        Private Sub PointAt(along As Double, ByRef x As Double, ByRef y As Double, ByRef tx As Double, ByRef ty As Double) Implements ISegmentWork.PointAt
+        Friend Overrides Sub PointAt(along As Double, ByRef x As Double, ByRef y As Double, ByRef tx As Double, ByRef ty As Double)
             Dim direction As Double = If(_centralAngle >= 0, 1.0, -1.0)
             Dim angle As Double = _fromAngle
             If _radius > 0 Then angle += direction * along / _radius
@@ -710,13 +579,13 @@ Namespace ESRI.ArcGIS.Geometry
         End Sub
 
         ''' <summary>Half the integral of x dy - y dx along the arc.</summary>
-        Private Function AreaTerm() As Double Implements ISegmentWork.AreaTerm
+        Friend Overrides Function AreaTerm() As Double
             If IsEmpty Then Return 0
             Dim a0 As Double = _fromAngle, a1 As Double = _fromAngle + _centralAngle
             Return (_radius * (_centerX * (Math.Sin(a1) - Math.Sin(a0)) - _centerY * (Math.Cos(a1) - Math.Cos(a0))) + _radius * _radius * _centralAngle) / 2
         End Function
 
-        Private Sub AddBounds(bounds As EnvelopeClass) Implements ISegmentWork.AddBounds
+        Friend Overrides Sub AddBounds(bounds As EnvelopeClass)
             If IsEmpty Then Return
             Dim startPoint As IPoint = FromPoint, endPoint As IPoint = ToPoint
             bounds.Include(startPoint.X, startPoint.Y)
@@ -729,68 +598,25 @@ Namespace ESRI.ArcGIS.Geometry
             Next
         End Sub
 
-        Private Sub Snap(resolution As Double) Implements ISegmentWork.Snap
+        Friend Overrides Sub Snap(resolution As Double)
             _centerX = SnapValue(_centerX, resolution)
             _centerY = SnapValue(_centerY, resolution)
         End Sub
 
-        Private Function Copy() As ISegment Implements ISegmentWork.Copy
-            Return CType(Clone(), ISegment)
-        End Function
-
-        Private Function Reversed() As ISegment Implements ISegmentWork.Reversed
+        Friend Overrides Function Reversed() As ISegment
             Dim result As CircularArcClass = CType(Clone(), CircularArcClass)
             result._fromAngle = _fromAngle + _centralAngle
             result._centralAngle = -_centralAngle
             Return result
         End Function
 
-        Public ReadOnly Property GeometryType As esriGeometryType Implements IGeometry.GeometryType
-            Get
-                Return esriGeometryType.esriGeometryCircularArc
-            End Get
-        End Property
-
-        Public ReadOnly Property Dimension As esriGeometryDimension Implements IGeometry.Dimension
-            Get
-                Return esriGeometryDimension.esriGeometry1Dimension
-            End Get
-        End Property
-
-        Public ReadOnly Property Envelope As IEnvelope Implements IGeometry.Envelope
-            Get
-                Dim bounds As New EnvelopeClass
-                AddBounds(bounds)
-                Return bounds
-            End Get
-        End Property
-
-        Public ReadOnly Property IsEmpty As Boolean Implements IGeometry.IsEmpty
+        Public Overrides ReadOnly Property IsEmpty As Boolean
             Get
                 Return Double.IsNaN(_centerX) OrElse Double.IsNaN(_centerY)
             End Get
         End Property
 
-        Public Property SpatialReference As ISpatialReference Implements IGeometry.SpatialReference
-            Get
-                Return _spatialReference
-            End Get
-            Set(value As ISpatialReference)
-                _spatialReference = value
-            End Set
-        End Property
-
-        Public Sub SnapToSpatialReference() Implements IGeometry.SnapToSpatialReference
-            Dim resolution As Double = ResolutionOf(_spatialReference)
-            If resolution > 0 AndAlso Not IsEmpty Then Snap(resolution)
-        End Sub
-
-        Public Function Clone() As IClone Implements IClone.Clone
-            Dim result As CircularArcClass = CType(MemberwiseClone(), CircularArcClass)
-            Return result
-        End Function
-
-        Public Function IsEqual(other As IClone) As Boolean Implements IClone.IsEqual
+        Public Overrides Function IsEqual(other As IClone) As Boolean
             Dim arc As CircularArcClass = TryCast(other, CircularArcClass)
             If arc Is Nothing Then Return False
             Return arc._centerX = _centerX AndAlso arc._centerY = _centerY AndAlso arc._radius = _radius AndAlso
@@ -799,114 +625,134 @@ Namespace ESRI.ArcGIS.Geometry
     End Class
 #End Region
 
-#Region "Paths and rings"
-    ''' <summary>A connected sequence of segments.</summary>
-    Public Class PathClass
-        Implements ISegmentCollection, ICurve, IGeometry5, IClone
+#Region "Paths, rings, polylines and polygons"
+    ''' <summary>What paths, polylines and polygons share: the work over all their segments in order.</summary>
+    Public MustInherit Class SegmentsGeometry
+        Inherits GeometryBase
+        Implements ICurve, ISegmentCollection
 
-        Friend ReadOnly Segments As New List(Of ISegment)
-        Private _spatialReference As ISpatialReference = Nothing
+        Protected Sub New(geometryType As esriGeometryType, dimension As esriGeometryDimension)
+            MyBase.New(geometryType, dimension)
+        End Sub
+
+        ''' <summary>All the segments, in order.</summary>
+        Friend MustOverride Function SegmentList() As List(Of ISegment)
+
+        Public MustOverride Sub AddSegment(inSegment As ISegment, Optional ByRef before As Object = Nothing, Optional ByRef after As Object = Nothing) Implements ISegmentCollection.AddSegment
+
+        Public MustOverride ReadOnly Property FromPoint As IPoint Implements ICurve.FromPoint
+
+        Public MustOverride ReadOnly Property ToPoint As IPoint Implements ICurve.ToPoint
+
+        Public MustOverride ReadOnly Property IsClosed As Boolean Implements ICurve.IsClosed
 
         Public ReadOnly Property SegmentCount As Integer Implements ISegmentCollection.SegmentCount
             Get
-                Return Segments.Count
+                Return SegmentList().Count
             End Get
         End Property
 
         Public ReadOnly Property Segment(index As Integer) As ISegment Implements ISegmentCollection.Segment
             Get
-                Return Segments(index)
+                Return SegmentList()(index)
             End Get
         End Property
-
-        Public Sub AddSegment(inSegment As ISegment, Optional ByRef before As Object = Nothing, Optional ByRef after As Object = Nothing) Implements ISegmentCollection.AddSegment
-            InsertSegment(Segments, inSegment, before, after)
-        End Sub
 
         Public Sub AddSegmentCollection(segments As ISegmentCollection) Implements ISegmentCollection.AddSegmentCollection
             For i As Integer = 0 To segments.SegmentCount - 1
-                Me.Segments.Add(segments.Segment(i))
+                AddSegment(segments.Segment(i))
             Next
         End Sub
 
+        ''' <summary>The total length (a polygon's perimeter).</summary>
         Public ReadOnly Property Length As Double Implements ICurve.Length
             Get
-                Return LengthOf(Segments)
+                Dim total As Double = 0
+                For Each seg As ISegment In SegmentList()
+                    total += seg.Length
+                Next
+                Return total
             End Get
         End Property
 
-        Public ReadOnly Property FromPoint As IPoint Implements ICurve.FromPoint
+        Public Sub QueryPointAndDistance(extension As esriSegmentExtension, inPoint As IPoint, asRatio As Boolean, outPoint As IPoint,
+                                         ByRef distanceAlongCurve As Double, ByRef distanceFromCurve As Double, ByRef bRightSide As Boolean) Implements ICurve.QueryPointAndDistance
+            QueryNearest(SegmentList(), inPoint, asRatio, outPoint, distanceAlongCurve, distanceFromCurve, bRightSide)
+        End Sub
+
+        Public Overrides ReadOnly Property Envelope As IEnvelope
+            Get
+                Dim bounds As New EnvelopeClass
+                For Each seg As ISegment In SegmentList()
+                    CType(seg, SegmentBase).AddBounds(bounds)
+                Next
+                bounds.SpatialReference = SpatialReference
+                Return bounds
+            End Get
+        End Property
+
+        Public Overrides ReadOnly Property IsEmpty As Boolean
+            Get
+                Return SegmentList().Count = 0
+            End Get
+        End Property
+
+        Friend Overrides Sub Snap(resolution As Double)
+            For Each seg As ISegment In SegmentList()
+                CType(seg, SegmentBase).Snap(resolution)
+            Next
+        End Sub
+    End Class
+
+    ''' <summary>A connected sequence of segments.</summary>
+    Public Class PathClass
+        Inherits SegmentsGeometry
+        Implements IClone
+
+        Friend ReadOnly Segments As New List(Of ISegment)
+
+        Public Sub New()
+            Me.New(esriGeometryType.esriGeometryPath)
+        End Sub
+
+        Protected Sub New(geometryType As esriGeometryType)
+            MyBase.New(geometryType, esriGeometryDimension.esriGeometry1Dimension)
+        End Sub
+
+        Friend Overrides Function SegmentList() As List(Of ISegment)
+            Return Segments
+        End Function
+
+        Public Overrides Sub AddSegment(inSegment As ISegment, Optional ByRef before As Object = Nothing, Optional ByRef after As Object = Nothing)
+            InsertAt(Segments, inSegment, before, after)
+        End Sub
+
+        Public Overrides ReadOnly Property FromPoint As IPoint
             Get
                 If Segments.Count = 0 Then Return New PointClass
                 Return Segments(0).FromPoint
             End Get
         End Property
 
-        Public ReadOnly Property ToPoint As IPoint Implements ICurve.ToPoint
+        Public Overrides ReadOnly Property ToPoint As IPoint
             Get
                 If Segments.Count = 0 Then Return New PointClass
                 Return Segments(Segments.Count - 1).ToPoint
             End Get
         End Property
 
-        Public ReadOnly Property IsClosed As Boolean Implements ICurve.IsClosed
+        Public Overrides ReadOnly Property IsClosed As Boolean
             Get
                 Return Segments.Count > 0 AndAlso SamePlace(FromPoint, ToPoint)
             End Get
         End Property
 
-        Public Sub QueryPointAndDistance(extension As esriSegmentExtension, inPoint As IPoint, asRatio As Boolean, outPoint As IPoint,
-                                         ByRef distanceAlongCurve As Double, ByRef distanceFromCurve As Double, ByRef bRightSide As Boolean) Implements ICurve.QueryPointAndDistance
-            QueryNearest(Segments, inPoint, asRatio, outPoint, distanceAlongCurve, distanceFromCurve, bRightSide)
-        End Sub
-
-        Public Overridable ReadOnly Property GeometryType As esriGeometryType Implements IGeometry.GeometryType
-            Get
-                Return esriGeometryType.esriGeometryPath
-            End Get
-        End Property
-
-        Public ReadOnly Property Dimension As esriGeometryDimension Implements IGeometry.Dimension
-            Get
-                Return esriGeometryDimension.esriGeometry1Dimension
-            End Get
-        End Property
-
-        Public ReadOnly Property Envelope As IEnvelope Implements IGeometry.Envelope
-            Get
-                Return BoundsOf(Segments)
-            End Get
-        End Property
-
-        Public ReadOnly Property IsEmpty As Boolean Implements IGeometry.IsEmpty
-            Get
-                Return Segments.Count = 0
-            End Get
-        End Property
-
-        Public Property SpatialReference As ISpatialReference Implements IGeometry.SpatialReference
-            Get
-                Return _spatialReference
-            End Get
-            Set(value As ISpatialReference)
-                _spatialReference = value
-            End Set
-        End Property
-
-        Public Sub SnapToSpatialReference() Implements IGeometry.SnapToSpatialReference
-            Dim resolution As Double = ResolutionOf(_spatialReference)
-            If resolution <= 0 Then Return
-            For Each seg As ISegment In Segments
-                CType(seg, ISegmentWork).Snap(resolution)
-            Next
-        End Sub
-
         Public Function Clone() As IClone Implements IClone.Clone
             Dim result As PathClass = CType(Activator.CreateInstance(Me.GetType()), PathClass)
-            For Each seg As ISegment In Segments
-                result.Segments.Add(CType(seg, ISegmentWork).Copy())
+            For Each seg As SegmentBase In Segments
+                result.Segments.Add(CType(seg.Clone(), ISegment))
             Next
-            result.SpatialReference = _spatialReference
+            result.SpatialReference = SpatialReference
             Return result
         End Function
 
@@ -929,43 +775,41 @@ Namespace ESRI.ArcGIS.Geometry
     Public Class RingClass
         Inherits PathClass
 
-        Public Overrides ReadOnly Property GeometryType As esriGeometryType
-            Get
-                Return esriGeometryType.esriGeometryRing
-            End Get
-        End Property
+        Public Sub New()
+            MyBase.New(esriGeometryType.esriGeometryRing)
+        End Sub
     End Class
-#End Region
 
-#Region "Polylines and polygons"
-    ''' <summary>The parts of a polyline (paths) or a polygon (rings) and the work on them.</summary>
-    Friend Class PartList
+    ''' <summary>What a polyline (made of paths) and a polygon (made of rings) share: the parts and the work on them.</summary>
+    Public MustInherit Class PartsGeometry
+        Inherits SegmentsGeometry
+        Implements IGeometryCollection, IHitTest, IZAware, IClone
+
         Friend ReadOnly Parts As New List(Of PathClass)
         Private ReadOnly _ringParts As Boolean
 
-        Friend Sub New(ringParts As Boolean)
+        Protected Sub New(geometryType As esriGeometryType, dimension As esriGeometryDimension, ringParts As Boolean)
+            MyBase.New(geometryType, dimension)
             _ringParts = ringParts
         End Sub
 
-        Friend Function NewPart() As PathClass
+        Public Property ZAware As Boolean Implements IZAware.ZAware
+
+        Private Function NewPart() As PathClass
             If _ringParts Then Return New RingClass
             Return New PathClass
         End Function
 
-        Friend Iterator Function AllSegments() As IEnumerable(Of ISegment)
+        Friend Overrides Function SegmentList() As List(Of ISegment)
+            Dim result As New List(Of ISegment)
             For Each part As PathClass In Parts
-                For Each seg As ISegment In part.Segments
-                    Yield seg
-                Next
+                result.AddRange(part.Segments)
             Next
-        End Function
-
-        Friend Function SegmentList() As List(Of ISegment)
-            Return New List(Of ISegment)(AllSegments())
+            Return result
         End Function
 
         ''' <summary>Finds the part and the index in it of a segment counted over all parts.</summary>
-        Friend Sub Locate(index As Integer, ByRef part As PathClass, ByRef localIndex As Integer)
+        Private Sub Locate(index As Integer, ByRef part As PathClass, ByRef localIndex As Integer)
             For Each candidate As PathClass In Parts
                 If index < candidate.Segments.Count Then
                     part = candidate
@@ -977,14 +821,8 @@ Namespace ESRI.ArcGIS.Geometry
             Throw New ArgumentOutOfRangeException(NameOf(index))
         End Sub
 
-        Friend Function Segment(index As Integer) As ISegment
-            Dim part As PathClass = Nothing, localIndex As Integer = 0
-            Locate(index, part, localIndex)
-            Return part.Segments(localIndex)
-        End Function
-
         ''' <summary>Adds a segment to the last part (a first part is made when there is none).</summary>
-        Friend Sub AddSegment(inSegment As ISegment, before As Object, after As Object)
+        Public Overrides Sub AddSegment(inSegment As ISegment, Optional ByRef before As Object = Nothing, Optional ByRef after As Object = Nothing)
             Dim part As PathClass = Nothing, localIndex As Integer = 0
             If IsGiven(before) Then
                 Locate(CInt(before), part, localIndex)
@@ -998,8 +836,20 @@ Namespace ESRI.ArcGIS.Geometry
             End If
         End Sub
 
+        Public ReadOnly Property GeometryCount As Integer Implements IGeometryCollection.GeometryCount
+            Get
+                Return Parts.Count
+            End Get
+        End Property
+
+        Public ReadOnly Property Geometry(index As Integer) As IGeometry Implements IGeometryCollection.Geometry
+            Get
+                Return Parts(index)
+            End Get
+        End Property
+
         ''' <summary>Adds a path or ring as a part; one of the other kind is copied into a part of this kind.</summary>
-        Friend Sub AddGeometry(inGeometry As IGeometry, before As Object, after As Object)
+        Public Sub AddGeometry(inGeometry As IGeometry, Optional ByRef before As Object = Nothing, Optional ByRef after As Object = Nothing) Implements IGeometryCollection.AddGeometry
             Dim part As PathClass = TryCast(inGeometry, PathClass)
             If part Is Nothing OrElse (TypeOf part Is RingClass) <> _ringParts Then
                 Dim source As ISegmentCollection = CType(inGeometry, ISegmentCollection)
@@ -1008,23 +858,17 @@ Namespace ESRI.ArcGIS.Geometry
                     part.Segments.Add(source.Segment(i))
                 Next
             End If
-            If IsGiven(before) Then
-                Parts.Insert(CInt(before), part)
-            ElseIf IsGiven(after) Then
-                Parts.Insert(CInt(after) + 1, part)
-            Else
-                Parts.Add(part)
-            End If
+            InsertAt(Parts, part, before, after)
         End Sub
 
-        Friend ReadOnly Property FromPoint As IPoint
+        Public Overrides ReadOnly Property FromPoint As IPoint
             Get
                 If Parts.Count = 0 Then Return New PointClass
                 Return Parts(0).FromPoint
             End Get
         End Property
 
-        Friend ReadOnly Property ToPoint As IPoint
+        Public Overrides ReadOnly Property ToPoint As IPoint
             Get
                 If Parts.Count = 0 Then Return New PointClass
                 Return Parts(Parts.Count - 1).ToPoint
@@ -1032,22 +876,18 @@ Namespace ESRI.ArcGIS.Geometry
         End Property
 
         ''' <summary>Closed when there is a part and every part ends where it starts.</summary>
-        Friend ReadOnly Property IsClosed As Boolean
+        Public Overrides ReadOnly Property IsClosed As Boolean
             Get
-                If Parts.Count = 0 Then Return False
-                For Each part As PathClass In Parts
-                    If Not part.IsClosed Then Return False
-                Next
-                Return True
+                Return Parts.Count > 0 AndAlso Parts.TrueForAll(Function(part) part.IsClosed)
             End Get
         End Property
 
-        Friend Function HitBoundary(queryPoint As IPoint, searchRadius As Double, hitPoint As IPoint, ByRef hitDistance As Double,
-                                    ByRef hitPartIndex As Integer, ByRef hitSegmentIndex As Integer, ByRef bRightSide As Boolean) As Boolean
+        Public Function HitTest(QueryPoint As IPoint, searchRadius As Double, geometryPart As esriGeometryHitPartType, hitPoint As IPoint,
+                                ByRef hitDistance As Double, ByRef hitPartIndex As Integer, ByRef hitSegmentIndex As Integer, ByRef bRightSide As Boolean) As Boolean Implements IHitTest.HitTest
             Dim best As Double = Double.MaxValue
             For partIndex As Integer = 0 To Parts.Count - 1
                 Dim along As Double = 0, x As Double = 0, y As Double = 0, right As Boolean = False, index As Integer = -1
-                Dim distance As Double = NearestOn(Parts(partIndex).Segments, queryPoint, along, x, y, right, index)
+                Dim distance As Double = NearestOn(Parts(partIndex).Segments, QueryPoint, along, x, y, right, index)
                 If index >= 0 AndAlso distance <= searchRadius AndAlso distance < best Then
                     best = distance
                     hitDistance = distance : hitPartIndex = partIndex : hitSegmentIndex = index : bRightSide = right
@@ -1057,23 +897,21 @@ Namespace ESRI.ArcGIS.Geometry
             Return best <> Double.MaxValue
         End Function
 
-        Friend Sub Snap(resolution As Double)
-            If resolution <= 0 Then Return
-            For Each seg As ISegment In AllSegments()
-                CType(seg, ISegmentWork).Snap(resolution)
-            Next
-        End Sub
-
-        Friend Sub CopyInto(target As PartList)
+        Public Function Clone() As IClone Implements IClone.Clone
+            Dim result As PartsGeometry = CType(Activator.CreateInstance(Me.GetType()), PartsGeometry)
             For Each part As PathClass In Parts
-                target.Parts.Add(CType(part.Clone(), PathClass))
+                result.Parts.Add(CType(part.Clone(), PathClass))
             Next
-        End Sub
+            result.SpatialReference = SpatialReference
+            result.ZAware = ZAware
+            Return result
+        End Function
 
-        Friend Function SameParts(other As PartList) As Boolean
-            If other.Parts.Count <> Parts.Count Then Return False
+        Public Function IsEqual(other As IClone) As Boolean Implements IClone.IsEqual
+            Dim geometry As PartsGeometry = TryCast(other, PartsGeometry)
+            If geometry Is Nothing OrElse geometry.GeometryType <> GeometryType OrElse geometry.Parts.Count <> Parts.Count Then Return False
             For i As Integer = 0 To Parts.Count - 1
-                If Not Parts(i).IsEqual(other.Parts(i)) Then Return False
+                If Not Parts(i).IsEqual(geometry.Parts(i)) Then Return False
             Next
             Return True
         End Function
@@ -1081,144 +919,12 @@ Namespace ESRI.ArcGIS.Geometry
 
     ''' <summary>A line geometry made of paths.</summary>
     Public Class PolylineClass
-        Implements IPolyline5, IGeometry5, ISegmentCollection, IGeometryCollection, IHitTest, IZAware, IClone
+        Inherits PartsGeometry
+        Implements IPolyline5
 
-        Friend ReadOnly Work As New PartList(False)
-        Private _spatialReference As ISpatialReference = Nothing
-        Private _zAware As Boolean = False
-
-        Public ReadOnly Property SegmentCount As Integer Implements ISegmentCollection.SegmentCount
-            Get
-                Return Work.SegmentList().Count
-            End Get
-        End Property
-
-        Public ReadOnly Property Segment(index As Integer) As ISegment Implements ISegmentCollection.Segment
-            Get
-                Return Work.Segment(index)
-            End Get
-        End Property
-
-        Public Sub AddSegment(inSegment As ISegment, Optional ByRef before As Object = Nothing, Optional ByRef after As Object = Nothing) Implements ISegmentCollection.AddSegment
-            Work.AddSegment(inSegment, before, after)
+        Public Sub New()
+            MyBase.New(esriGeometryType.esriGeometryPolyline, esriGeometryDimension.esriGeometry1Dimension, False)
         End Sub
-
-        Public Sub AddSegmentCollection(segments As ISegmentCollection) Implements ISegmentCollection.AddSegmentCollection
-            For i As Integer = 0 To segments.SegmentCount - 1
-                Work.AddSegment(segments.Segment(i), Nothing, Nothing)
-            Next
-        End Sub
-
-        Public ReadOnly Property GeometryCount As Integer Implements IGeometryCollection.GeometryCount
-            Get
-                Return Work.Parts.Count
-            End Get
-        End Property
-
-        Public ReadOnly Property Geometry(index As Integer) As IGeometry Implements IGeometryCollection.Geometry
-            Get
-                Return Work.Parts(index)
-            End Get
-        End Property
-
-        Public Sub AddGeometry(inGeometry As IGeometry, Optional ByRef before As Object = Nothing, Optional ByRef after As Object = Nothing) Implements IGeometryCollection.AddGeometry
-            Work.AddGeometry(inGeometry, before, after)
-        End Sub
-
-        Public ReadOnly Property Length As Double Implements ICurve.Length
-            Get
-                Return LengthOf(Work.AllSegments())
-            End Get
-        End Property
-
-        Public ReadOnly Property FromPoint As IPoint Implements ICurve.FromPoint
-            Get
-                Return Work.FromPoint
-            End Get
-        End Property
-
-        Public ReadOnly Property ToPoint As IPoint Implements ICurve.ToPoint
-            Get
-                Return Work.ToPoint
-            End Get
-        End Property
-
-        Public ReadOnly Property IsClosed As Boolean Implements ICurve.IsClosed
-            Get
-                Return Work.IsClosed
-            End Get
-        End Property
-
-        Public Sub QueryPointAndDistance(extension As esriSegmentExtension, inPoint As IPoint, asRatio As Boolean, outPoint As IPoint,
-                                         ByRef distanceAlongCurve As Double, ByRef distanceFromCurve As Double, ByRef bRightSide As Boolean) Implements ICurve.QueryPointAndDistance
-            QueryNearest(Work.SegmentList(), inPoint, asRatio, outPoint, distanceAlongCurve, distanceFromCurve, bRightSide)
-        End Sub
-
-        Public Function HitTest(QueryPoint As IPoint, searchRadius As Double, geometryPart As esriGeometryHitPartType, hitPoint As IPoint,
-                                ByRef hitDistance As Double, ByRef hitPartIndex As Integer, ByRef hitSegmentIndex As Integer, ByRef bRightSide As Boolean) As Boolean Implements IHitTest.HitTest
-            Return Work.HitBoundary(QueryPoint, searchRadius, hitPoint, hitDistance, hitPartIndex, hitSegmentIndex, bRightSide)
-        End Function
-
-        Public ReadOnly Property GeometryType As esriGeometryType Implements IGeometry.GeometryType
-            Get
-                Return esriGeometryType.esriGeometryPolyline
-            End Get
-        End Property
-
-        Public ReadOnly Property Dimension As esriGeometryDimension Implements IGeometry.Dimension
-            Get
-                Return esriGeometryDimension.esriGeometry1Dimension
-            End Get
-        End Property
-
-        Public ReadOnly Property Envelope As IEnvelope Implements IGeometry.Envelope
-            Get
-                Dim bounds As EnvelopeClass = BoundsOf(Work.AllSegments())
-                bounds.SpatialReference = _spatialReference
-                Return bounds
-            End Get
-        End Property
-
-        Public ReadOnly Property IsEmpty As Boolean Implements IGeometry.IsEmpty
-            Get
-                Return Not Work.AllSegments().Any()
-            End Get
-        End Property
-
-        Public Property SpatialReference As ISpatialReference Implements IGeometry.SpatialReference
-            Get
-                Return _spatialReference
-            End Get
-            Set(value As ISpatialReference)
-                _spatialReference = value
-            End Set
-        End Property
-
-        Public Sub SnapToSpatialReference() Implements IGeometry.SnapToSpatialReference
-            Work.Snap(ResolutionOf(_spatialReference))
-        End Sub
-
-        Public Property ZAware As Boolean Implements IZAware.ZAware
-            Get
-                Return _zAware
-            End Get
-            Set(value As Boolean)
-                _zAware = value
-            End Set
-        End Property
-
-        Public Function Clone() As IClone Implements IClone.Clone
-            Dim result As New PolylineClass
-            Work.CopyInto(result.Work)
-            result.SpatialReference = _spatialReference
-            result.ZAware = _zAware
-            Return result
-        End Function
-
-        Public Function IsEqual(other As IClone) As Boolean Implements IClone.IsEqual
-            Dim polyline As PolylineClass = TryCast(other, PolylineClass)
-            Return polyline IsNot Nothing AndAlso Work.SameParts(polyline.Work)
-        End Function
     End Class
 
     ''' <summary>A polyline (creatable under its interface name).</summary>
@@ -1228,78 +934,16 @@ Namespace ESRI.ArcGIS.Geometry
 
     ''' <summary>An area geometry bounded by rings.</summary>
     Public Class PolygonClass
-        Implements IPolygon4, IGeometry5, ISegmentCollection, IGeometryCollection, IHitTest, ITopologicalOperator4, IZAware, IClone
+        Inherits PartsGeometry
+        Implements IPolygon4, ITopologicalOperator4
 
-        Friend ReadOnly Work As New PartList(True)
-        Private _spatialReference As ISpatialReference = Nothing
-        Private _zAware As Boolean = False
-
-        Public ReadOnly Property SegmentCount As Integer Implements ISegmentCollection.SegmentCount
-            Get
-                Return Work.SegmentList().Count
-            End Get
-        End Property
-
-        Public ReadOnly Property Segment(index As Integer) As ISegment Implements ISegmentCollection.Segment
-            Get
-                Return Work.Segment(index)
-            End Get
-        End Property
-
-        Public Sub AddSegment(inSegment As ISegment, Optional ByRef before As Object = Nothing, Optional ByRef after As Object = Nothing) Implements ISegmentCollection.AddSegment
-            Work.AddSegment(inSegment, before, after)
+        Public Sub New()
+            MyBase.New(esriGeometryType.esriGeometryPolygon, esriGeometryDimension.esriGeometry2Dimension, True)
         End Sub
-
-        Public Sub AddSegmentCollection(segments As ISegmentCollection) Implements ISegmentCollection.AddSegmentCollection
-            For i As Integer = 0 To segments.SegmentCount - 1
-                Work.AddSegment(segments.Segment(i), Nothing, Nothing)
-            Next
-        End Sub
-
-        Public ReadOnly Property GeometryCount As Integer Implements IGeometryCollection.GeometryCount
-            Get
-                Return Work.Parts.Count
-            End Get
-        End Property
-
-        Public ReadOnly Property Geometry(index As Integer) As IGeometry Implements IGeometryCollection.Geometry
-            Get
-                Return Work.Parts(index)
-            End Get
-        End Property
-
-        Public Sub AddGeometry(inGeometry As IGeometry, Optional ByRef before As Object = Nothing, Optional ByRef after As Object = Nothing) Implements IGeometryCollection.AddGeometry
-            Work.AddGeometry(inGeometry, before, after)
-        End Sub
-
-        ''' <summary>The perimeter.</summary>
-        Public ReadOnly Property Length As Double Implements ICurve.Length
-            Get
-                Return LengthOf(Work.AllSegments())
-            End Get
-        End Property
-
-        Public ReadOnly Property FromPoint As IPoint Implements ICurve.FromPoint
-            Get
-                Return Work.FromPoint
-            End Get
-        End Property
-
-        Public ReadOnly Property ToPoint As IPoint Implements ICurve.ToPoint
-            Get
-                Return Work.ToPoint
-            End Get
-        End Property
-
-        Public ReadOnly Property IsClosed As Boolean Implements ICurve.IsClosed
-            Get
-                Return Work.IsClosed
-            End Get
-        End Property
 
         ''' <summary>Closes each open ring with a line from its end back to its start.</summary>
         Public Sub Close() Implements IPolygon.Close
-            For Each ring As PathClass In Work.Parts
+            For Each ring As PathClass In Parts
                 If ring.Segments.Count > 0 AndAlso Not ring.IsClosed Then
                     Dim closing As New LineClass
                     closing.PutCoords(ring.ToPoint, ring.FromPoint)
@@ -1313,15 +957,15 @@ Namespace ESRI.ArcGIS.Geometry
         ''' rings clockwise, rings lying inside another ring's extent counterclockwise.
         ''' </summary>
         Public Sub Simplify() Implements ITopologicalOperator.Simplify
-            For Each ring As PathClass In Work.Parts
+            For Each ring As PathClass In Parts
                 ring.Segments.RemoveAll(Function(seg) seg.Length = 0)
             Next
-            Work.Parts.RemoveAll(Function(ring) ring.Segments.Count = 0)
+            Parts.RemoveAll(Function(ring) ring.Segments.Count = 0)
             Close()
-            Work.Parts.RemoveAll(Function(ring) Math.Abs(SignedArea(ring.Segments)) < Tolerance)
-            For Each ring As PathClass In Work.Parts
+            Parts.RemoveAll(Function(ring) Math.Abs(SignedArea(ring.Segments)) < Tolerance)
+            For Each ring As PathClass In Parts
                 Dim isInner As Boolean = False
-                For Each other As PathClass In Work.Parts
+                For Each other As PathClass In Parts
                     If other IsNot ring AndAlso CType(other.Envelope, IRelationalOperator).Contains(ring.Envelope) AndAlso
                         Not CType(ring.Envelope, IRelationalOperator).Contains(other.Envelope) Then isInner = True
                 Next
@@ -1329,7 +973,7 @@ Namespace ESRI.ArcGIS.Geometry
                 If (area > 0 AndAlso Not isInner) OrElse (area < 0 AndAlso isInner) Then
                     Dim reversedSegments As New List(Of ISegment)
                     For i As Integer = ring.Segments.Count - 1 To 0 Step -1
-                        reversedSegments.Add(CType(ring.Segments(i), ISegmentWork).Reversed())
+                        reversedSegments.Add(CType(ring.Segments(i), SegmentBase).Reversed())
                     Next
                     ring.Segments.Clear()
                     ring.Segments.AddRange(reversedSegments)
@@ -1341,88 +985,17 @@ Namespace ESRI.ArcGIS.Geometry
         Public ReadOnly Property Boundary As IGeometry Implements ITopologicalOperator.Boundary
             Get
                 Dim result As New PolylineClass
-                For Each ring As PathClass In Work.Parts
+                For Each ring As PathClass In Parts
                     Dim path As New PathClass
-                    For Each seg As ISegment In ring.Segments
-                        path.Segments.Add(CType(seg, ISegmentWork).Copy())
+                    For Each seg As SegmentBase In ring.Segments
+                        path.Segments.Add(CType(seg.Clone(), ISegment))
                     Next
-                    result.Work.Parts.Add(path)
+                    result.Parts.Add(path)
                 Next
-                result.SpatialReference = _spatialReference
+                result.SpatialReference = SpatialReference
                 Return result
             End Get
         End Property
-
-        Public Sub QueryPointAndDistance(extension As esriSegmentExtension, inPoint As IPoint, asRatio As Boolean, outPoint As IPoint,
-                                         ByRef distanceAlongCurve As Double, ByRef distanceFromCurve As Double, ByRef bRightSide As Boolean) Implements ICurve.QueryPointAndDistance
-            QueryNearest(Work.SegmentList(), inPoint, asRatio, outPoint, distanceAlongCurve, distanceFromCurve, bRightSide)
-        End Sub
-
-        Public Function HitTest(QueryPoint As IPoint, searchRadius As Double, geometryPart As esriGeometryHitPartType, hitPoint As IPoint,
-                                ByRef hitDistance As Double, ByRef hitPartIndex As Integer, ByRef hitSegmentIndex As Integer, ByRef bRightSide As Boolean) As Boolean Implements IHitTest.HitTest
-            Return Work.HitBoundary(QueryPoint, searchRadius, hitPoint, hitDistance, hitPartIndex, hitSegmentIndex, bRightSide)
-        End Function
-
-        Public ReadOnly Property GeometryType As esriGeometryType Implements IGeometry.GeometryType
-            Get
-                Return esriGeometryType.esriGeometryPolygon
-            End Get
-        End Property
-
-        Public ReadOnly Property Dimension As esriGeometryDimension Implements IGeometry.Dimension
-            Get
-                Return esriGeometryDimension.esriGeometry2Dimension
-            End Get
-        End Property
-
-        Public ReadOnly Property Envelope As IEnvelope Implements IGeometry.Envelope
-            Get
-                Dim bounds As EnvelopeClass = BoundsOf(Work.AllSegments())
-                bounds.SpatialReference = _spatialReference
-                Return bounds
-            End Get
-        End Property
-
-        Public ReadOnly Property IsEmpty As Boolean Implements IGeometry.IsEmpty
-            Get
-                Return Not Work.AllSegments().Any()
-            End Get
-        End Property
-
-        Public Property SpatialReference As ISpatialReference Implements IGeometry.SpatialReference
-            Get
-                Return _spatialReference
-            End Get
-            Set(value As ISpatialReference)
-                _spatialReference = value
-            End Set
-        End Property
-
-        Public Sub SnapToSpatialReference() Implements IGeometry.SnapToSpatialReference
-            Work.Snap(ResolutionOf(_spatialReference))
-        End Sub
-
-        Public Property ZAware As Boolean Implements IZAware.ZAware
-            Get
-                Return _zAware
-            End Get
-            Set(value As Boolean)
-                _zAware = value
-            End Set
-        End Property
-
-        Public Function Clone() As IClone Implements IClone.Clone
-            Dim result As New PolygonClass
-            Work.CopyInto(result.Work)
-            result.SpatialReference = _spatialReference
-            result.ZAware = _zAware
-            Return result
-        End Function
-
-        Public Function IsEqual(other As IClone) As Boolean Implements IClone.IsEqual
-            Dim polygon As PolygonClass = TryCast(other, PolygonClass)
-            Return polygon IsNot Nothing AndAlso Work.SameParts(polygon.Work)
-        End Function
     End Class
 #End Region
 

@@ -12,87 +12,72 @@ Namespace ESRI.ArcGIS.Geometry
         ReadOnly Property XYResolution As Double
     End Interface
 
-    ''' <summary>A linear unit known by its name (for example Meter or Foot_US).</summary>
-    Public Class LinearUnitClass
-        Implements ILinearUnit
+    ''' <summary>A unit known by its name (for example Meter, Foot_US or Degree).</summary>
+    Public MustInherit Class UnitBase
+        Implements IUnit
 
-        Private ReadOnly _name As String
-
-        Public Sub New(name As String)
-            _name = name
+        Protected Sub New(name As String)
+            Me.Name = name
         End Sub
 
         Public ReadOnly Property Name As String Implements IUnit.Name
-            Get
-                Return _name
-            End Get
-        End Property
     End Class
 
-    ''' <summary>An angular unit known by its name (for example Degree).</summary>
-    Public Class AngularUnitClass
-        Implements IAngularUnit
-
-        Private ReadOnly _name As String
+    Public Class LinearUnitClass
+        Inherits UnitBase
+        Implements ILinearUnit
 
         Public Sub New(name As String)
-            _name = name
+            MyBase.New(name)
         End Sub
+    End Class
 
-        Public ReadOnly Property Name As String Implements IUnit.Name
-            Get
-                Return _name
-            End Get
-        End Property
+    Public Class AngularUnitClass
+        Inherits UnitBase
+        Implements IAngularUnit
+
+        Public Sub New(name As String)
+            MyBase.New(name)
+        End Sub
     End Class
 
     ''' <summary>
-    ''' A projected coordinate system: its name, linear unit, XY domain and resolution. Two
-    ''' are equal when their names, unit names and domains are equal; there is no vertical
-    ''' coordinate system here, so both comparisons agree.
+    ''' What both coordinate systems share: a name, a unit, an XY domain and a resolution. Two
+    ''' are equal when they are of one kind and their names, unit names and domains are equal;
+    ''' there is no vertical coordinate system here, so both comparisons agree.
     ''' </summary>
-    Public Class ProjectedCoordinateSystemClass
-        Implements IProjectedCoordinateSystem5, IClone, ICompareCoordinateSystems, SpatialReferenceWork
+    Public MustInherit Class CoordinateSystemBase
+        Implements ISpatialReference3, IClone, ICompareCoordinateSystems, SpatialReferenceWork
 
-        Private ReadOnly _name As String
-        Private ReadOnly _unit As ILinearUnit
-        Private ReadOnly _domain As Double() = {-450359962737.0495, 450359962737.0495, -450359962737.0495, 450359962737.0495}
+        Protected ReadOnly Unit As IUnit
+        Private _domain As Double()
+        Private ReadOnly _resolution As Double
 
-        Public Sub New(name As String, coordinateUnit As ILinearUnit)
-            _name = name
-            _unit = coordinateUnit
+        Protected Sub New(name As String, unit As IUnit, domain As Double(), resolution As Double)
+            Me.Name = name
+            Me.Unit = unit
+            _domain = domain
+            _resolution = resolution
         End Sub
 
         Public ReadOnly Property Name As String Implements ISpatialReference.Name
-            Get
-                Return _name
-            End Get
-        End Property
-
-        Public ReadOnly Property CoordinateUnit As ILinearUnit Implements IProjectedCoordinateSystem5.CoordinateUnit
-            Get
-                Return _unit
-            End Get
-        End Property
 
         Public Sub GetDomain(ByRef XMin As Double, ByRef XMax As Double, ByRef YMin As Double, ByRef YMax As Double) Implements ISpatialReference.GetDomain
             XMin = _domain(0) : XMax = _domain(1) : YMin = _domain(2) : YMax = _domain(3)
         End Sub
 
         Public Sub SetDomain(XMin As Double, XMax As Double, YMin As Double, YMax As Double) Implements ISpatialReference.SetDomain
-            _domain(0) = XMin : _domain(1) = XMax : _domain(2) = YMin : _domain(3) = YMax
+            _domain = New Double() {XMin, XMax, YMin, YMax}
         End Sub
 
         Private ReadOnly Property XYResolution As Double Implements SpatialReferenceWork.XYResolution
             Get
-                Return 0.0001
+                Return _resolution
             End Get
         End Property
 
         Public Function Clone() As IClone Implements IClone.Clone
-            Dim result As New ProjectedCoordinateSystemClass(_name, _unit)
-            result.SetDomain(_domain(0), _domain(1), _domain(2), _domain(3))
-            Return result
+            Return CType(MemberwiseClone(), IClone)
         End Function
 
         Public Function IsEqual(other As IClone) As Boolean Implements IClone.IsEqual
@@ -100,66 +85,42 @@ Namespace ESRI.ArcGIS.Geometry
         End Function
 
         Public Function IsEqualNoVCS(other As ISpatialReference) As Boolean Implements ICompareCoordinateSystems.IsEqualNoVCS
-            Dim projected As ProjectedCoordinateSystemClass = TryCast(other, ProjectedCoordinateSystemClass)
-            If projected Is Nothing Then Return False
-            Return projected._name = _name AndAlso projected._unit.Name = _unit.Name AndAlso projected._domain.SequenceEqual(_domain)
+            Dim system As CoordinateSystemBase = TryCast(other, CoordinateSystemBase)
+            If system Is Nothing OrElse system.GetType() IsNot Me.GetType() Then Return False
+            Return system.Name = Name AndAlso system.Unit.Name = Unit.Name AndAlso system._domain.SequenceEqual(_domain)
         End Function
     End Class
 
-    ''' <summary>A geographic coordinate system: its name, angular unit, XY domain and resolution.</summary>
-    Public Class GeographicCoordinateSystemClass
-        Implements IGeographicCoordinateSystem2, IClone, ICompareCoordinateSystems, SpatialReferenceWork
+    ''' <summary>A projected coordinate system with its linear unit.</summary>
+    Public Class ProjectedCoordinateSystemClass
+        Inherits CoordinateSystemBase
+        Implements IProjectedCoordinateSystem5
 
-        Private ReadOnly _name As String
-        Private ReadOnly _unit As IAngularUnit
-        Private ReadOnly _domain As Double() = {-400, 9006799.254740992, -400, 9006799.254740992}
-
-        Public Sub New(name As String, coordinateUnit As IAngularUnit)
-            _name = name
-            _unit = coordinateUnit
+        Public Sub New(name As String, coordinateUnit As ILinearUnit)
+            MyBase.New(name, coordinateUnit, {-450359962737.0495, 450359962737.0495, -450359962737.0495, 450359962737.0495}, 0.0001)
         End Sub
 
-        Public ReadOnly Property Name As String Implements ISpatialReference.Name
+        Public ReadOnly Property CoordinateUnit As ILinearUnit Implements IProjectedCoordinateSystem5.CoordinateUnit
             Get
-                Return _name
+                Return CType(Unit, ILinearUnit)
             End Get
         End Property
+    End Class
+
+    ''' <summary>A geographic coordinate system with its angular unit.</summary>
+    Public Class GeographicCoordinateSystemClass
+        Inherits CoordinateSystemBase
+        Implements IGeographicCoordinateSystem2
+
+        Public Sub New(name As String, coordinateUnit As IAngularUnit)
+            MyBase.New(name, coordinateUnit, {-400, 9006799.254740992, -400, 9006799.254740992}, 0.000000001)
+        End Sub
 
         Public ReadOnly Property CoordinateUnit As IAngularUnit Implements IGeographicCoordinateSystem2.CoordinateUnit
             Get
-                Return _unit
+                Return CType(Unit, IAngularUnit)
             End Get
         End Property
-
-        Public Sub GetDomain(ByRef XMin As Double, ByRef XMax As Double, ByRef YMin As Double, ByRef YMax As Double) Implements ISpatialReference.GetDomain
-            XMin = _domain(0) : XMax = _domain(1) : YMin = _domain(2) : YMax = _domain(3)
-        End Sub
-
-        Public Sub SetDomain(XMin As Double, XMax As Double, YMin As Double, YMax As Double) Implements ISpatialReference.SetDomain
-            _domain(0) = XMin : _domain(1) = XMax : _domain(2) = YMin : _domain(3) = YMax
-        End Sub
-
-        Private ReadOnly Property XYResolution As Double Implements SpatialReferenceWork.XYResolution
-            Get
-                Return 0.000000001
-            End Get
-        End Property
-
-        Public Function Clone() As IClone Implements IClone.Clone
-            Dim result As New GeographicCoordinateSystemClass(_name, _unit)
-            result.SetDomain(_domain(0), _domain(1), _domain(2), _domain(3))
-            Return result
-        End Function
-
-        Public Function IsEqual(other As IClone) As Boolean Implements IClone.IsEqual
-            Return IsEqualNoVCS(TryCast(other, ISpatialReference))
-        End Function
-
-        Public Function IsEqualNoVCS(other As ISpatialReference) As Boolean Implements ICompareCoordinateSystems.IsEqualNoVCS
-            Dim geographic As GeographicCoordinateSystemClass = TryCast(other, GeographicCoordinateSystemClass)
-            If geographic Is Nothing Then Return False
-            Return geographic._name = _name AndAlso geographic._unit.Name = _unit.Name AndAlso geographic._domain.SequenceEqual(_domain)
-        End Function
     End Class
 
 End Namespace

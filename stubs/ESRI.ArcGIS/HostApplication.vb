@@ -7,6 +7,27 @@ Imports ESRI.ArcGIS.SystemUI
 
 Namespace ESRI.ArcGIS.Framework
 
+    ''' <summary>What the host's own extensions share: their name, and the application they are started with.</summary>
+    Public MustInherit Class HostExtension
+        Implements IExtension
+
+        Protected Application As IApplication = Nothing
+
+        Protected Sub New(name As String)
+            Me.Name = name
+        End Sub
+
+        Public ReadOnly Property Name As String Implements IExtension.Name
+
+        Public Sub Startup(ByRef initializationData As Object) Implements IExtension.Startup
+            Application = TryCast(initializationData, IApplication)
+        End Sub
+
+        Public Sub Shutdown() Implements IExtension.Shutdown
+            Application = Nothing
+        End Sub
+    End Class
+
     ''' <summary>
     ''' What both applications share: the document, the main window, the current tool and the
     ''' extensions, which are started with the application when added.

@@ -12,9 +12,9 @@ Namespace ESRI.ArcGIS.Editor
     ''' features of the map's layers whose class lies in the edit workspace.
     ''' </summary>
     Public Class EditorClass
-        Implements IEditor3, ESRI.ArcGIS.esriSystem.IExtension, IEditEvents_Event, IEditEvents2_Event, IEditEvents5_Event
+        Inherits ESRI.ArcGIS.Framework.HostExtension
+        Implements IEditor3, IEditEvents_Event, IEditEvents2_Event, IEditEvents5_Event
 
-        Private _application As ESRI.ArcGIS.Framework.IApplication = Nothing
         Private _editState As esriEditState = esriEditState.esriStateNotEditing
         Private _editWorkspace As IWorkspace = Nothing
         Private _map As IMap = Nothing
@@ -26,28 +26,14 @@ Namespace ESRI.ArcGIS.Editor
         Public Event OnSaveEdits As IEditEvents2_OnSaveEditsEventHandler Implements IEditEvents2_Event.OnSaveEdits
         Public Event OnCurrentTemplateChanged As IEditEvents5_OnCurrentTemplateChangedEventHandler Implements IEditEvents5_Event.OnCurrentTemplateChanged
 
-#Region "IExtension"
-
-        Public ReadOnly Property Name As String Implements ESRI.ArcGIS.esriSystem.IExtension.Name
-            Get
-                Return "ESRI Object Editor"
-            End Get
-        End Property
-
-        Public Sub Startup(ByRef initializationData As Object) Implements ESRI.ArcGIS.esriSystem.IExtension.Startup
-            _application = TryCast(initializationData, ESRI.ArcGIS.Framework.IApplication)
+        Public Sub New()
+            MyBase.New("ESRI Object Editor")
         End Sub
-
-        Public Sub Shutdown() Implements ESRI.ArcGIS.esriSystem.IExtension.Shutdown
-            _application = Nothing
-        End Sub
-
-#End Region
 
 #Region "Edit session"
 
         Public Sub StartEditing(workspace As IWorkspace)
-            _map = DirectCast(_application.Document, ESRI.ArcGIS.ArcMapUI.IMxDocument).FocusMap
+            _map = DirectCast(Application.Document, ESRI.ArcGIS.ArcMapUI.IMxDocument).FocusMap
             _editWorkspace = workspace
             DirectCast(workspace, IWorkspaceEdit).StartEditing(True)
             _editState = esriEditState.esriStateEditing
@@ -105,7 +91,7 @@ Namespace ESRI.ArcGIS.Editor
             End Get
         End Property
 
-        Private Function NewEditSelection() As MapSelection
+        Private Function NewEditSelection() As ESRI.ArcGIS.esriSystem.ListEnumerator
             Dim layers As New List(Of ILayer)
             If _editState = esriEditState.esriStateEditing Then
                 Dim enumLayer As IEnumLayer = _map.Layers(Nothing, True)
@@ -115,7 +101,7 @@ Namespace ESRI.ArcGIS.Editor
                     layer = enumLayer.Next
                 End While
             End If
-            Return New MapSelection(layers, _editWorkspace)
+            Return MapClass.SelectedFeatures(layers, _editWorkspace)
         End Function
 
 #End Region

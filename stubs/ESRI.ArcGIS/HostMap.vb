@@ -50,7 +50,7 @@ Namespace ESRI.ArcGIS.Carto
         ''' <summary>All layers of the map (uid, a layer type filter, is not used here).</summary>
         Public ReadOnly Property Layers(Optional uid As ESRI.ArcGIS.esriSystem.UID = Nothing, Optional recursive As Boolean = False) As IEnumLayer Implements IMap.Layers
             Get
-                Return New EnumLayer(_layers)
+                Return New ESRI.ArcGIS.esriSystem.ListEnumerator(_layers)
             End Get
         End Property
 
@@ -87,9 +87,32 @@ Namespace ESRI.ArcGIS.Carto
         ''' <summary>The selected features of all feature layers (also an IEnumFeature).</summary>
         Public ReadOnly Property FeatureSelection As ISelection Implements IMap.FeatureSelection
             Get
-                Return New MapSelection(_layers, Nothing)
+                Return SelectedFeatures(_layers, Nothing)
             End Get
         End Property
+
+        ''' <summary>
+        ''' The selected features of feature layers, read from their selection sets; with a workspace
+        ''' given, only those of layers whose class lies in that workspace.
+        ''' </summary>
+        Friend Shared Function SelectedFeatures(layers As List(Of ILayer), workspace As IWorkspace) As ESRI.ArcGIS.esriSystem.ListEnumerator
+            Dim features As New List(Of IFeature)
+            For Each layer As ILayer In layers
+                Dim featureLayer As IFeatureLayer = TryCast(layer, IFeatureLayer)
+                Dim selectionSet As ISelectionSet2 = Nothing
+                If featureLayer IsNot Nothing AndAlso TypeOf layer Is IFeatureSelection Then selectionSet = TryCast(DirectCast(layer, IFeatureSelection).SelectionSet, ISelectionSet2)
+                If selectionSet Is Nothing OrElse selectionSet.Count = 0 Then Continue For
+                If workspace IsNot Nothing AndAlso DirectCast(featureLayer.FeatureClass, IDataset).Workspace IsNot workspace Then Continue For
+                Dim cursor As ICursor = Nothing
+                selectionSet.Search(Nothing, False, cursor)
+                Dim row As IRow = cursor.NextRow
+                While row IsNot Nothing
+                    features.Add(DirectCast(row, IFeature))
+                    row = cursor.NextRow
+                End While
+            Next
+            Return New ESRI.ArcGIS.esriSystem.ListEnumerator(features)
+        End Function
 
 #End Region
 
@@ -130,10 +153,6 @@ Namespace ESRI.ArcGIS.Carto
 
         Public Sub FireContentsChanged()
             RaiseEvent ContentsChanged()
-        End Sub
-
-        Public Sub FireFocusMapChanged()
-            RaiseEvent FocusMapChanged()
         End Sub
 
         Public Sub FireSelectionChanged()
@@ -283,72 +302,6 @@ Namespace ESRI.ArcGIS.Carto
 
 #End Region
 
-    End Class
-
-    ''' <summary>An enumeration over a copy of a list of layers.</summary>
-    Public Class EnumLayer
-        Implements IEnumLayer
-
-        Private ReadOnly _layers As List(Of ILayer)
-        Private _index As Integer = 0
-
-        Friend Sub New(layers As List(Of ILayer))
-            _layers = New List(Of ILayer)(layers)
-        End Sub
-
-        Public Sub Reset() Implements IEnumLayer.Reset
-            _index = 0
-        End Sub
-
-        Public Function [Next]() As ILayer Implements IEnumLayer.Next
-            If _index >= _layers.Count Then Return Nothing
-            _index += 1
-            Return _layers(_index - 1)
-        End Function
-    End Class
-
-    ''' <summary>
-    ''' The selected features of feature layers, read from their selection sets when created; with a
-    ''' workspace given, only those of layers whose class lies in that workspace.
-    ''' </summary>
-    Public Class MapSelection
-        Implements ISelection, IEnumFeature
-
-        Private ReadOnly _features As New List(Of IFeature)
-        Private _index As Integer = 0
-
-        Friend Sub New(layers As List(Of ILayer), workspace As IWorkspace)
-            For Each layer As ILayer In layers
-                Dim featureLayer As IFeatureLayer = TryCast(layer, IFeatureLayer)
-                Dim selectionSet As ISelectionSet2 = Nothing
-                If featureLayer IsNot Nothing AndAlso TypeOf layer Is IFeatureSelection Then selectionSet = TryCast(DirectCast(layer, IFeatureSelection).SelectionSet, ISelectionSet2)
-                If selectionSet Is Nothing OrElse selectionSet.Count = 0 Then Continue For
-                If workspace IsNot Nothing AndAlso DirectCast(featureLayer.FeatureClass, IDataset).Workspace IsNot workspace Then Continue For
-                Dim cursor As ICursor = Nothing
-                selectionSet.Search(Nothing, False, cursor)
-                Dim row As IRow = cursor.NextRow
-                While row IsNot Nothing
-                    _features.Add(DirectCast(row, IFeature))
-                    row = cursor.NextRow
-                End While
-            Next
-        End Sub
-
-        Friend ReadOnly Property Count As Integer
-            Get
-                Return _features.Count
-            End Get
-        End Property
-
-        Public Sub Reset() Implements IEnumFeature.Reset
-            _index = 0
-        End Sub
-
-        Public Function [Next]() As IFeature Implements IEnumFeature.Next
-            If _index >= _features.Count Then Return Nothing
-            _index += 1
-            Return _features(_index - 1)
-        End Function
     End Class
 
     ''' <summary>An edit template: its name and the layer new features go to.</summary>

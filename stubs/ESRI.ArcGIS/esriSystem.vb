@@ -2,6 +2,11 @@
 ' This is not the real library: ArcGIS cannot be had here. It declares only what the
 ' callers use, and its classes do the plain work their members promise.
 
+Imports ESRI.ArcGIS.Carto
+Imports ESRI.ArcGIS.Catalog
+Imports ESRI.ArcGIS.Display
+Imports ESRI.ArcGIS.Geodatabase
+
 Namespace ESRI.ArcGIS.esriSystem
 
 #Region "Enumerations"
@@ -179,12 +184,23 @@ Namespace ESRI.ArcGIS.esriSystem
         End Sub
     End Class
 
-    ''' <summary>A set of distinct objects, walked with Reset and Next.</summary>
-    Public Class SetClass
-        Implements ISet
+    ''' <summary>
+    ''' A list walked with Reset and Next, shared by the stand-in's enumerations, cursors, sets,
+    ''' selections and symbol collections. Next gives Nothing at the end (-1 for IDs, "" for subtypes).
+    ''' </summary>
+    Public Class ListEnumerator
+        Implements ISet, IEnumLayer, ISelection, IEnumFeature, IEnumGxObject, IEnumDatasetName, IEnumVersionInfo, IEnumIDs,
+            ICursor, IFeatureCursor, IEnumSubtype, ISymbolCollection, ISymbolCollection2
 
         Private ReadOnly _items As New List(Of Object)
         Private _position As Integer = 0
+
+        ''' <summary>Walks a copy of the items.</summary>
+        Friend Sub New(items As IEnumerable)
+            For Each item As Object In items
+                _items.Add(item)
+            Next
+        End Sub
 
         Public Sub Add(unk As Object) Implements ISet.Add
             If Not _items.Contains(unk) Then _items.Add(unk)
@@ -201,7 +217,8 @@ Namespace ESRI.ArcGIS.esriSystem
             End Get
         End Property
 
-        Public Sub Reset() Implements ISet.Reset
+        Public Sub Reset() Implements ISet.Reset, IEnumLayer.Reset, IEnumFeature.Reset, IEnumGxObject.Reset, IEnumDatasetName.Reset,
+            IEnumVersionInfo.Reset, IEnumIDs.Reset, IEnumSubtype.Reset, ISymbolCollection2.Reset
             _position = 0
         End Sub
 
@@ -210,6 +227,56 @@ Namespace ESRI.ArcGIS.esriSystem
             _position += 1
             Return _items(_position - 1)
         End Function
+
+        Private Function NextLayer() As ILayer Implements IEnumLayer.Next
+            Return CType([Next](), ILayer)
+        End Function
+
+        Private Function NextFeature() As IFeature Implements IEnumFeature.Next, IFeatureCursor.NextFeature
+            Return TryCast([Next](), IFeature)
+        End Function
+
+        Private Function NextRow() As IRow Implements ICursor.NextRow
+            Return CType([Next](), IRow)
+        End Function
+
+        Private Function NextGxObject() As IGxObject Implements IEnumGxObject.Next
+            Return CType([Next](), IGxObject)
+        End Function
+
+        Private Function NextDatasetName() As IDatasetName Implements IEnumDatasetName.Next
+            Return CType([Next](), IDatasetName)
+        End Function
+
+        Private Function NextVersionInfo() As IVersionInfo Implements IEnumVersionInfo.Next
+            Return CType([Next](), IVersionInfo)
+        End Function
+
+        Private Function NextSymbol() As ISymbolIdentifier2 Implements ISymbolCollection2.Next
+            Return CType([Next](), ISymbolIdentifier2)
+        End Function
+
+        Private Function NextID() As Integer Implements IEnumIDs.Next
+            If _position >= _items.Count Then Return -1
+            Return CInt([Next]())
+        End Function
+
+        ''' <summary>The next subtype's name and code.</summary>
+        Private Function NextSubtype(ByRef subtypeCode As Integer) As String Implements IEnumSubtype.Next
+            If _position >= _items.Count Then Return ""
+            Dim subtype As KeyValuePair(Of Integer, String) = CType([Next](), KeyValuePair(Of Integer, String))
+            subtypeCode = subtype.Key
+            Return subtype.Value
+        End Function
+    End Class
+
+    ''' <summary>A set of distinct objects, walked with Reset and Next.</summary>
+    Public Class SetClass
+        Inherits ListEnumerator
+
+        Public Sub New()
+            MyBase.New(New Object() {})
+        End Sub
     End Class
 
     ''' <summary>
