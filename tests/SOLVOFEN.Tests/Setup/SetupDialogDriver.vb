@@ -56,10 +56,21 @@ Namespace Setup
         ''' Queues a step that types a file name in the next open-file dialog and clicks Open.
         ''' </summary>
         Friend Function AddFileChoice(file As String) As SetupDialogDriver
-            Return Add(Function(f) f.GetType.Name = "DialogForm",
+            ' The dialog fills its folder view after it shows; it is left a moment before the choice.
+            Dim firstSeen As DateTime = DateTime.MaxValue
+            Return Add(Function(f)
+                           If f.GetType.Name <> "DialogForm" Then Return False
+                           If firstSeen = DateTime.MaxValue Then firstSeen = Now
+                           Return Now > firstSeen.AddMilliseconds(500)
+                       End Function,
                        Sub(f)
-                           f.Controls.OfType(Of ComboBox).First(Function(c) c.GetType Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = file
-                           f.Controls.OfType(Of Button).First(Function(b) b.Text = "Open").PerformClick()
+                           ' The file's folder is opened first, so the dialog's remembered folder plays no part.
+                           Dim box As ComboBox = f.Controls.OfType(Of ComboBox).First(Function(c) c.GetType Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown)
+                           Dim openButton As Button = f.Controls.OfType(Of Button).First(Function(b) b.Text = "Open")
+                           box.Text = IO.Path.GetDirectoryName(file)
+                           openButton.PerformClick()
+                           box.Text = IO.Path.GetFileName(file)
+                           openButton.PerformClick()
                        End Sub)
         End Function
 
@@ -92,12 +103,10 @@ Namespace Setup
         Private Sub TimerTick(sender As Object, e As EventArgs)
             Dim top As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Visible)
             If top Is Nothing Then Exit Sub
-            If Environment.GetEnvironmentVariable("DRIVER_TRACE") = "1" Then Console.Error.WriteLine("top: " & top.GetType.Name & " " & top.Text & " steps=" & _steps.Count)
 
             If top.GetType.Name = "MessageBoxForm" Then
                 Dim text As Object = top.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(top)
                 Messages.Add(String.Concat(top.Text, ": ", text))
-                If Environment.GetEnvironmentVariable("DRIVER_TRACE") = "1" Then Console.Error.WriteLine(LastMessage)
                 top.DialogResult = Answer
             ElseIf _steps.Count > 0 AndAlso _steps.Peek.Key(top) Then
                 Dim stepAction As Action(Of Form) = _steps.Dequeue.Value

@@ -1,0 +1,111 @@
+Imports SOLVOFEN.Farms.Setup
+Imports SOLVOFEN.AO.Framework.Farms
+
+Namespace Setup
+
+    ''' <summary>
+    ''' The rules and refusals of Farms Setup's pages: each test plays a page that must refuse to go
+    ''' on, and checks the message the user is shown.
+    ''' </summary>
+    Public Class FarmsSetupRuleTests
+
+        ''' <summary>
+        ''' Runs the wizard on the seeded project, plays the steps on it, cancels, and returns the
+        ''' messages shown.
+        ''' </summary>
+        Private Shared Function Messages(data As SetupTestData, play As Action(Of FarmsSettingsForm), Optional answer As DialogResult = DialogResult.No) As List(Of String)
+            Using driver As New SetupDialogDriver
+                driver.Add(Of FarmsSettingsForm)(Sub(f)
+                                                     play(f)
+                                                     f.ButtonCancel.PerformClick()
+                                                 End Sub)
+                driver.Answer = answer
+                FarmsSetupJobTests.RunWizard(data, driver)
+                Return driver.Messages
+            End Using
+        End Function
+
+        Private Shared Function Seeded(ParamArray layers As String()()) As SetupTestData
+            Dim data As New SetupTestData
+            data.Seed(True, layers.Select(Function(l) data.Layer(l(0), l(1), l(2), l.Skip(3).ToArray)).ToArray)
+            Return data
+        End Function
+
+        <Fact>
+        Public Sub CountyNameAndStateAreRequired()
+            Dim shown = Messages(New SetupTestData, Sub(f)
+                                                        f.ButtonNext.PerformClick()
+                                                        f.TextBoxCountyName.Text = "Champaign"
+                                                        f.ComboBoxState.SelectedIndex = 0
+                                                        f.ButtonNext.PerformClick()
+                                                    End Sub)
+            Assert.Equal({"Name Required: You must specify a name for the county.", "State Required: You must select a state."}, shown)
+        End Sub
+
+        <Fact>
+        Public Sub OnePbaConnectionIsRequired()
+            Dim data As New SetupTestData
+            data.Seed(False)
+            Dim shown = Messages(data, Sub(f) FarmsSetupJobTests.NextTo(f, 2))
+            Assert.Equal({"Connection: You must specify a Parcel Builder connection to continue."}, shown)
+        End Sub
+
+        <Fact>
+        Public Sub RequiredIdentityNeedsAColumn()
+            Dim shown = Messages(Seeded(), Sub(f)
+                                               FarmsSetupJobTests.NextTo(f, 2)
+                                               f.DataGridViewPbaIdentities.Rows(0).Cells(1).Value = Nothing
+                                               f.ButtonNext.PerformClick()
+                                           End Sub)
+            Assert.Equal({"Required: The identity, PIN, requires a Parcel Builder column to continue."}, shown)
+        End Sub
+
+        <Fact>
+        Public Sub OverlayLayersNeedTwoUniqueClassesWithLabelFields()
+            Dim missingLabel = Messages(Seeded({"Parcels", "Parcels", "PIN"}, {"Soils", "Soils", ""}), Sub(f) FarmsSetupJobTests.NextTo(f, 4))
+            Dim duplicate = Messages(Seeded({"Parcels", "Parcels", "PIN"}, {"Soils", "Parcels", "PIN"}), Sub(f) FarmsSetupJobTests.NextTo(f, 4))
+            Dim tooFew = Messages(Seeded({"Parcels", "Parcels", "PIN"}, {"Soils", "Soils", "MUSYM"}),
+                                  Sub(f)
+                                      FarmsSetupJobTests.NextTo(f, 3)
+                                      FarmsSetupJobTests.SelectRow(f.DataGridViewOverlayLayers, 1)
+                                      f.ToolStripButtonRemoveLayer.PerformClick()
+                                      f.ButtonNext.PerformClick()
+                                  End Sub, DialogResult.Yes)
+            Assert.Equal({"Label Field Required: You must set the label field for the overlay layer, Soils."}, missingLabel)
+            Assert.Equal({"Duplicate Featureclass Names: Each configured overlay featureclass must have a unique featureclass name."}, duplicate)
+            Assert.Equal("Layers: You must specify at a minimum two layers for the overlay process.", tooFew.Last)
+        End Sub
+
+        <Fact>
+        Public Sub FieldMappingChecksTypesLengthsAndCompleteness()
+            Dim layers As String()() = {New String() {"Parcels", "Parcels", "PIN", "PIN:PIN"}, New String() {"Soils", "Soils", "MUSYM", "PI", "SURVEYED"}, New String() {"Landuse", "Landuse", "LANDUSE", "LANDUSE"}}
+            Dim mapping As Func(Of Integer, String, List(Of String)) =
+                Function(rowIndex, column) Messages(Seeded(layers), Sub(f)
+                                                                        FarmsSetupJobTests.NextTo(f, 4)
+                                                                        FarmsSetupJobTests.Pick(f.DataGridViewFieldMapping, rowIndex, 2, column)
+                                                                    End Sub)
+            Assert.Equal({"Data Type Mismatch: Unable to set the column because the data types do not match."}, mapping(1, "OverlayDate"))
+            Assert.Equal({"Fields Mapped: All overlay fields must be mapped to the target overlay results table."}, Messages(Seeded(layers), Sub(f) FarmsSetupJobTests.NextTo(f, 5)))
+        End Sub
+
+        <Fact>
+        Public Sub SetupGridRefusesEmptyAndMistypedValues()
+            Dim shown = Messages(Seeded({"Parcels", "Parcels", "PIN", "PIN:PIN"}, {"Soils", "Soils", "MUSYM", "MUSYM:SoilType"}),
+                                 Sub(f)
+                                     FarmsSetupJobTests.NextTo(f, 5)
+                                     f.ComboBoxComponent.SelectedItem = "Overlay"
+                                     Dim row As DataGridViewRow = f.DataGridViewSetup.Rows(0)
+                                     row.Cells("VBVariableValue").Value = ""
+                                     f.BindingNavigatorSaveItem.Enabled = True
+                                     f.BindingNavigatorSaveItem.PerformClick()
+                                     row.Cells("VBVariableType").Value = "Int32"
+                                     row.Cells("VBVariableValue").Value = "many"
+                                     f.BindingNavigatorSaveItem.PerformClick()
+                                 End Sub)
+            Assert.Equal("FARMS Settings: The column, VBVariableValue, requires a value to save.", shown(0))
+            Assert.StartsWith("FARMS: ", shown(1))
+        End Sub
+
+    End Class
+
+End Namespace
