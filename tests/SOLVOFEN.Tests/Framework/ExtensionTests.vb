@@ -15,6 +15,7 @@ Namespace AOFramework
     ''' ArcCatalog, and the About command it puts on its toolbar.
     ''' </summary>
     Public Class ExtensionTests
+        Inherits TestKit
 
         ''' <summary>An extension of one product, as a product derives it.</summary>
         Private Class ProductExtension
@@ -120,8 +121,8 @@ Namespace AOFramework
 
         <Fact>
         Public Sub ShutdownDetachesEveryHostEventThatStartupAttached()
-            Dim gdb As String = FarmsOverlayTests.CreateDatabase(Path.Combine(Path.GetTempPath, "ExtensionTests" & Guid.NewGuid.ToString("N") & ".mdb"), "CREATE TABLE Wells (OBJECTID INTEGER PRIMARY KEY, Shape POINT)")
-            Dim workspace As ESRI.ArcGIS.Geodatabase.IWorkspace = New ESRI.ArcGIS.DataSourcesGDB.AccessWorkspaceFactoryClass().OpenFromFile(gdb, 0)
+            Execute("CREATE TABLE Wells (OBJECTID INTEGER PRIMARY KEY, Shape POINT)")
+            Dim workspace As ESRI.ArcGIS.Geodatabase.IWorkspace = DirectCast(Open(), ESRI.ArcGIS.Geodatabase.IWorkspace)
             Dim application As New MxApplicationClass
             Dim document As MxDocumentClass = DirectCast(application.Document, MxDocumentClass)
             Dim toolbar As CommandBarClass = DirectCast(document.CommandBars, CommandBarsClass).CreateBar("solvofenUtilityTools.Toolbar")

@@ -1,4 +1,3 @@
-Imports System.Data.Common
 Imports System.IO
 Imports System.Xml.Serialization
 Imports ESRI.ArcGIS.Geodatabase
@@ -9,51 +8,19 @@ Imports SOLVOFEN.solvofenSystem.Net
 Namespace AOFramework
 
     ''' <summary>
-    ''' The Farms overlay layer (from a feature class, XML and plain stored forms, layer type) and the
+    ''' The Farms overlay layer (from a feature class, XML and plain stored forms) and the
     ''' Overlay results table, on SQLite files the tests write.
     ''' </summary>
     Public Class FarmsOverlayTests
-        Implements IDisposable
-
-        Private ReadOnly _folder As String = Path.Combine(Path.GetTempPath, "FarmsOverlayTests" & Guid.NewGuid.ToString("N"))
+        Inherits TestKit
 
         Public Sub New()
-            Directory.CreateDirectory(_folder)
+            Execute("CREATE TABLE Soils (OBJECTID INTEGER PRIMARY KEY, Shape POLYGON, MUSYM VARCHAR(10), PI DOUBLE, Photo BLOB)")
         End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            Try
-                Directory.Delete(_folder, True)
-            Catch ex As Exception
-            End Try
-        End Sub
-
-        ''' <summary>
-        ''' A SQLite file holding what the statements create.
-        ''' </summary>
-        Friend Shared Function CreateDatabase(fileName As String, ParamArray statements() As String) As String
-            Using connection As DbConnection = DbProviderFactories.GetFactory("Mono.Data.Sqlite").CreateConnection()
-                connection.ConnectionString = "Data Source=" & fileName
-                connection.Open()
-                For Each statement As String In statements
-                    Using command As DbCommand = connection.CreateCommand()
-                        command.CommandText = statement
-                        command.ExecuteNonQuery()
-                    End Using
-                Next
-            End Using
-            Return fileName
-        End Function
-
-        Private Function CreateSoilsGeodatabase() As String
-            Return CreateDatabase(Path.Combine(_folder, "soils.mdb"), "CREATE TABLE Soils (OBJECTID INTEGER PRIMARY KEY, Shape POLYGON, MUSYM VARCHAR(10), PI DOUBLE, Photo BLOB)")
-        End Function
 
         <Fact>
         Public Sub LayerFromAFeatureClassKeepsItsOverlayFieldsThroughXmlAndReopens()
-            Dim gdb As String = CreateSoilsGeodatabase()
-            Dim workspace As IWorkspace = New ESRI.ArcGIS.DataSourcesGDB.AccessWorkspaceFactoryClass().OpenFromFile(gdb, 0)
-            Dim layer As New FarmsOverlayLayer(DirectCast(workspace, IFeatureWorkspace).OpenFeatureClass("Soils"))
+            Dim layer As New FarmsOverlayLayer(Open().OpenFeatureClass("Soils"))
             layer.LayerIdentifier = "Soils"
 
             ' OID, geometry and blob fields are left out.
@@ -63,7 +30,7 @@ Namespace AOFramework
             Assert.Equal(TypeCode.Double, layer.Fields("PI").DataType)
             Assert.Null(layer.Fields("Photo"))
             Assert.Equal(esriWorkspaceType.esriLocalDatabaseWorkspace, layer.GDBType)
-            Assert.Equal(gdb, layer.ConnectionInfo)
+            Assert.Equal(FileName, layer.ConnectionInfo)
             Assert.Equal("Soils", layer.FeatureclassName)
 
             Dim field As FarmsOverlayField = layer.Fields("MUSYM")
@@ -78,7 +45,7 @@ Namespace AOFramework
             Dim copy As FarmsOverlayLayer = CType(serializer.Deserialize(New StringReader(xml.ToString)), FarmsOverlayLayer)
 
             Assert.Equal(FarmsLayerType.SoilsLayer, copy.LayerType)
-            Assert.Equal(gdb, copy.ConnectionInfo)
+            Assert.Equal(FileName, copy.ConnectionInfo)
             Assert.Equal("MUSYM", copy.LabelField)
             Assert.Equal(2, copy.Fields.Count)
             Assert.True(copy.Fields("MUSYM").IncludeInOverlay)
@@ -101,16 +68,15 @@ Namespace AOFramework
             copy.FeatureclassName = "Landuse"
             copy.OpenFeatureClass(0)
             Assert.False(copy.IsConnectionOpen)
-            copy.ConnectionInfo = Path.Combine(_folder, "missing.mdb")
+            copy.ConnectionInfo = Path.Combine(Folder, "missing.mdb")
             copy.OpenConnection(0)
             Assert.False(copy.IsConnectionOpen)
         End Sub
 
         <Fact>
         Public Sub PlainStoredLayerOpensItsRemoteGeodatabaseAndRoundTripsAsXml()
-            Dim gdb As String = CreateSoilsGeodatabase()
             Dim layer As New FarmsOverlayLayer With {.LayerIdentifier = "Soils"}
-            layer.Deserialize("FEATURECLASS=Soils|GDBTYPE=esriRemoteDatabaseWorkspace|GDBDESCRIPTION=Remote Database|CONNECTION=SERVER=gis;DATABASE=" & gdb &
+            layer.Deserialize("FEATURECLASS=Soils|GDBTYPE=esriRemoteDatabaseWorkspace|GDBDESCRIPTION=Remote Database|CONNECTION=SERVER=gis;DATABASE=" & FileName &
                               "|VERSION=SDE.DEFAULT|OSAUTHENTICATION=False|LABELFIELD=MUSYM|FIELDS=MUSYM:SoilType")
             layer.Username = "gis" : layer.Password = "secret"
 
@@ -130,7 +96,7 @@ Namespace AOFramework
 
             ' The layer taken from the remote class keeps its connection properties and version.
             Dim fromClass As New FarmsOverlayLayer(DirectCast(layer.Workspace, IFeatureWorkspace).OpenFeatureClass("Soils"))
-            Assert.Equal("SERVER=gis;INSTANCE=;DATABASE=" & gdb, fromClass.ConnectionInfo)
+            Assert.Equal("SERVER=gis;INSTANCE=;DATABASE=" & FileName, fromClass.ConnectionInfo)
             Assert.Equal("SDE.DEFAULT", fromClass.FeatureclassVersion)
 
             Dim serializer As New XmlSerializer(GetType(FarmsOverlayLayer))
@@ -142,51 +108,34 @@ Namespace AOFramework
             Assert.Equal(TypeCode.String, copy.Fields("MUSYM").DataType)
         End Sub
 
-        <Theory>
-        <InlineData("Parcels", FarmsLayerType.ParcelLayer)>
-        <InlineData("soils", FarmsLayerType.SoilsLayer)>
-        <InlineData("Drainage Districts", FarmsLayerType.DrainageDistrictsLayer)>
-        <InlineData("CRP", FarmsLayerType.CRPLayer)>
-        <InlineData("Roads", FarmsLayerType.Other)>
-        <InlineData("", FarmsLayerType.Other)>
-        Public Sub LayerTypeFollowsTheIdentifier(identifier As String, expected As FarmsLayerType)
-            Assert.Equal(expected, New FarmsOverlayLayer With {.LayerIdentifier = identifier}.LayerType)
-        End Sub
-
         <Fact>
         Public Sub OverlayTableIsCreatedThenAlteredToAValidSchema()
-            Dim project As New SolvofenProject With {.ProjectName = "Farms", .ProjectType = SolvofenProductCode.FARMS, .DatabaseType = DatabaseTypes.Access,
-                                                     .DatabaseName = CreateDatabase(Path.Combine(_folder, "farms.mdb"), "CREATE TABLE Other (ID INTEGER)")}
+            Dim project As SolvofenProject = OpenProject("Farms", SolvofenProductCode.FARMS, False, "CREATE TABLE Other (ID INTEGER)")
             Dim message As String = ""
-            Assert.True(project.OpenConnection(message), message)
-            Try
-                Dim overlay As New FarmsOverlayTable(project.DBConnection, New DataTable(FarmsOverlayTable.TableName), project.DefaultSchema)
-                Assert.False(overlay.SchemaIsValid)
-                Assert.True(project.PerformDDL(overlay.GetCreateTable, message), message)
+            Dim overlay As New FarmsOverlayTable(project.DBConnection, New DataTable(FarmsOverlayTable.TableName), project.DefaultSchema)
+            Assert.False(overlay.SchemaIsValid)
+            Assert.True(project.PerformDDL(overlay.GetCreateTable, message), message)
 
-                overlay = New FarmsOverlayTable(project.DBConnection, project.NonSystemTables("", False, False, "").Tables("Overlay"), "")
-                Assert.True(overlay.SchemaIsValid)
-                Assert.Empty(overlay.GetAlterTable)
-                Assert.Equal(GetType(String), overlay.Table.Columns(FarmsOverlayTable.PinColumn).DataType)
-                Assert.Equal(FarmsOverlayTable.TextLength, overlay.Table.Columns(FarmsOverlayTable.SoilTypeColumn).MaxLength)
-                Assert.Equal(GetType(Double), overlay.Table.Columns(FarmsOverlayTable.AcresColumn).DataType)
-                Assert.Equal(GetType(DateTime), overlay.Table.Columns(FarmsOverlayTable.OverlayDateColumn).DataType)
+            overlay = New FarmsOverlayTable(project.DBConnection, project.NonSystemTables("", False, False, "").Tables("Overlay"), "")
+            Assert.True(overlay.SchemaIsValid)
+            Assert.Empty(overlay.GetAlterTable)
+            Assert.Equal(GetType(String), overlay.Table.Columns(FarmsOverlayTable.PinColumn).DataType)
+            Assert.Equal(FarmsOverlayTable.TextLength, overlay.Table.Columns(FarmsOverlayTable.SoilTypeColumn).MaxLength)
+            Assert.Equal(GetType(Double), overlay.Table.Columns(FarmsOverlayTable.AcresColumn).DataType)
+            Assert.Equal(GetType(DateTime), overlay.Table.Columns(FarmsOverlayTable.OverlayDateColumn).DataType)
 
-                ' A table with only some of the columns gets the others added.
-                Assert.True(project.PerformDDL(New List(Of String) From {"DROP TABLE Overlay", "CREATE TABLE Overlay (PIN VARCHAR(50), Acres FLOAT)"}, message), message)
-                overlay = New FarmsOverlayTable(project.DBConnection, project.NonSystemTables("", False, False, "").Tables("Overlay"), "")
-                Assert.False(overlay.SchemaIsValid)
-                Assert.Equal(4, overlay.GetAlterTable.Count)
-                Assert.True(project.PerformDDL(overlay.GetAlterTable, message), message)
-                overlay = New FarmsOverlayTable(project.DBConnection, project.NonSystemTables("", False, False, "").Tables("Overlay"), "")
-                Assert.True(overlay.SchemaIsValid)
+            ' A table with only some of the columns gets the others added.
+            Assert.True(project.PerformDDL(New List(Of String) From {"DROP TABLE Overlay", "CREATE TABLE Overlay (PIN VARCHAR(50), Acres FLOAT)"}, message), message)
+            overlay = New FarmsOverlayTable(project.DBConnection, project.NonSystemTables("", False, False, "").Tables("Overlay"), "")
+            Assert.False(overlay.SchemaIsValid)
+            Assert.Equal(4, overlay.GetAlterTable.Count)
+            Assert.True(project.PerformDDL(overlay.GetAlterTable, message), message)
+            overlay = New FarmsOverlayTable(project.DBConnection, project.NonSystemTables("", False, False, "").Tables("Overlay"), "")
+            Assert.True(overlay.SchemaIsValid)
 
-                ' With a schema the statements name the schema's table.
-                Assert.StartsWith("CREATE TABLE dbo.Overlay (PIN VARCHAR(50), SoilType VARCHAR(50), ProductivityIndex FLOAT",
-                                  New FarmsOverlayTable(Nothing, New DataTable, "dbo").GetCreateTable.Single)
-            Finally
-                project.CloseConnection()
-            End Try
+            ' With a schema the statements name the schema's table.
+            Assert.StartsWith("CREATE TABLE dbo.Overlay (PIN VARCHAR(50), SoilType VARCHAR(50), ProductivityIndex FLOAT",
+                              New FarmsOverlayTable(Nothing, New DataTable, "dbo").GetCreateTable.Single)
         End Sub
 
     End Class

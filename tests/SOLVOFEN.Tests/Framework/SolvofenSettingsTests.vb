@@ -1,5 +1,3 @@
-Imports System.IO
-Imports System.Xml.Serialization
 Imports SOLVOFEN.AO.Framework
 Imports SOLVOFEN.AO.Framework.Farms
 Imports SOLVOFEN.solvofenSystem
@@ -11,41 +9,10 @@ Namespace AOFramework
     ''' A11: SolvofenSettings reading a FARMS project's and a ParcelBuilder project's setup tables.
     ''' </summary>
     Public Class SolvofenSettingsTests
-        Implements IDisposable
+        Inherits TestKit
 
-        Private ReadOnly _folder As String = Path.Combine(Path.GetTempPath, "SolvofenSettingsTests" & Guid.NewGuid.ToString("N"))
-        Private ReadOnly _farms As SolvofenProject
-        Private ReadOnly _pba As SolvofenProject
-
-        Public Sub New()
-            Directory.CreateDirectory(_folder)
-            _farms = OpenProject("farms.mdb", SolvofenProductCode.FARMS)
-            _pba = OpenProject("pba.mdb", SolvofenProductCode.ParcelBuilder)
-        End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            _farms.CloseConnection()
-            _pba.CloseConnection()
-            Try
-                Directory.Delete(_folder, True)
-            Catch ex As Exception
-            End Try
-        End Sub
-
-        Private Function OpenProject(fileName As String, productCode As SolvofenProductCode) As SolvofenProject
-            Dim project As New SolvofenProject With {.ProjectName = fileName, .ProjectType = productCode, .DatabaseType = DatabaseTypes.Access,
-                                                     .DatabaseName = FarmsOverlayTests.CreateDatabase(Path.Combine(_folder, fileName))}
-            Dim message As String = ""
-            Assert.True(project.OpenConnection(message) AndAlso project.OpenSetupTable(message, True), message)
-            Return project
-        End Function
-
-        Private Shared Function ToXml(value As Object) As String
-            Dim writer As New StringWriter
-            Dim serializer As New XmlSerializer(value.GetType)
-            serializer.Serialize(writer, value)
-            Return writer.ToString
-        End Function
+        Private ReadOnly _farms As SolvofenProject = OpenProject("farms", SolvofenProductCode.FARMS, True)
+        Private ReadOnly _pba As SolvofenProject = OpenProject("pba", SolvofenProductCode.ParcelBuilder, True)
 
         <Fact>
         Public Sub SettingsAreReadFromTheFarmsAndParcelBuilderSetupTables()
@@ -53,7 +20,7 @@ Namespace AOFramework
                 .InsertSetting("FARMS", "Any", "FARMS", "CountyName", "String", "Champaign")
                 .InsertSetting("FARMS", "Any", "FARMS", "StateCode", "String", "IL")
                 .InsertSetting("FARMS", "Any", "Overlay", "ParcelLayerPinField", "String", "PARCELNO")
-                .InsertSetting("FARMS", "Any", "FARMS", "PBAConnection", "String", ToXml(_pba.Clone))
+                .InsertSetting("FARMS", "Any", "FARMS", "PBAConnection", "String", Setup.SetupTestData.ToXml(_pba.Clone))
                 Dim identities As New SolvofenFarmsPbaIdentities
                 identities.Deserialize("")
                 identities("PIN") = "PARCEL_ID"
@@ -64,12 +31,12 @@ Namespace AOFramework
                 .InsertSetting("FARMS", "Any", "OverlayLayers", "Parcels", "String", "FEATURECLASS=Parcels|CONNECTION=parcels.mdb|LABELFIELD=PARCELNO|FIELDS=PARCELNO:PIN")
                 Dim soils As New FarmsOverlayLayer With {.LayerIdentifier = "Soils", .GDBType = ESRI.ArcGIS.Geodatabase.esriWorkspaceType.esriRemoteDatabaseWorkspace,
                                                          .ConnectionInfo = "DATABASE=soils.mdb", .FeatureclassName = "Soils", .LabelField = "MUSYM"}
-                .InsertSetting("FARMS", "Any", "OverlayLayers", "Soils", "String", ToXml(soils))
+                .InsertSetting("FARMS", "Any", "OverlayLayers", "Soils", "String", Setup.SetupTestData.ToXml(soils))
                 Dim userName As String = Environment.UserName
                 If Not Environment.UserDomainName.Equals("") Then userName = Environment.UserDomainName & "\" & userName
                 soils.Username = "gis" : soils.Password = "secret" : soils.FeatureclassVersion = "GIS.Edits" : soils.LabelField = "Other"
-                .InsertSetting("FARMS", userName, "OverlayLayers", "Soils", "String", SolvofenEncryption.Encrypt(ToXml(soils), SolvofenProductCode.FARMS.ToString))
-                .InsertSetting("FARMS", userName, "OverlayLayers", "Flood", "String", SolvofenEncryption.Encrypt(ToXml(soils), SolvofenProductCode.FARMS.ToString))
+                .InsertSetting("FARMS", userName, "OverlayLayers", "Soils", "String", SolvofenEncryption.Encrypt(Setup.SetupTestData.ToXml(soils), SolvofenProductCode.FARMS.ToString))
+                .InsertSetting("FARMS", userName, "OverlayLayers", "Flood", "String", SolvofenEncryption.Encrypt(Setup.SetupTestData.ToXml(soils), SolvofenProductCode.FARMS.ToString))
             End With
             With _pba.SetupTable
                 .InsertSetting("ParcelBuilder", "Any", "", "COUNTY", "String", "Piatt")

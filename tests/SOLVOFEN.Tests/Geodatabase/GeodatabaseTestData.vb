@@ -1,17 +1,11 @@
-Imports System.Data.Common
-Imports System.IO
-Imports ESRI.ArcGIS.Geodatabase
-
 Namespace AOGeodatabase
 
     ''' <summary>
     ''' A geodatabase file the tests write: a parcels feature class with a coded-value domain, subtypes and a
-    ''' subtype domain, a feature dataset holding a roads class, and a plain table. Deleted on Dispose.
+    ''' subtype domain, a feature dataset holding a roads class, and a plain table.
     ''' </summary>
     Public Class GeodatabaseTestData
-        Implements IDisposable
-
-        Friend ReadOnly Property FileName As String = Path.Combine(Path.GetTempPath, "gdb" & Guid.NewGuid.ToString("N") & ".mdb")
+        Inherits TestKit
 
         Public Sub New()
             Execute("CREATE TABLE Parcels (OBJECTID INTEGER PRIMARY KEY, PIN VARCHAR(12), Acres DOUBLE, Kind SMALLINT, Landuse VARCHAR(4), Surveyed DATETIME, Shape POLYGON)",
@@ -27,32 +21,6 @@ Namespace AOGeodatabase
                     "INSERT INTO GDB_FieldDomains VALUES ('Parcels', 'Landuse', 'LanduseCodes', NULL), ('Parcels', 'Landuse', 'FarmUse', 1)",
                     "CREATE TABLE GDB_Subtypes (TableName TEXT, SubtypeField TEXT, SubtypeCode INTEGER, SubtypeName TEXT, IsDefault INTEGER)",
                     "INSERT INTO GDB_Subtypes VALUES ('Parcels', 'Kind', 1, 'Farm', 0), ('Parcels', 'Kind', 2, 'Town', 1)")
-        End Sub
-
-        ''' <summary>Runs statements on the file with a connection of its own.</summary>
-        Friend Sub Execute(ParamArray statements() As String)
-            Using connection As DbConnection = DbProviderFactories.GetFactory("Mono.Data.Sqlite").CreateConnection()
-                connection.ConnectionString = "Data Source=" & FileName
-                connection.Open()
-                For Each statement As String In statements
-                    Using command As DbCommand = connection.CreateCommand()
-                        command.CommandText = statement
-                        command.ExecuteNonQuery()
-                    End Using
-                Next
-            End Using
-        End Sub
-
-        ''' <summary>The file opened as a personal geodatabase.</summary>
-        Friend Function Open() As IFeatureWorkspace
-            Return DirectCast(New ESRI.ArcGIS.DataSourcesGDB.AccessWorkspaceFactoryClass().OpenFromFile(FileName, 0), IFeatureWorkspace)
-        End Function
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            Try
-                File.Delete(FileName)
-            Catch ex As Exception
-            End Try
         End Sub
 
     End Class

@@ -9,13 +9,7 @@ Namespace AOGeodatabase
     ''' subtype's or the field's coded-value domain, and checks edits before storing them.
     ''' </summary>
     Public Class TableWrapperTests
-        Implements IDisposable
-
-        Private ReadOnly _data As New GeodatabaseTestData
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            _data.Dispose()
-        End Sub
+        Inherits GeodatabaseTestData
 
         Private Shared Function Descriptor(wrapper As SolvofenTableWrapper, fieldName As String) As PropertyDescriptor
             Return wrapper.GetItemProperties(Nothing).Find(fieldName, False)
@@ -23,7 +17,7 @@ Namespace AOGeodatabase
 
         <Fact>
         Public Sub WrapperShowsRowsThroughTheSubtypeOrTheFieldDomain()
-            Dim wrapper As New SolvofenTableWrapper(_data.Open().OpenTable("Parcels"))
+            Dim wrapper As New SolvofenTableWrapper(Open().OpenTable("Parcels"))
             wrapper.AddData()
 
             Assert.Equal(2, wrapper.Count)
@@ -39,7 +33,7 @@ Namespace AOGeodatabase
 
         <Fact>
         Public Sub WrapperListsOnlyTheSelectedRows()
-            Dim table As ITable = _data.Open().OpenTable("Parcels")
+            Dim table As ITable = Open().OpenTable("Parcels")
             Dim selection As New SelectionSet(table)
             selection.Add(2)
             Dim wrapper As New SolvofenTableWrapper(table)
@@ -52,7 +46,7 @@ Namespace AOGeodatabase
 
         <Fact>
         Public Sub EditStoresTheCodeOfATypedNameOnlyWhileTheWorkspaceIsEdited()
-            Dim featureWorkspace As IFeatureWorkspace = _data.Open()
+            Dim featureWorkspace As IFeatureWorkspace = Open()
             Dim wrapper As New SolvofenTableWrapper(featureWorkspace.OpenTable("Parcels"))
             wrapper.AddData()
 
@@ -65,7 +59,7 @@ Namespace AOGeodatabase
             Descriptor(wrapper, "Acres").SetValue(wrapper(1), "7.5")
             workspaceEdit.StopEditing(True)
 
-            Dim cursor As ICursor = _data.Open().OpenTable("Parcels").Search(Nothing, False)
+            Dim cursor As ICursor = Open().OpenTable("Parcels").Search(Nothing, False)
             cursor.NextRow()
             Dim stored As IRow = cursor.NextRow()
             Assert.Equal("AG", stored.Value(4))
@@ -79,7 +73,7 @@ Namespace AOGeodatabase
         <InlineData("Landuse", "Forest", ": Value Forest is not valid for coded value domain LanduseCodes")>
         <InlineData("PIN", "A-2-0000000000", "Attribute Change: This field will only store up to 12 character(s).")>
         Public Sub EditRefusesAValueTheFieldCannotHold(fieldName As String, value As String, message As String)
-            Dim featureWorkspace As IFeatureWorkspace = _data.Open()
+            Dim featureWorkspace As IFeatureWorkspace = Open()
             Dim wrapper As New SolvofenTableWrapper(featureWorkspace.OpenTable("Parcels"))
             wrapper.AddData()
             Dim fieldIndex As Integer = wrapper(1).Fields.FindField(fieldName)

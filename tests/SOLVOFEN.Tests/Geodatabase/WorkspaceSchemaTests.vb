@@ -7,18 +7,12 @@ Namespace AOGeodatabase
     ''' A15 (SolvofenWorkspace) and the geodatabase side of A10 (SolvofenSchema) on a geodatabase file.
     ''' </summary>
     Public Class WorkspaceSchemaTests
-        Implements IDisposable
-
-        Private ReadOnly _data As New GeodatabaseTestData
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            _data.Dispose()
-        End Sub
+        Inherits GeodatabaseTestData
 
         <Fact>
         Public Sub NameExistsFindsTablesAtTopLevelAndInsideFeatureDatasets()
-            _data.Execute("CREATE TABLE ""gis.Wells"" (OBJECTID INTEGER PRIMARY KEY, Shape POINT)")
-            Dim workspace As New SolvofenWorkspace(DirectCast(_data.Open(), IWorkspace))
+            Execute("CREATE TABLE ""gis.Wells"" (OBJECTID INTEGER PRIMARY KEY, Shape POINT)")
+            Dim workspace As New SolvofenWorkspace(DirectCast(Open(), IWorkspace))
 
             Assert.True(workspace.NameExists("Parcels"))
             Assert.True(workspace.NameExists("Roads"))
@@ -32,7 +26,7 @@ Namespace AOGeodatabase
 
         <Fact>
         Public Sub ValidateTableNameCorrectsTheNameAndGivesTheChecksCode()
-            Dim workspace As New SolvofenWorkspace(DirectCast(_data.Open(), IWorkspace))
+            Dim workspace As New SolvofenWorkspace(DirectCast(Open(), IWorkspace))
             Dim name As String = "Select"
 
             Assert.Equal(esriTableNameErrorType.esriIsSQLReservedWord, CType(workspace.ValidateTableName(name), esriTableNameErrorType))
@@ -50,11 +44,11 @@ Namespace AOGeodatabase
 
         <Fact>
         Public Sub ExportSubtypesCopiesSubtypesToTheTargetsIntegerField()
-            Dim featureWorkspace As IFeatureWorkspace = _data.Open()
+            Dim featureWorkspace As IFeatureWorkspace = Open()
             SolvofenSchema.ExportSubtypes(featureWorkspace.OpenFeatureClass("Parcels"), featureWorkspace.OpenFeatureClass("Roads"))
 
             ' The file keeps them: a new workspace reads them back.
-            Dim target As ISubtypes = DirectCast(_data.Open().OpenFeatureClass("Roads"), ISubtypes)
+            Dim target As ISubtypes = DirectCast(Open().OpenFeatureClass("Roads"), ISubtypes)
             Assert.True(target.HasSubtype)
             Assert.Equal("Kind", target.SubtypeFieldName)
             Assert.Equal(2, target.DefaultSubtypeCode)
@@ -68,12 +62,12 @@ Namespace AOGeodatabase
 
         <Fact>
         Public Sub ExportSubtypesLeavesATargetWhoseFieldOfThatNameIsNotInteger()
-            _data.Execute("CREATE TABLE Wells (OBJECTID INTEGER PRIMARY KEY, Kind VARCHAR(10), Shape POINT)")
-            Dim featureWorkspace As IFeatureWorkspace = _data.Open()
+            Execute("CREATE TABLE Wells (OBJECTID INTEGER PRIMARY KEY, Kind VARCHAR(10), Shape POINT)")
+            Dim featureWorkspace As IFeatureWorkspace = Open()
 
             SolvofenSchema.ExportSubtypes(featureWorkspace.OpenFeatureClass("Parcels"), featureWorkspace.OpenFeatureClass("Wells"))
 
-            Assert.False(DirectCast(_data.Open().OpenTable("Wells"), ISubtypes).HasSubtype)
+            Assert.False(DirectCast(Open().OpenTable("Wells"), ISubtypes).HasSubtype)
         End Sub
 
         ''' <summary>The annotation extension ArcMap gives an annotation class: symbols and reference scale.</summary>
@@ -88,9 +82,9 @@ Namespace AOGeodatabase
 
         <Fact>
         Public Sub ExportAnnotationSchemaCreatesAnEmptyAnnotationClassInTheTargetDataset()
-            _data.Execute("CREATE TABLE ParcelAnno (OBJECTID INTEGER PRIMARY KEY, TextString VARCHAR(80), AnnotationClassID INTEGER, Shape ANNOTATION)",
+            Execute("CREATE TABLE ParcelAnno (OBJECTID INTEGER PRIMARY KEY, TextString VARCHAR(80), AnnotationClassID INTEGER, Shape ANNOTATION)",
                           "INSERT INTO ParcelAnno VALUES (1, 'A-1', 0, '1 1, 4 1, 4 2, 1 2')")
-            Dim featureWorkspace As IFeatureWorkspace = _data.Open()
+            Dim featureWorkspace As IFeatureWorkspace = Open()
             Dim source As IFeatureClass = featureWorkspace.OpenFeatureClass("ParcelAnno")
             CType(source, FeatureClass).ClassExtension = New AnnotationExtension
 
@@ -109,7 +103,7 @@ Namespace AOGeodatabase
 
         <Fact>
         Public Sub ExportAnnotationSchemaRefusesASimpleSourceOrABlankName()
-            Dim featureWorkspace As IFeatureWorkspace = _data.Open()
+            Dim featureWorkspace As IFeatureWorkspace = Open()
             Dim transport As IFeatureDataset = featureWorkspace.OpenFeatureDataset("Transport")
 
             Assert.Null(SolvofenSchema.ExportAnnotationSchema(featureWorkspace.OpenFeatureClass("Parcels"), transport, "ParcelAnno"))

@@ -9,18 +9,6 @@ Namespace AOGeometry
     ''' </summary>
     Public Class GeometryTests
 
-        Private Shared Function Pt(x As Double, y As Double) As IPoint
-            Dim point As IPoint = New PointClass
-            point.PutCoords(x, y)
-            Return point
-        End Function
-
-        Private Shared Function Ln(x1 As Double, y1 As Double, x2 As Double, y2 As Double) As ILine2
-            Dim line As ILine2 = New LineClass
-            line.PutCoords(Pt(x1, y1), Pt(x2, y2))
-            Return line
-        End Function
-
         ''' <summary>A 10 by 10 square polygon built ring by ring.</summary>
         Private Shared Function Square() As IPolygon4
             Dim ring As ISegmentCollection = New RingClass

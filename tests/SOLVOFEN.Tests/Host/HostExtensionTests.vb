@@ -21,9 +21,8 @@ Namespace AOHost
     ''' stand-in's enumeration, which throws under Mono: those paths are followed up to there.
     ''' </summary>
     Public Class HostExtensionTests
-        Implements IDisposable
+        Inherits HostScene
 
-        Private ReadOnly _scene As New HostScene
         Private ReadOnly _extension As New TrackingExtension
         Private ReadOnly _events As New List(Of String)
 
@@ -41,43 +40,39 @@ Namespace AOHost
             AddHandler _extension.EditTemplateChanged, Sub(template) _events.Add("EditTemplateChanged")
         End Sub
 
-        Public Sub Dispose() Implements IDisposable.Dispose
-            _scene.Dispose()
-        End Sub
-
         <Fact>
         Public Sub ExtensionTracksTheTocFlagsPerShape()
-            _scene.Application.AddExtension(_extension)
+            Me.Application.AddExtension(_extension)
 
             Assert.True(_extension.TOCContainsLayer(esriGeometryType.esriGeometryPoint))
             Assert.True(_extension.TOCContainsLayer(esriGeometryType.esriGeometryAny, esriFeatureType.esriFTAnnotation))
             Assert.False(_extension.TOCContainsLayer(esriGeometryType.esriGeometryMultipoint))
             Assert.True(_extension.TOCContainsVisibleLayer(esriGeometryType.esriGeometryPolygon))
 
-            _scene.Parcels.Visible = False
-            _scene.Lines.Selectable = False
-            _scene.Map.FireContentsChanged()
+            Me.Parcels.Visible = False
+            Me.Lines.Selectable = False
+            Me.Map.FireContentsChanged()
             Assert.False(_extension.TOCContainsVisibleLayer(esriGeometryType.esriGeometryPolygon))
             Assert.False(_extension.TOCContainsSelectableLayer(esriGeometryType.esriGeometryPolyline))
             Assert.True(_extension.TOCContainsSelectableLayer(esriGeometryType.esriGeometryPolygon))
 
             Assert.False(_extension.TOCContainsEditableLayer(esriGeometryType.esriGeometryAny))
-            _scene.Editor.StartEditing(DirectCast(_scene.Workspace, IWorkspace))
+            Me.Editor.StartEditing(DirectCast(Me.Workspace, IWorkspace))
             Assert.True(_extension.TOCContainsEditableLayer(esriGeometryType.esriGeometryPolygon))
             Assert.True(_extension.TOCContainsEditableLayer(esriGeometryType.esriGeometryAny, esriFeatureType.esriFTAnnotation))
-            _scene.Editor.SaveEdits()
-            _scene.Editor.StopEditing(False)
+            Me.Editor.SaveEdits()
+            Me.Editor.StopEditing(False)
             Assert.False(_extension.TOCContainsEditableLayer(esriGeometryType.esriGeometryPolygon))
             Assert.Equal({"ContentsChanged", "StartEditing", "SaveEdits", "StopEditing False"}, _events)
         End Sub
 
         <Fact>
         Public Sub ExtensionCountsTheMapSelectionByShapeBeforeTheReleaseStops()
-            _scene.Application.AddExtension(_extension)
-            _scene.SelectFeature(_scene.Parcels, 1)
-            _scene.SelectFeature(_scene.Anno, 1)
+            Me.Application.AddExtension(_extension)
+            Me.SelectFeature(Me.Parcels, 1)
+            Me.SelectFeature(Me.Anno, 1)
 
-            Assert.Throws(Of ArgumentException)(Sub() _scene.Map.FireSelectionChanged())
+            Assert.Throws(Of ArgumentException)(Sub() Me.Map.FireSelectionChanged())
 
             Assert.Equal(1, _extension.SelectionCount(esriGeometryType.esriGeometryPolygon))
             Assert.Equal(1, _extension.SelectionCount(esriGeometryType.esriGeometryAny, esriFeatureType.esriFTAnnotation))
@@ -87,16 +82,16 @@ Namespace AOHost
 
         <Fact>
         Public Sub ExtensionCountsTheEditSelectionAndFollowsTheEditTemplate()
-            _scene.Editor.StartEditing(DirectCast(_scene.Workspace, IWorkspace))
-            _scene.Application.AddExtension(_extension)
-            _scene.SelectFeature(_scene.Lines, 1)
+            Me.Editor.StartEditing(DirectCast(Me.Workspace, IWorkspace))
+            Me.Application.AddExtension(_extension)
+            Me.SelectFeature(Me.Lines, 1)
 
             ' the editor hears the map's selection first; its handler in the extension ends at the release
-            Assert.Throws(Of ArgumentException)(Sub() _scene.Map.FireSelectionChanged())
+            Assert.Throws(Of ArgumentException)(Sub() Me.Map.FireSelectionChanged())
             Assert.Equal(1, _extension.EditSelectionCount(esriGeometryType.esriGeometryPolyline))
             Assert.Equal(0, _extension.EditSelectionCount(esriGeometryType.esriGeometryPolygon))
 
-            _scene.Editor.CurrentTemplate = New EditTemplate("Roads", _scene.Lines)
+            Me.Editor.CurrentTemplate = New EditTemplate("Roads", Me.Lines)
             Assert.True(_extension.IsEditTemplateLayer(esriGeometryType.esriGeometryPolyline))
             Assert.False(_extension.IsEditTemplateLayer(esriGeometryType.esriGeometryPolygon))
             Assert.Equal(1, _extension.EditTemplateLayerSelectionCount)
@@ -105,32 +100,32 @@ Namespace AOHost
 
         <Fact>
         Public Sub ExtensionRaisesFocusMapChangedOnlyForAnotherMap()
-            _scene.Application.AddExtension(_extension)
-            Dim map As MapClass = _scene.Map
-            _scene.Document.ActiveView = map
+            Me.Application.AddExtension(_extension)
+            Dim map As MapClass = Me.Map
+            Me.Document.ActiveView = map
             Assert.Empty(_events)
 
             Dim other As New MapClass With {.Name = "Inset"}
-            _scene.Document.ActiveView = other
+            Me.Document.ActiveView = other
             Assert.Equal({"FocusMapChanged"}, _events)
             Assert.False(_extension.TOCContainsLayers)
 
-            _scene.Document.ActiveView = DirectCast(_scene.Document.PageLayout, IActiveView)
+            Me.Document.ActiveView = DirectCast(Me.Document.PageLayout, IActiveView)
             Assert.True(_extension.IsPageLayout)
-            DirectCast(_scene.Document.PageLayout, PageLayoutClass).FocusMap = map
+            DirectCast(Me.Document.PageLayout, PageLayoutClass).FocusMap = map
             Assert.Equal({"FocusMapChanged", "FocusMapChanged"}, _events)
             Assert.True(_extension.TOCContainsLayers)
         End Sub
 
         <Fact>
         Public Sub ExtensionRelaysTheDocumentAndMapEvents()
-            _scene.Application.AddExtension(_extension)
-            Dim map As MapClass = _scene.Map
-            map.AddLayer(New FeatureLayerClass With {.FeatureClass = _scene.Workspace.OpenFeatureClass("Cogo")})
+            Me.Application.AddExtension(_extension)
+            Dim map As MapClass = Me.Map
+            map.AddLayer(New FeatureLayerClass With {.FeatureClass = Me.Workspace.OpenFeatureClass("Cogo")})
             map.FireAfterDraw(esriViewDrawPhase.esriViewGraphics)
             map.FireVersionChanged(Nothing, Nothing)
-            _scene.Document.CloseDocument()
-            _scene.Document.NewDocument()
+            Me.Document.CloseDocument()
+            Me.Document.NewDocument()
 
             Assert.Equal({"ItemAddedDeleted", "AfterDraw esriViewGraphics", "VersionChanged", "BeforeCloseDocument", "NewOpenDocument"}, _events)
             Assert.False(_extension.TOCContainsLayers)
@@ -138,16 +133,16 @@ Namespace AOHost
 
         <Fact>
         Public Sub ExtensionChecksTheSelectedLayerAndSetsTheSelectTool()
-            _scene.Application.AddExtension(_extension)
-            _scene.Document.SelectedLayer = _scene.Parcels
+            Me.Application.AddExtension(_extension)
+            Me.Document.SelectedLayer = Me.Parcels
             Assert.True(_extension.IsSelectedLayer(esriGeometryType.esriGeometryPolygon))
             Assert.False(_extension.IsSelectedLayer(esriGeometryType.esriGeometryPoint))
 
             Dim selectTool As New CountingCommand
-            DirectCast(_scene.Document.CommandBars, ESRI.ArcGIS.Framework.CommandBarsClass).RegisterCommand("esriArcMapUI.SelectTool", selectTool)
+            DirectCast(Me.Document.CommandBars, ESRI.ArcGIS.Framework.CommandBarsClass).RegisterCommand("esriArcMapUI.SelectTool", selectTool)
             _extension.SetSelectTool()
-            Assert.Same(selectTool, _scene.Application.CurrentTool.Command)
-            Assert.Same(_scene.Application, selectTool.Hook)
+            Assert.Same(selectTool, Me.Application.CurrentTool.Command)
+            Assert.Same(Me.Application, selectTool.Hook)
         End Sub
 
     End Class

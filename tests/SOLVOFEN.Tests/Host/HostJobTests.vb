@@ -11,54 +11,32 @@ Namespace AOHost
     ''' playing ArcMap (see HostScene).
     ''' </summary>
     Public Class HostJobTests
-        Implements IDisposable
-
-        Private ReadOnly _scene As New HostScene
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            _scene.Dispose()
-        End Sub
-
-        Private Shared Function NewPoint(x As Double, y As Double) As IPoint
-            Dim point As IPoint = New PointClass
-            point.PutCoords(x, y)
-            Return point
-        End Function
-
-        Private Shared Function NewPolyline(x1 As Double, y1 As Double, x2 As Double, y2 As Double) As IPolyline
-            Dim line As ILine2 = New LineClass
-            line.PutCoords(NewPoint(x1, y1), NewPoint(x2, y2))
-            Dim polyline As IGeometryCollection = New PolylineClass
-            Dim path As ISegmentCollection = New PathClass
-            path.AddSegment(line)
-            polyline.AddGeometry(path)
-            Return DirectCast(polyline, IPolyline)
-        End Function
+        Inherits HostScene
 
 #Region "A4 SolvofenEnabling"
 
         <Fact>
         Public Sub EnablingFindsTheFocusMapsLayersByShape()
-            Assert.True(SolvofenEnabling.HasAnnotationLayer(_scene.Application))
-            Assert.True(SolvofenEnabling.HasPointLayer(_scene.Application))
-            Assert.True(SolvofenEnabling.HasPolylineLayer(_scene.Application))
-            Assert.True(SolvofenEnabling.HasPolygonLayer(_scene.Application))
-            Assert.True(SolvofenEnabling.HasPolygonPolylineLayer(_scene.Application))
+            Assert.True(SolvofenEnabling.HasAnnotationLayer(Me.Application))
+            Assert.True(SolvofenEnabling.HasPointLayer(Me.Application))
+            Assert.True(SolvofenEnabling.HasPolylineLayer(Me.Application))
+            Assert.True(SolvofenEnabling.HasPolygonLayer(Me.Application))
+            Assert.True(SolvofenEnabling.HasPolygonPolylineLayer(Me.Application))
         End Sub
 
         <Fact>
         Public Sub EnablingCountsAnnotationAsPolygonOnlyWhenAskedAndSkipsInvalidLayers()
-            _scene.Map.DeleteLayer(_scene.Parcels)
-            _scene.Map.DeleteLayer(_scene.Lines)
-            Assert.False(SolvofenEnabling.HasPolygonLayer(_scene.Application))
-            Assert.True(SolvofenEnabling.HasPolygonLayer(_scene.Application, True))
-            Assert.False(SolvofenEnabling.HasPolygonPolylineLayer(_scene.Application))
-            Assert.True(SolvofenEnabling.HasPolygonPolylineLayer(_scene.Application, True))
+            Me.Map.DeleteLayer(Me.Parcels)
+            Me.Map.DeleteLayer(Me.Lines)
+            Assert.False(SolvofenEnabling.HasPolygonLayer(Me.Application))
+            Assert.True(SolvofenEnabling.HasPolygonLayer(Me.Application, True))
+            Assert.False(SolvofenEnabling.HasPolygonPolylineLayer(Me.Application))
+            Assert.True(SolvofenEnabling.HasPolygonPolylineLayer(Me.Application, True))
 
-            _scene.Points.FeatureClass = Nothing
-            Assert.False(SolvofenEnabling.HasPointLayer(_scene.Application))
-            _scene.Document.NewDocument()
-            Assert.False(SolvofenEnabling.HasAnnotationLayer(_scene.Application))
+            Me.Points.FeatureClass = Nothing
+            Assert.False(SolvofenEnabling.HasPointLayer(Me.Application))
+            Me.Document.NewDocument()
+            Assert.False(SolvofenEnabling.HasAnnotationLayer(Me.Application))
         End Sub
 
 #End Region
@@ -67,8 +45,8 @@ Namespace AOHost
 
         <Fact>
         Public Sub DisplayFlashesTwiceAndInvalidatesTheGrownEnvelope()
-            Dim display As ScreenDisplayClass = DirectCast(_scene.Map.ScreenDisplay, ScreenDisplayClass)
-            SolvofenArcDisplay.FlashGeometry(NewPolyline(0, 0, 10, 0), display)
+            Dim display As ScreenDisplayClass = DirectCast(Me.Map.ScreenDisplay, ScreenDisplayClass)
+            SolvofenArcDisplay.FlashGeometry(PolylineOf(0, 0, 10, 0), display)
 
             Assert.Equal(2, display.Drawings.Count)
             Assert.All(display.Drawings, Sub(d) Assert.Equal("Polyline", d.Kind))
@@ -78,7 +56,7 @@ Namespace AOHost
             Assert.Equal(-5, display.InvalidatedAreas(0).XMin, 6)
             Assert.Equal(15, display.InvalidatedAreas(0).XMax, 6)
 
-            Dim feature As IFeature = _scene.Parcels.Search(Nothing, False).NextFeature
+            Dim feature As IFeature = Me.Parcels.Search(Nothing, False).NextFeature
             SolvofenArcDisplay.FlashFeature(feature, display)
             Assert.Equal("Polygon", display.Drawings(2).Kind)
         End Sub
@@ -86,13 +64,13 @@ Namespace AOHost
         <Fact>
         Public Sub DisplaySetsTheSelectionSymbolOfLineLayersOnly()
             Dim symbol As New SimpleLineSymbolClass
-            SolvofenArcDisplay.SetSelectionSymbol(_scene.Document, symbol, True)
+            SolvofenArcDisplay.SetSelectionSymbol(Me.Document, symbol, True)
 
-            Assert.Same(symbol, _scene.Lines.SelectionSymbol)
-            Assert.True(_scene.Lines.SetSelectionSymbol)
-            Assert.Null(_scene.Parcels.SelectionSymbol)
+            Assert.Same(symbol, Me.Lines.SelectionSymbol)
+            Assert.True(Me.Lines.SetSelectionSymbol)
+            Assert.Null(Me.Parcels.SelectionSymbol)
             ' refreshed before and after, the whole view each time
-            Assert.Equal(2, DirectCast(_scene.Map.ScreenDisplay, ScreenDisplayClass).InvalidatedAreas.Count)
+            Assert.Equal(2, DirectCast(Me.Map.ScreenDisplay, ScreenDisplayClass).InvalidatedAreas.Count)
 
             Dim balloon As IFormattedTextSymbol = SolvofenArcDisplay.SetupToolTipBalloon()
             Assert.Equal("Arial", balloon.Font.Name)
@@ -105,8 +83,8 @@ Namespace AOHost
 
         <Fact>
         Public Sub EditingTransfersEditableValuesButNotOIDOrShape()
-            _scene.Execute("INSERT INTO Lines VALUES (2, 'L2', 5, '0 5, 10 5')")
-            Dim cursor As IFeatureCursor = _scene.Lines.Search(Nothing, False)
+            Me.Execute("INSERT INTO Lines VALUES (2, 'L2', 5, '0 5, 10 5')")
+            Dim cursor As IFeatureCursor = Me.Lines.Search(Nothing, False)
             Dim source As IFeature = cursor.NextFeature
             Dim target As IFeature = cursor.NextFeature
 
@@ -120,12 +98,12 @@ Namespace AOHost
 
         <Fact>
         Public Sub EditingCreatesNothingOutsideAnEditOperation()
-            Dim editing As New SolvofenArcEditing(_scene.Editor)
-            Dim lines As IFeatureClass = _scene.Lines.FeatureClass
-            Assert.Null(editing.CreateFeatures(lines, DirectCast(NewPolyline(0, 0, 1, 1), IGeometryCollection)))
+            Dim editing As New SolvofenArcEditing(Me.Editor)
+            Dim lines As IFeatureClass = Me.Lines.FeatureClass
+            Assert.Null(editing.CreateFeatures(lines, DirectCast(PolylineOf(0, 0, 1, 1), IGeometryCollection)))
 
-            _scene.Editor.StartEditing(DirectCast(_scene.Workspace, IWorkspace))
-            Assert.Null(editing.CreateFeatures(lines, DirectCast(NewPolyline(0, 0, 1, 1), IGeometryCollection)))
+            Me.Editor.StartEditing(DirectCast(Me.Workspace, IWorkspace))
+            Assert.Null(editing.CreateFeatures(lines, DirectCast(PolylineOf(0, 0, 1, 1), IGeometryCollection)))
         End Sub
 
 #End Region
@@ -135,12 +113,12 @@ Namespace AOHost
         <Fact>
         Public Sub CogoUpdatesAttributesThroughTheHostCommandWhenAllFieldsExist()
             Dim command As New CountingCommand
-            DirectCast(_scene.Document.CommandBars, ESRI.ArcGIS.Framework.CommandBarsClass).RegisterCommand("esriEditor.UpdateCOGOAttributesCommand", command)
-            Dim cogoLayer As New FeatureLayerClass With {.FeatureClass = _scene.Workspace.OpenFeatureClass("Cogo")}
+            DirectCast(Me.Document.CommandBars, ESRI.ArcGIS.Framework.CommandBarsClass).RegisterCommand("esriEditor.UpdateCOGOAttributesCommand", command)
+            Dim cogoLayer As New FeatureLayerClass With {.FeatureClass = Me.Workspace.OpenFeatureClass("Cogo")}
             cogoLayer.SelectionSet.Add(1)
 
             Dim cogo As New SolvofenCogo(cogoLayer)
-            cogo.UpdateCogoAttributes(_scene.Application)
+            cogo.UpdateCogoAttributes(Me.Application)
 
             Assert.True(cogo.HasCogoFields)
             Assert.Equal(1, command.Clicks)
@@ -150,14 +128,14 @@ Namespace AOHost
         <Fact>
         Public Sub CogoDoesNothingWithoutAllFieldsOrSelection()
             Dim command As New CountingCommand
-            DirectCast(_scene.Document.CommandBars, ESRI.ArcGIS.Framework.CommandBarsClass).RegisterCommand("esriEditor.UpdateCOGOAttributesCommand", command)
-            Dim lines As New SolvofenCogo(_scene.Lines)
-            lines.UpdateCogoAttributes(_scene.Application)
-            Dim cogo As New SolvofenCogo(New FeatureLayerClass With {.FeatureClass = _scene.Workspace.OpenFeatureClass("Cogo")})
-            cogo.UpdateCogoAttributes(_scene.Application)
+            DirectCast(Me.Document.CommandBars, ESRI.ArcGIS.Framework.CommandBarsClass).RegisterCommand("esriEditor.UpdateCOGOAttributesCommand", command)
+            Dim lines As New SolvofenCogo(Me.Lines)
+            lines.UpdateCogoAttributes(Me.Application)
+            Dim cogo As New SolvofenCogo(New FeatureLayerClass With {.FeatureClass = Me.Workspace.OpenFeatureClass("Cogo")})
+            cogo.UpdateCogoAttributes(Me.Application)
 
             Assert.False(lines.HasCogoFields)
-            Assert.Equal(2, SolvofenCogo.GetCogoDistanceFieldIndex(_scene.Lines.FeatureClass))
+            Assert.Equal(2, SolvofenCogo.GetCogoDistanceFieldIndex(Me.Lines.FeatureClass))
             Assert.Equal(0, command.Clicks)
         End Sub
 
@@ -167,11 +145,11 @@ Namespace AOHost
 
         <Fact>
         Public Sub SnappingMovesThePointToTheNearVertexAndShowsIt()
-            _scene.Snapping.Tolerance = 2
+            Me.Snapping.Tolerance = 2
             Dim snapping As New SolvofenSnapping
-            snapping.Initialize(_scene.Application)
-            Dim near As IPoint = NewPoint(99, 1)
-            Dim far As IPoint = NewPoint(50, 50)
+            snapping.Initialize(Me.Application)
+            Dim near As IPoint = Pt(99, 1)
+            Dim far As IPoint = Pt(50, 50)
 
             snapping.GetSnapLocation(near)
             snapping.GetSnapLocation(far)
@@ -179,13 +157,13 @@ Namespace AOHost
             Assert.Equal(100, near.X)
             Assert.Equal(0, near.Y)
             Assert.Equal(50, far.X)
-            Dim display As AppDisplayClass = DirectCast(_scene.Application.Display, AppDisplayClass)
+            Dim display As AppDisplayClass = DirectCast(Me.Application.Display, AppDisplayClass)
             Assert.Single(display.Drawings)
             snapping.Refresh(0)
             Assert.Single(display.Drawings)
 
             snapping.Uninitialize()
-            Dim after As IPoint = NewPoint(99, 1)
+            Dim after As IPoint = Pt(99, 1)
             snapping.GetSnapLocation(after)
             Assert.Equal(99, after.X)
         End Sub
@@ -197,7 +175,7 @@ Namespace AOHost
                 Dim bar As ESRI.ArcGIS.Framework.CommandBarClass = DirectCast(application.Document.CommandBars, ESRI.ArcGIS.Framework.CommandBarsClass).CreateBar("esriArcMapUI.SnappingToolBar", False)
                 Dim snapping As New SolvofenSnapping
                 snapping.Initialize(application)
-                Dim point As IPoint = NewPoint(1, 1)
+                Dim point As IPoint = Pt(1, 1)
                 snapping.GetSnapLocation(point)
 
                 Assert.True(bar.IsVisible)

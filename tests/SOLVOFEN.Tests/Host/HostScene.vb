@@ -1,5 +1,3 @@
-Imports System.Data.Common
-Imports System.IO
 Imports ESRI.ArcGIS.ArcMapUI
 Imports ESRI.ArcGIS.Carto
 Imports ESRI.ArcGIS.Editor
@@ -10,12 +8,10 @@ Namespace AOHost
     ''' <summary>
     ''' ArcMap played by the stand-in: a geodatabase file with a point, a line, a polygon and an
     ''' annotation class, one feature layer for each in the focus map, and the editor and snapping
-    ''' environment added to the application. The file is deleted on Dispose.
+    ''' environment added to the application. Test classes inherit it.
     ''' </summary>
     Public Class HostScene
-        Implements IDisposable
-
-        Private ReadOnly _fileName As String = Path.Combine(Path.GetTempPath, "host" & Guid.NewGuid.ToString("N") & ".mdb")
+        Inherits TestKit
 
         Public ReadOnly Property Application As New MxApplicationClass
         Public ReadOnly Property Editor As New EditorClass
@@ -37,7 +33,7 @@ Namespace AOHost
                     "INSERT INTO Anno VALUES (1, 'Main St', '40 -2, 60 -2, 60 2, 40 2')",
                     "CREATE TABLE Cogo (OBJECTID INTEGER PRIMARY KEY, Direction VARCHAR(20), ArcLength DOUBLE, Delta VARCHAR(20), Distance DOUBLE, Radius DOUBLE, Side VARCHAR(1), Tangent DOUBLE, Shape POLYLINE)",
                     "INSERT INTO Cogo VALUES (1, 'N 0 E', 0, '', 10, 0, '', 0, '0 0, 0 10')")
-            Workspace = DirectCast(New ESRI.ArcGIS.DataSourcesGDB.AccessWorkspaceFactoryClass().OpenFromFile(_fileName, 0), IFeatureWorkspace)
+            Workspace = Open()
             Points = AddLayer("Points")
             Lines = AddLayer("Lines")
             Parcels = AddLayer("Parcels")
@@ -72,25 +68,9 @@ Namespace AOHost
             Return feature
         End Function
 
-        Public Sub Execute(ParamArray statements() As String)
-            Using connection As DbConnection = DbProviderFactories.GetFactory("Mono.Data.Sqlite").CreateConnection()
-                connection.ConnectionString = "Data Source=" & _fileName
-                connection.Open()
-                For Each statement As String In statements
-                    Using command As DbCommand = connection.CreateCommand()
-                        command.CommandText = statement
-                        command.ExecuteNonQuery()
-                    End Using
-                Next
-            End Using
-        End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
+        Public Overrides Sub Dispose()
             Application.Shutdown()
-            Try
-                File.Delete(_fileName)
-            Catch ex As Exception
-            End Try
+            MyBase.Dispose()
         End Sub
 
     End Class

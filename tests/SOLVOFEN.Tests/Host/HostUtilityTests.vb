@@ -12,17 +12,11 @@ Namespace AOHost
     ''' and A18 (list and tree wrappers) with the stand-in playing ArcMap.
     ''' </summary>
     Public Class HostUtilityTests
-        Implements IDisposable
-
-        Private ReadOnly _scene As New HostScene
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            _scene.Dispose()
-        End Sub
+        Inherits HostScene
 
         Private ReadOnly Property CommandBars As CommandBarsClass
             Get
-                Return DirectCast(_scene.Document.CommandBars, CommandBarsClass)
+                Return DirectCast(Me.Document.CommandBars, CommandBarsClass)
             End Get
         End Property
 
@@ -30,10 +24,10 @@ Namespace AOHost
 
         <Fact>
         Public Sub UtilityScalesTheSearchToleranceWhileTheScaleControlIsEnabled()
-            Dim utility As New SolvofenUtility(_scene.Application)
-            _scene.Document.SearchTolerance = 3
-            _scene.Map.MapScale = 2000
-            DirectCast(_scene.Application.Display.DisplayTransformation, DisplayTransformationClass).ScaleRatio = 1000
+            Dim utility As New SolvofenUtility(Me.Application)
+            Me.Document.SearchTolerance = 3
+            Me.Map.MapScale = 2000
+            DirectCast(Me.Application.Display.DisplayTransformation, DisplayTransformationClass).ScaleRatio = 1000
             Assert.Equal(3.0, utility.GetSearchTolerance())
 
             Dim scaleControl As New CountingCommand
@@ -45,7 +39,7 @@ Namespace AOHost
 
         <Fact>
         Public Sub UtilitySavesEditsOnlyThroughAnEnabledSaveCommand()
-            Dim utility As New SolvofenUtility(_scene.Application)
+            Dim utility As New SolvofenUtility(Me.Application)
             Assert.False(utility.SaveEditsInArcMap())
 
             Dim saveEdits As New CountingCommand With {.IsEnabled = False}
@@ -58,21 +52,21 @@ Namespace AOHost
 
         <Fact>
         Public Sub UtilityZoomsToGrownFeatureExtentsAndFlashesOnTheMap()
-            Dim utility As New SolvofenUtility(_scene.Application)
-            Dim parcel As IFeature = _scene.Parcels.Search(Nothing, False).NextFeature
-            utility.ZoomToFeature(_scene.Map, parcel)
-            Assert.Equal(-7.5, _scene.Map.Extent.XMin, 6)
-            Assert.Equal(17.5, _scene.Map.Extent.XMax, 6)
+            Dim utility As New SolvofenUtility(Me.Application)
+            Dim parcel As IFeature = Me.Parcels.Search(Nothing, False).NextFeature
+            utility.ZoomToFeature(Me.Map, parcel)
+            Assert.Equal(-7.5, Me.Map.Extent.XMin, 6)
+            Assert.Equal(17.5, Me.Map.Extent.XMax, 6)
 
             Dim features As ESRI.ArcGIS.esriSystem.ISet = New ESRI.ArcGIS.esriSystem.SetClass
             features.Add(parcel)
-            features.Add(_scene.Lines.Search(Nothing, False).NextFeature)
-            utility.ZoomToFeatures(_scene.Map, features)
-            Assert.Equal(-10, _scene.Map.Extent.XMin, 6)
-            Assert.Equal(110, _scene.Map.Extent.XMax, 6)
+            features.Add(Me.Lines.Search(Nothing, False).NextFeature)
+            utility.ZoomToFeatures(Me.Map, features)
+            Assert.Equal(-10, Me.Map.Extent.XMin, 6)
+            Assert.Equal(110, Me.Map.Extent.XMax, 6)
 
             utility.FlashFeature(parcel)
-            Dim display As ScreenDisplayClass = DirectCast(_scene.Map.ScreenDisplay, ScreenDisplayClass)
+            Dim display As ScreenDisplayClass = DirectCast(Me.Map.ScreenDisplay, ScreenDisplayClass)
             Assert.Equal("Polygon", display.Drawings.Single.Kind)
         End Sub
 
@@ -82,10 +76,8 @@ Namespace AOHost
         ''' </summary>
         <Fact>
         Public Sub UtilityLocateStopsAtReleasingTheStandInCursor()
-            Dim utility As New SolvofenUtility(_scene.Application)
-            Dim point As IPoint = New PointClass
-            point.PutCoords(50, 0)
-            Assert.Throws(Of ArgumentException)(Function() utility.LocateAnnotationFeature(point))
+            Dim utility As New SolvofenUtility(Me.Application)
+            Assert.Throws(Of ArgumentException)(Function() utility.LocateAnnotationFeature(Pt(50, 0)))
         End Sub
 
 #End Region
@@ -95,11 +87,11 @@ Namespace AOHost
         <Fact>
         Public Sub ProgressDialogShowsStepsAndCancels()
             Dim progress As New SolvofenProgressDialog
-            progress.ShowDialog("Loading parcels", _scene.Application.hWnd, 10, "Parcel 1", 1, esriProgressAnimationTypes.esriProgressGlobe)
+            progress.ShowDialog("Loading parcels", Me.Application.hWnd, 10, "Parcel 1", 1, esriProgressAnimationTypes.esriProgressGlobe)
             progress.StepMessage = "Parcel 2"
             progress.ProgressDescription = "Reading"
 
-            Dim window As Form = Application.OpenForms.Cast(Of Form).Single(Function(f) f.Text = "Loading parcels")
+            Dim window As Form = System.Windows.Forms.Application.OpenForms.Cast(Of Form).Single(Function(f) f.Text = "Loading parcels")
             Assert.True(window.Visible)
             Assert.Contains(window.Controls.Cast(Of Control), Function(c) c.Text = "Parcel 2")
             Assert.Contains(window.Controls.Cast(Of Control), Function(c) c.Text = "Reading")
@@ -121,30 +113,20 @@ Namespace AOHost
 
         <Fact>
         Public Sub GraphicElementsOperationAddsRemovesAndAddsAgain()
-            Dim polyline As IGeometryCollection = New PolylineClass
-            Dim path As ISegmentCollection = New PathClass
-            Dim line As ILine2 = New LineClass
-            Dim fromPoint As IPoint = New PointClass
-            Dim toPoint As IPoint = New PointClass
-            fromPoint.PutCoords(0, 0)
-            toPoint.PutCoords(10, 20)
-            line.PutCoords(fromPoint, toPoint)
-            path.AddSegment(line)
-            polyline.AddGeometry(path)
             Dim elements As New ElementCollectionClass
-            elements.Add(New LineElementClass With {.Geometry = DirectCast(polyline, IGeometry)})
+            elements.Add(New LineElementClass With {.Geometry = PolylineOf(0, 0, 10, 20)})
 
-            Dim operation As New SolvofenAddGraphicElementsOperation(_scene.Map, elements, "Add Lines")
+            Dim operation As New SolvofenAddGraphicElementsOperation(Me.Map, elements, "Add Lines")
             operation.Do()
-            Assert.Single(_scene.Map.Elements)
+            Assert.Single(Me.Map.Elements)
             operation.Undo()
-            Assert.Empty(_scene.Map.Elements)
+            Assert.Empty(Me.Map.Elements)
             operation.Redo()
-            Assert.Single(_scene.Map.Elements)
+            Assert.Single(Me.Map.Elements)
 
             Assert.Equal("Add Lines", operation.MenuString)
             ' each refresh covers the elements' bounds grown by a tenth
-            Dim refreshed As IEnvelope = DirectCast(_scene.Map.ScreenDisplay, ScreenDisplayClass).InvalidatedAreas.Last
+            Dim refreshed As IEnvelope = DirectCast(Me.Map.ScreenDisplay, ScreenDisplayClass).InvalidatedAreas.Last
             Assert.Equal(-0.5, refreshed.XMin, 6)
             Assert.Equal(21, refreshed.YMax, 6)
         End Sub
@@ -155,14 +137,14 @@ Namespace AOHost
 
         <Fact>
         Public Sub WrappersShowNamesOrTheirPrompts()
-            Assert.Equal("Parcels", New SolvofenLayerObject(_scene.Parcels).ToString)
+            Assert.Equal("Parcels", New SolvofenLayerObject(Me.Parcels).ToString)
             Assert.Equal("<Select Layer>", New SolvofenLayerObject(Nothing).ToString)
-            Assert.Equal("Lines", New SolvofenLayerTreeNode(_scene.Lines).Text)
-            Assert.Equal("Layers", New SolvofenMapListItem(_scene.Map).ToString)
-            Assert.Equal("Points", New SolvofenDatasetObject(DirectCast(_scene.Points.FeatureClass, IDataset)).ToString)
+            Assert.Equal("Lines", New SolvofenLayerTreeNode(Me.Lines).Text)
+            Assert.Equal("Layers", New SolvofenMapListItem(Me.Map).ToString)
+            Assert.Equal("Points", New SolvofenDatasetObject(DirectCast(Me.Points.FeatureClass, IDataset)).ToString)
 
-            _scene.Execute("INSERT INTO Lines VALUES (2, NULL, 0, '0 5, 10 5')")
-            Dim cursor As IFeatureCursor = _scene.Lines.Search(Nothing, False)
+            Me.Execute("INSERT INTO Lines VALUES (2, NULL, 0, '0 5, 10 5')")
+            Dim cursor As IFeatureCursor = Me.Lines.Search(Nothing, False)
             Assert.Equal("L1", New SolvofenFeatureTreeNode(cursor.NextFeature, 1).Text)
             Dim unnamed As IFeature = cursor.NextFeature
             Assert.Equal("<Null>", New SolvofenFeatureTreeNode(unnamed, 1).Text)

@@ -6,7 +6,7 @@ Imports SOLVOFEN.solvofenSystem.Net
 Namespace SolvofenSystem
 
     ''' <summary>
-    ''' Product names in captions, encryption, the log file and the state list.
+    ''' Product names in captions, encryption and the log file (the state list is checked by the Setup job S1).
     ''' </summary>
     Public Class SystemInformationTests
 
@@ -63,16 +63,6 @@ Namespace SolvofenSystem
                 logging.LogError(New ApplicationException("shown " & marker), Nothing, True)
                 Assert.Equal("CBM Admin: shown " & marker, driver.LastMessage)
             End Using
-        End Sub
-
-        <Fact>
-        Public Sub StateListStartsBlankAndHoldsTheStatesAndDC()
-            Dim codes As List(Of String) = SolvofenUnitedStates.StateCodes
-            Assert.Equal("", codes(0))
-            Assert.Equal(52, codes.Count)
-            Assert.Contains("IL", codes)
-            Assert.Contains("DC", codes)
-            Assert.All(codes.Skip(1), Sub(code) Assert.Matches("^[A-Z]{2}$", code))
         End Sub
 
     End Class

@@ -9,23 +9,11 @@ Namespace SolvofenSystem
     ''' connection, setup table, tables, DDL, identities and the connection dialog.
     ''' </summary>
     Public Class SystemProjectTests
-
-        ''' <summary>
-        ''' A FARMS project on a new, empty database file, opened.
-        ''' </summary>
-        Private Shared Function OpenNewProject() As SolvofenProject
-            Dim file As String = Path.Combine(Path.GetTempPath, "SystemTest_" & Guid.NewGuid.ToString("N") & ".mdb")
-            IO.File.WriteAllBytes(file, New Byte() {})
-            Dim project As New SolvofenProject With {.ProjectName = "County", .ProjectType = SolvofenProductCode.FARMS,
-                                                     .DatabaseType = DatabaseTypes.Access, .DatabaseName = file}
-            Dim message As String = ""
-            Assert.True(project.OpenConnection(message), message)
-            Return project
-        End Function
+        Inherits TestKit
 
         <Fact>
         Public Sub SetupTableIsCreatedOnlyWhenAskedAndNeedsAnOpenConnection()
-            Dim project As SolvofenProject = OpenNewProject()
+            Dim project As SolvofenProject = OpenProject("County", SolvofenProductCode.FARMS, False)
             Dim message As String = ""
 
             Assert.False(project.OpenSetupTable(message, False))
@@ -53,9 +41,7 @@ Namespace SolvofenSystem
 
         <Fact>
         Public Sub SetupTableSelectsInsertsReplacesDeletesAndListsComponents()
-            Dim project As SolvofenProject = OpenNewProject()
-            project.OpenSetupTable("", True)
-            Dim setup As SolvofenSetupTable = project.SetupTable
+            Dim setup As SolvofenSetupTable = OpenProject("County", SolvofenProductCode.FARMS, True).SetupTable
 
             setup.InsertSetting("FARMS", "Any", "FARMS", "CountyName", "String", "Lee")
             setup.InsertSetting("FARMS", "Any", "FARMS", "CountyName", "String", "Ogle")
@@ -86,8 +72,7 @@ Namespace SolvofenSystem
 
         <Fact>
         Public Sub SetupTableUpdateWritesTheGridsAddedChangedAndDeletedRows()
-            Dim project As SolvofenProject = OpenNewProject()
-            project.OpenSetupTable("", True)
+            Dim project As SolvofenProject = OpenProject("County", SolvofenProductCode.FARMS, True)
             Dim setup As SolvofenSetupTable = project.SetupTable
             setup.InsertSetting("FARMS", "Any", "Report", "Title", "String", "Old")
             setup.InsertSetting("FARMS", "Any", "Report", "Gone", "String", "x")
@@ -119,7 +104,7 @@ Namespace SolvofenSystem
 
         <Fact>
         Public Sub NonSystemTablesGiveColumnTypesAndLengthsAfterDDL()
-            Dim project As SolvofenProject = OpenNewProject()
+            Dim project As SolvofenProject = OpenProject("County", SolvofenProductCode.FARMS, False)
             Dim message As String = ""
             Assert.True(project.PerformDDL(New List(Of String) From {
                 "CREATE TABLE Overlay (PIN VARCHAR(20), ACRES DOUBLE, SOILS INTEGER, OVERLAID DATETIME, NOTE TEXT)",

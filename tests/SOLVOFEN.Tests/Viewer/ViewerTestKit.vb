@@ -1,4 +1,3 @@
-Imports System.Data.Common
 Imports System.Reflection
 Imports CrystalDecisions.CrystalReports.Engine
 Imports CrystalDecisions.Windows.Forms
@@ -13,20 +12,23 @@ Namespace Viewer
     ''' A Farms project on a SQLite file with its setup values and Overlay rows, and the main form driven as a user
     ''' drives it; message boxes are closed by a timer that records their text.
     ''' </summary>
-    Friend Module ViewerTestKit
+    Public Class ViewerTestKit
+        Inherits TestKit
 
         ''' <summary>
         ''' Parcel 01-02-003-001: 10 acres of PI 120 cropland and 5 acres of PI 100 permanent pasture (2024-05-01);
         ''' parcel 01-02-003-002: 20 acres of PI 120 cropland (2024-05-02); parcel 01-02-003-003: 6 acres of PI 90
         ''' other farmland (2024-06-10).
         ''' </summary>
-        Friend Function CreateProject(parcelMask As String, xMask As String, productTransformationCode As String, Optional withSetupTable As Boolean = True) As SolvofenProject
+        Friend Function CreateProject(Optional parcelMask As String = "", Optional xMask As String = "xx-xx-xxx-xxx", Optional productTransformationCode As String = "1", Optional withSetupTable As Boolean = True) As SolvofenProject
             If FarmsShared.SolvofenLog Is Nothing Then FarmsShared.SolvofenLog = New SolvofenLogging(SolvofenProductCode.solvofenFarmsReportViewer)
-            Dim project As New SolvofenProject With {.ProjectName = "Viewer Test", .ProjectType = SolvofenProductCode.FARMS, .DatabaseType = DatabaseTypes.Access, .DatabaseName = IO.Path.GetTempFileName}
-            Dim message As String = ""
-            Assert.True(project.OpenConnection(message), message)
+            Dim project As SolvofenProject = OpenProject("Viewer Test", SolvofenProductCode.FARMS, withSetupTable,
+                "CREATE TABLE Overlay (PIN VARCHAR(50), SoilType VARCHAR(50), ProductivityIndex FLOAT, Landuse VARCHAR(50), Acres FLOAT, OverlayDate DATETIME)",
+                "INSERT INTO Overlay VALUES ('01-02-003-001', '86A', 120, 'Cropland', 10, '2024-05-01 10:00:00')",
+                "INSERT INTO Overlay VALUES ('01-02-003-001', '152A', 100, 'Permanent Pasture', 5, '2024-05-01 10:00:00')",
+                "INSERT INTO Overlay VALUES ('01-02-003-002', '86A', 120, 'Cropland', 20, '2024-05-02 09:15:00')",
+                "INSERT INTO Overlay VALUES ('01-02-003-003', '171B', 90, 'Other Farmland', 6, '2024-06-10 14:00:00')")
             If withSetupTable Then
-                Assert.True(project.OpenSetupTable(message, True), message)
                 With project.SetupTable
                     .InsertSetting("FARMS", "Any", "Universal", "ParcelMask", "String", parcelMask)
                     .InsertSetting("FARMS", "Any", "Universal", "XMask", "String", xMask)
@@ -35,21 +37,9 @@ Namespace Viewer
                     .InsertSetting("REPORTING", "Any", "Universal", "ProductTransformationCode", "String", productTransformationCode)
                 End With
             End If
-            Execute(project, "CREATE TABLE Overlay (PIN VARCHAR(50), SoilType VARCHAR(50), ProductivityIndex FLOAT, Landuse VARCHAR(50), Acres FLOAT, OverlayDate DATETIME)")
-            Execute(project, "INSERT INTO Overlay VALUES ('01-02-003-001', '86A', 120, 'Cropland', 10, '2024-05-01 10:00:00')")
-            Execute(project, "INSERT INTO Overlay VALUES ('01-02-003-001', '152A', 100, 'Permanent Pasture', 5, '2024-05-01 10:00:00')")
-            Execute(project, "INSERT INTO Overlay VALUES ('01-02-003-002', '86A', 120, 'Cropland', 20, '2024-05-02 09:15:00')")
-            Execute(project, "INSERT INTO Overlay VALUES ('01-02-003-003', '171B', 90, 'Other Farmland', 6, '2024-06-10 14:00:00')")
             project.CloseConnection()
             Return project
         End Function
-
-        Private Sub Execute(project As SolvofenProject, sql As String)
-            Using command As DbCommand = project.DBConnection.CreateCommand
-                command.CommandText = sql
-                command.ExecuteNonQuery()
-            End Using
-        End Sub
 
         ''' <summary>
         ''' Shows the main form for the project as the program does; once shown, runs the user's steps and closes it
@@ -82,9 +72,14 @@ Namespace Viewer
         End Sub
 
         ''' <summary>
-        ''' Picks the report in the combo box as a user does (the selection is committed).
+        ''' Types the From and To parcels when given, then picks the report in the combo box as a user does (the
+        ''' selection is committed).
         ''' </summary>
-        Friend Sub ChooseReport(form As MainForm, report As String)
+        Friend Sub ChooseReport(form As MainForm, report As String, Optional fromParcel As String = Nothing, Optional toParcel As String = Nothing)
+            If fromParcel IsNot Nothing Then
+                form.TextBoxFromParcel.Text = fromParcel
+                form.TextBoxToParcel.Text = toParcel
+            End If
             form.ComboBoxReportSelection.SelectedItem = report
             GetType(ComboBox).GetMethod("OnSelectionChangeCommitted", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(form.ComboBoxReportSelection, {EventArgs.Empty})
         End Sub
@@ -104,6 +99,6 @@ Namespace Viewer
             Return ReportViewer(form).Controls.OfType(Of TextBox).First.Lines
         End Function
 
-    End Module
+    End Class
 
 End Namespace

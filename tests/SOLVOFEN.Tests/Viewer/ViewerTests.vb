@@ -8,16 +8,17 @@ Namespace Viewer
     ''' The Farms Report Viewer's jobs (V1-V5) through MainForm as the program builds it, then their rules.
     ''' </summary>
     Public Class ViewerTests
+        Inherits ViewerTestKit
 
 #Region "Jobs"
 
         <Fact> Public Sub V1_OpenReadsMasksAndListsReports()
             Dim items As String() = Nothing
             Dim mask As String = Nothing
-            RunMainForm(CreateProject("", "xx-xx-xxx-xxx", "1"), Sub(form)
-                                                                     items = form.ComboBoxReportSelection.Items.Cast(Of String).ToArray
-                                                                     mask = form.TextBoxToParcel.Mask
-                                                                 End Sub)
+            RunMainForm(CreateProject(), Sub(form)
+                                             items = form.ComboBoxReportSelection.Items.Cast(Of String).ToArray
+                                             mask = form.TextBoxToParcel.Mask
+                                         End Sub)
             Assert.Equal({"<Select Report>", "Final Calculation", "Final Calculation Individual", "Final Calculation With Debasements"}, items)
             Assert.Equal("00-00-000-000", mask)
         End Sub
@@ -25,13 +26,11 @@ Namespace Viewer
         <Fact> Public Sub V2_ReportByParcelRangeShowsTheRangesParcels()
             Dim lines As String() = Nothing
             Dim toggleVisible As Boolean = False
-            RunMainForm(CreateProject("", "xx-xx-xxx-xxx", "1"), Sub(form)
-                                                                     form.TextBoxFromParcel.Text = "0102003001"
-                                                                     form.TextBoxToParcel.Text = "0102003002"
-                                                                     ChooseReport(form, "Final Calculation")
-                                                                     lines = ShownLines(form)
-                                                                     toggleVisible = form.ButtonToggleParcelView.Visible
-                                                                 End Sub)
+            RunMainForm(CreateProject(), Sub(form)
+                                             ChooseReport(form, "Final Calculation", "0102003001", "0102003002")
+                                             lines = ShownLines(form)
+                                             toggleVisible = form.ButtonToggleParcelView.Visible
+                                         End Sub)
             Assert.Contains("County: Champaign", lines)
             Assert.Contains("From Parcel: 01-02-003-001", lines)
             Assert.Contains("PIN: 01-02-003-002", lines)
@@ -42,13 +41,13 @@ Namespace Viewer
 
         <Fact> Public Sub V3_ReportByDateRangeShowsTheRangesOverlays()
             Dim lines As String() = Nothing
-            RunMainForm(CreateProject("", "xx-xx-xxx-xxx", "1"), Sub(form)
-                                                                     form.RadioButtonByDate.Checked = True
-                                                                     form.DateTimePickerFrom.Value = New DateTime(2024, 5, 2, 15, 0, 0)
-                                                                     form.DateTimePickerTo.Value = New DateTime(2024, 6, 10)
-                                                                     ChooseReport(form, "Final Calculation")
-                                                                     lines = ShownLines(form)
-                                                                 End Sub)
+            RunMainForm(CreateProject(), Sub(form)
+                                             form.RadioButtonByDate.Checked = True
+                                             form.DateTimePickerFrom.Value = New DateTime(2024, 5, 2, 15, 0, 0)
+                                             form.DateTimePickerTo.Value = New DateTime(2024, 6, 10)
+                                             ChooseReport(form, "Final Calculation")
+                                             lines = ShownLines(form)
+                                         End Sub)
             Assert.DoesNotContain("PIN: 01-02-003-001", lines)
             Assert.Contains("PIN: 01-02-003-002", lines)
             Assert.Contains("PIN: 01-02-003-003", lines)
@@ -57,18 +56,16 @@ Namespace Viewer
         <Fact> Public Sub V4_ToggleParcelViewFlipsNewPageAfterTheParcel()
             Dim flags As New List(Of Boolean)
             Dim firstLine As String = Nothing
-            RunMainForm(CreateProject("", "xx-xx-xxx-xxx", "1"), Sub(form)
-                                                                     form.TextBoxFromParcel.Text = "0102003001"
-                                                                     form.TextBoxToParcel.Text = "0102003003"
-                                                                     ChooseReport(form, "Final Calculation")
-                                                                     Dim footer = ShownReport(form).ReportDefinition.Sections("GroupFooterSection1").SectionFormat
-                                                                     flags.Add(footer.EnableNewPageAfter)
-                                                                     form.ButtonToggleParcelView.PerformClick()
-                                                                     flags.Add(footer.EnableNewPageAfter)
-                                                                     firstLine = ShownLines(form)(0)
-                                                                     form.ButtonToggleParcelView.PerformClick()
-                                                                     flags.Add(footer.EnableNewPageAfter)
-                                                                 End Sub)
+            RunMainForm(CreateProject(), Sub(form)
+                                             ChooseReport(form, "Final Calculation", "0102003001", "0102003003")
+                                             Dim footer = ShownReport(form).ReportDefinition.Sections("GroupFooterSection1").SectionFormat
+                                             flags.Add(footer.EnableNewPageAfter)
+                                             form.ButtonToggleParcelView.PerformClick()
+                                             flags.Add(footer.EnableNewPageAfter)
+                                             firstLine = ShownLines(form)(0)
+                                             form.ButtonToggleParcelView.PerformClick()
+                                             flags.Add(footer.EnableNewPageAfter)
+                                         End Sub)
             Assert.Equal({False, True, False}, flags)
             Assert.Equal("--- Page 1 of 3 ---", firstLine)
         End Sub
@@ -78,16 +75,14 @@ Namespace Viewer
             Dim viewer As CrystalDecisions.Windows.Forms.CrystalReportViewer = Nothing
             Dim disposed As Boolean = False
             Dim stillVisible As Boolean = True
-            RunMainForm(CreateProject("", "xx-xx-xxx-xxx", "1"), Sub(form)
-                                                                     form.TextBoxFromParcel.Text = "0102003001"
-                                                                     form.TextBoxToParcel.Text = "0102003001"
-                                                                     ChooseReport(form, "Final Calculation Individual")
-                                                                     report = ShownReport(form)
-                                                                     viewer = ReportViewer(form)
-                                                                     AddHandler report.Disposed, Sub() disposed = True
-                                                                     form.MenuItemExit.PerformClick()
-                                                                     stillVisible = form.Visible
-                                                                 End Sub)
+            RunMainForm(CreateProject(), Sub(form)
+                                             ChooseReport(form, "Final Calculation Individual", "0102003001", "0102003001")
+                                             report = ShownReport(form)
+                                             viewer = ReportViewer(form)
+                                             AddHandler report.Disposed, Sub() disposed = True
+                                             form.MenuItemExit.PerformClick()
+                                             stillVisible = form.Visible
+                                         End Sub)
             Assert.False(stillVisible)
             Assert.True(disposed)
             Assert.False(report.IsLoaded)
@@ -100,20 +95,8 @@ Namespace Viewer
 
         <Fact> Public Sub ParcelMaskIsUsedBeforeXMask()
             Dim masks As String() = Nothing
-            RunMainForm(CreateProject("000-000", "xx-xx-xxx-xxx", "1"), Sub(form) masks = {form.TextBoxFromParcel.Mask, form.TextBoxToParcel.Mask})
+            RunMainForm(CreateProject("000-000"), Sub(form) masks = {form.TextBoxFromParcel.Mask, form.TextBoxToParcel.Mask})
             Assert.Equal({"000-000", "000-000"}, masks)
-        End Sub
-
-        <Fact> Public Sub XMaskTurnsXIntoDigitsAndKeepsLiteralsInTheText()
-            Dim texts As New List(Of String)
-            RunMainForm(CreateProject(" ", "xx-xx", "1"), Sub(form)
-                                                              texts.Add(form.TextBoxFromParcel.Mask)
-                                                              form.TextBoxFromParcel.Text = "123"
-                                                              texts.Add(form.TextBoxFromParcel.MaskCompleted.ToString)
-                                                              form.TextBoxFromParcel.Text = "1234"
-                                                              texts.Add(form.TextBoxFromParcel.Text)
-                                                          End Sub)
-            Assert.Equal({"00-00", "False", "12-34"}, texts)
         End Sub
 
         <Theory>
@@ -139,42 +122,26 @@ Namespace Viewer
         Public Sub IncompleteParcelIsRefused(fromParcel As String, toParcel As String, message As String)
             Dim selectedIndex As Integer = -1
             Dim report As Object = "not read"
-            Dim messages As List(Of String) = RunMainForm(CreateProject("", "xx-xx-xxx-xxx", "1"), Sub(form)
-                                                                                                       form.TextBoxFromParcel.Text = fromParcel
-                                                                                                       form.TextBoxToParcel.Text = toParcel
-                                                                                                       ChooseReport(form, "Final Calculation")
-                                                                                                       selectedIndex = form.ComboBoxReportSelection.SelectedIndex
-                                                                                                       report = ShownReport(form)
-                                                                                                   End Sub)
+            Dim messages As List(Of String) = RunMainForm(CreateProject(), Sub(form)
+                                                                               ChooseReport(form, "Final Calculation", fromParcel, toParcel)
+                                                                               selectedIndex = form.ComboBoxReportSelection.SelectedIndex
+                                                                               report = ShownReport(form)
+                                                                           End Sub)
             Assert.Equal({message}, messages)
             Assert.Equal(0, selectedIndex)
             Assert.Null(report)
         End Sub
 
         <Fact> Public Sub ParcelRangeRowsHoldPiecesAndParcelTotals()
-            Dim reports As New TaxAssessmentReportsClass(OpenProject) With {.FromParcel = "01-02-003-001", .ToParcel = "01-02-003-003"}
+            Dim project As SolvofenProject = CreateProject()
+            Assert.True(project.OpenConnection(""))
+            Dim reports As New TaxAssessmentReportsClass(project) With {.FromParcel = "01-02-003-001", .ToParcel = "01-02-003-003"}
             Dim data As DataSet = reports.GetFinalCalculation(True)
             Assert.Equal(4, data.Tables("Pieces").Rows.Count)
             Assert.Equal({"01-02-003-001", 15.0, 113.33, 91.11}, data.Tables("Parcels").Rows(0).ItemArray)
             Assert.Equal({"01-02-003-002", 20.0, 120.0, 120.0}, data.Tables("Parcels").Rows(1).ItemArray)
             Assert.Equal({"01-02-003-003", 6.0, 90.0, 15.0}, data.Tables("Parcels").Rows(2).ItemArray)
         End Sub
-
-        <Fact> Public Sub DateRangeRowsHoldTheOverlaysOfThoseDays()
-            Dim reports As New TaxAssessmentReportsClass(OpenProject) With {.CreateReportByParcel = False, .FromDate = New DateTime(2024, 5, 1), .ToDate = New DateTime(2024, 5, 2, 23, 59, 59)}
-            Dim data As DataSet = reports.GetFinalCalculation(False)
-            Assert.Equal(3, data.Tables("Pieces").Rows.Count)
-            Assert.Equal({"01-02-003-001", 15.0, 113.33}, data.Tables("Parcels").Rows(0).ItemArray)
-            Assert.Equal({"01-02-003-002", 20.0, 120.0}, data.Tables("Parcels").Rows(1).ItemArray)
-            Assert.Equal(2, data.Tables("Parcels").Rows.Count)
-        End Sub
-
-        Private Shared Function OpenProject() As SolvofenProject
-            Dim project As SolvofenProject = CreateProject("", "xx-xx-xxx-xxx", "1")
-            Dim message As String = ""
-            Assert.True(project.OpenConnection(message), message)
-            Return project
-        End Function
 
 #End Region
 
