@@ -10,6 +10,7 @@ Namespace Setup
     ''' Farms Setup's jobs S1-S9, each played as a user plays it on SQLite project databases.
     ''' </summary>
     Public Class FarmsSetupJobTests
+        Implements IDisposable
 
 #Region "Helpers"
 
@@ -52,13 +53,13 @@ Namespace Setup
         End Function
 
         ''' <summary>
-        ''' Picks a value in a combo box cell as the user does; the grid validates it when the
-        ''' current cell moves on (a refused value keeps the cell in edit mode).
+        ''' Picks a value in a combo box cell, or types it in a text cell, as the user does; the grid
+        ''' validates it when the current cell moves on (a refused value keeps the cell in edit mode).
         ''' </summary>
         Friend Shared Sub Pick(grid As DataGridView, rowIndex As Integer, columnIndex As Integer, value As String)
             grid.CurrentCell = grid.Rows(rowIndex).Cells(columnIndex)
             grid.BeginEdit(True)
-            DirectCast(grid.EditingControl, ComboBox).SelectedItem = value
+            If TypeOf grid.EditingControl Is ComboBox Then DirectCast(grid.EditingControl, ComboBox).SelectedItem = value Else grid.EditingControl.Text = value
             Try
                 grid.CurrentCell = Nothing
             Catch ex As InvalidOperationException
@@ -283,7 +284,7 @@ Namespace Setup
         End Sub
 
         <Fact>
-        Public Sub S8_SetupGridEditsDeletesAndSaves()
+        Public Sub S8_SetupGridEditsAddsDeletesAndSaves()
             Dim data As New SetupTestData
             data.Seed(True, data.Layer("Parcels", "Parcels", "PIN", "PIN:PIN"), data.Layer("Soils", "Soils", "MUSYM", "MUSYM:SoilType"))
             Dim project As SolvofenProject = Settings(data)
@@ -297,6 +298,16 @@ Namespace Setup
                                                      f.BindingNavigatorSaveItem.PerformClick()
                                                      SelectRow(f.DataGridViewSetup, f.DataGridViewSetup.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells("VBVariableName").Value) = "OldSetting").Index)
                                                      f.BindingNavigatorDeleteItem.PerformClick()
+                                                     f.BindingNavigatorAddItem.PerformClick()
+                                                     Dim added As Integer = f.DataGridViewSetup.Rows.Count - 1
+                                                     For Each cell As String() In {({"VBVariableName", "NewSetting"}), ({"VBVariableType", "Int32"}), ({"VBVariableValue", "12"})}
+                                                         Pick(f.DataGridViewSetup, added, f.DataGridViewSetup.Columns(cell(0)).Index, cell(1))
+                                                     Next
+                                                     ' Mono's grid shows a committed new row twice (it takes the data view's second
+                                                     ' ItemAdded for it as another row); choosing the component again rebinds the grid.
+                                                     SelectRow(f.DataGridViewSetup, 0)
+                                                     f.ComboBoxComponent.SelectedItem = "All"
+                                                     f.ComboBoxComponent.SelectedItem = "Overlay"
                                                      f.BindingNavigatorSaveItem.PerformClick()
                                                      f.ButtonCancel.PerformClick()
                                                  End Sub)
@@ -306,6 +317,7 @@ Namespace Setup
             With Settings(data).SetupTable
                 Assert.Equal("PARCELID", .SelectVariableValue("FARMS", "Any", "Overlay", "ParcelLayerPinField"))
                 Assert.Equal("", .SelectVariableValue("FARMS", "Any", "Overlay", "OldSetting"))
+                Assert.Equal("12", .SelectVariableValue("FARMS", "Any", "Overlay", "NewSetting"))
             End With
         End Sub
 
@@ -332,6 +344,13 @@ Namespace Setup
                 Assert.StartsWith("FARMS: ", driver.Messages(0))
                 Assert.Equal("Confirm Change Projects: Are you sure you want to change projects?", driver.Messages(1))
             End Using
+        End Sub
+
+        ''' <summary>
+        ''' Removes the files the test made.
+        ''' </summary>
+        Public Sub Dispose() Implements IDisposable.Dispose
+            SetupTestData.RemoveFolders()
         End Sub
 
     End Class

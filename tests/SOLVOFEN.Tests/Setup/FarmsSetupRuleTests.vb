@@ -1,4 +1,6 @@
 Imports SOLVOFEN.Farms.Setup
+Imports SOLVOFEN.solvofenSystem
+Imports SOLVOFEN.solvofenSystem.Net
 Imports SOLVOFEN.AO.Framework.Farms
 
 Namespace Setup
@@ -8,6 +10,7 @@ Namespace Setup
     ''' on, and checks the message the user is shown.
     ''' </summary>
     Public Class FarmsSetupRuleTests
+        Implements IDisposable
 
         ''' <summary>
         ''' Runs the wizard on the seeded project, plays the steps on it, cancels, and returns the
@@ -61,6 +64,27 @@ Namespace Setup
         End Sub
 
         <Fact>
+        Public Sub IdentitiesRefuseDuplicatesAndKeepTheStandardOnes()
+            Dim renamable As Boolean = True
+            Dim shown = Messages(Seeded(), Sub(f)
+                                               FarmsSetupJobTests.NextTo(f, 2)
+                                               Dim grid As DataGridView = f.DataGridViewPbaIdentities
+                                               grid.CurrentCell = grid.Rows(0).Cells(0)
+                                               renamable = grid.BeginEdit(True)
+                                               ' Mono's Delete key removes rows without raising UserDeletingRow; it is raised here
+                                               ' as the Delete key raises it on .NET.
+                                               GetType(DataGridView).GetMethod("OnUserDeletingRow", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, {New DataGridViewRowCancelEventArgs(grid.Rows(1))})
+                                               FarmsSetupJobTests.Pick(grid, 1, 1, "PIN")
+                                               grid.CancelEdit()
+                                               FarmsSetupJobTests.Pick(grid, grid.NewRowIndex, 0, "acreage")
+                                           End Sub)
+            Assert.False(renamable)
+            Assert.Equal({"Standard: Unable to delete this identity, because this is a standard identity.",
+                          "Duplicate: The " & SolvofenProductInformation.GetProductName(SolvofenProductCode.ESRI_GIS) & " column has already been mapped to a FARMS identity.",
+                          "Duplicate: FARMS identity already exists."}, shown)
+        End Sub
+
+        <Fact>
         Public Sub OverlayLayersNeedTwoUniqueClassesWithLabelFields()
             Dim missingLabel = Messages(Seeded({"Parcels", "Parcels", "PIN"}, {"Soils", "Soils", ""}), Sub(f) FarmsSetupJobTests.NextTo(f, 4))
             Dim duplicate = Messages(Seeded({"Parcels", "Parcels", "PIN"}, {"Soils", "Parcels", "PIN"}), Sub(f) FarmsSetupJobTests.NextTo(f, 4))
@@ -79,12 +103,19 @@ Namespace Setup
         <Fact>
         Public Sub FieldMappingChecksTypesLengthsAndCompleteness()
             Dim layers As String()() = {New String() {"Parcels", "Parcels", "PIN", "PIN:PIN"}, New String() {"Soils", "Soils", "MUSYM", "PI", "SURVEYED"}, New String() {"Landuse", "Landuse", "LANDUSE", "LANDUSE"}}
-            Dim mapping As Func(Of Integer, String, List(Of String)) =
-                Function(rowIndex, column) Messages(Seeded(layers), Sub(f)
-                                                                        FarmsSetupJobTests.NextTo(f, 4)
-                                                                        FarmsSetupJobTests.Pick(f.DataGridViewFieldMapping, rowIndex, 2, column)
-                                                                    End Sub)
-            Assert.Equal({"Data Type Mismatch: Unable to set the column because the data types do not match."}, mapping(1, "OverlayDate"))
+            Dim mapping As Func(Of String, String, List(Of String)) =
+                Function(field, column)
+                    Dim data As SetupTestData = Seeded(layers)
+                    ' An Overlay table made before, with a soil type column too short for a date.
+                    SetupTestData.Execute(data.FarmsFile, "CREATE TABLE Overlay (PIN VARCHAR(50), SoilType VARCHAR(8), ProductivityIndex FLOAT, Landuse VARCHAR(50), Acres FLOAT, OverlayDate DATETIME)")
+                    Return Messages(data, Sub(f)
+                                              FarmsSetupJobTests.NextTo(f, 4)
+                                              FarmsSetupJobTests.Pick(f.DataGridViewFieldMapping, f.DataGridViewFieldMapping.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(1).Value) = field).Index, 2, column)
+                                          End Sub)
+                End Function
+            Assert.Equal({"Data Type Mismatch: Unable to set the column because the data types do not match."}, mapping("PIN", "OverlayDate"))
+            Assert.Equal({"Data Type Mismatch: Unable to set the column because the data types do not match."}, mapping("SURVEYED", "Acres"))
+            Assert.Equal({"Length: Unable to set the column because the target length cannot accept the source data."}, mapping("SURVEYED", "SoilType"))
             Assert.Equal({"Fields Mapped: All overlay fields must be mapped to the target overlay results table."}, Messages(Seeded(layers), Sub(f) FarmsSetupJobTests.NextTo(f, 5)))
         End Sub
 
@@ -104,6 +135,13 @@ Namespace Setup
                                  End Sub)
             Assert.Equal("FARMS Settings: The column, VBVariableValue, requires a value to save.", shown(0))
             Assert.StartsWith("FARMS: ", shown(1))
+        End Sub
+
+        ''' <summary>
+        ''' Removes the files the test made.
+        ''' </summary>
+        Public Sub Dispose() Implements IDisposable.Dispose
+            SetupTestData.RemoveFolders()
         End Sub
 
     End Class

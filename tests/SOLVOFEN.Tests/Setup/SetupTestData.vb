@@ -15,6 +15,9 @@ Namespace Setup
     ''' </summary>
     Friend Class SetupTestData
 
+        ''' <summary>The folders made since the last RemoveFolders.</summary>
+        Private Shared ReadOnly _folders As New List(Of String)
+
         Friend ReadOnly Property Folder As String
         Friend ReadOnly Property FarmsFile As String
         Friend ReadOnly Property PbaFile As String
@@ -23,6 +26,7 @@ Namespace Setup
         Friend Sub New()
             Folder = Path.Combine(Path.GetTempPath, "FarmsSetupTest_" & Guid.NewGuid.ToString("N"))
             Directory.CreateDirectory(Folder)
+            _folders.Add(Folder)
             FarmsFile = Path.Combine(Folder, "farms.db")
             PbaFile = Path.Combine(Folder, "pba.db")
             GeodatabaseFile = Path.Combine(Folder, "overlay.db")
@@ -33,6 +37,16 @@ Namespace Setup
                     "CREATE TABLE Soils (OBJECTID INTEGER PRIMARY KEY, SHAPE POLYGON, MUSYM VARCHAR(10), PI DOUBLE, SURVEYED DATE)",
                     "CREATE TABLE Landuse (OBJECTID INTEGER PRIMARY KEY, SHAPE POLYGON, LANDUSE VARCHAR(200))",
                     "CREATE TABLE Wells (OBJECTID INTEGER PRIMARY KEY, SHAPE POINT, NAME VARCHAR(20))")
+        End Sub
+
+        ''' <summary>
+        ''' Deletes the folders made since the last call; the test classes call it on Dispose.
+        ''' </summary>
+        Friend Shared Sub RemoveFolders()
+            For Each made As String In _folders
+                If Directory.Exists(made) Then Directory.Delete(made, True)
+            Next
+            _folders.Clear()
         End Sub
 
         ''' <summary>
