@@ -20,6 +20,7 @@ Namespace ESRI.ArcGIS.Geometry
         esriGeometryRing = 11
         esriGeometryLine = 13
         esriGeometryCircularArc = 14
+        esriGeometryBag = 17
     End Enum
 
     ''' <summary>Topological dimension of a geometry.</summary>

@@ -999,4 +999,58 @@ Namespace ESRI.ArcGIS.Geometry
     End Class
 #End Region
 
+#Region "Geometry bag"
+    ''' <summary>A collection of whole geometries of any kind, each kept as added.</summary>
+    Public Class GeometryBagClass
+        Inherits GeometryBase
+        Implements IGeometryCollection
+
+        Private ReadOnly _geometries As New List(Of IGeometry)
+
+        Public Sub New()
+            MyBase.New(esriGeometryType.esriGeometryBag, esriGeometryDimension.esriGeometryNoDimension)
+        End Sub
+
+        Public ReadOnly Property GeometryCount As Integer Implements IGeometryCollection.GeometryCount
+            Get
+                Return _geometries.Count
+            End Get
+        End Property
+
+        Public ReadOnly Property Geometry(index As Integer) As IGeometry Implements IGeometryCollection.Geometry
+            Get
+                Return _geometries(index)
+            End Get
+        End Property
+
+        Public Sub AddGeometry(inGeometry As IGeometry, Optional ByRef before As Object = Nothing, Optional ByRef after As Object = Nothing) Implements IGeometryCollection.AddGeometry
+            InsertAt(_geometries, inGeometry, before, after)
+        End Sub
+
+        ''' <summary>The union of the members' envelopes.</summary>
+        Public Overrides ReadOnly Property Envelope As IEnvelope
+            Get
+                Dim bounds As New EnvelopeClass
+                For Each member As IGeometry In _geometries
+                    bounds.Union(member.Envelope)
+                Next
+                bounds.SpatialReference = SpatialReference
+                Return bounds
+            End Get
+        End Property
+
+        Public Overrides ReadOnly Property IsEmpty As Boolean
+            Get
+                Return _geometries.TrueForAll(Function(member) member.IsEmpty)
+            End Get
+        End Property
+
+        Friend Overrides Sub Snap(resolution As Double)
+            For Each member As GeometryBase In _geometries
+                If Not member.IsEmpty Then member.Snap(resolution)
+            Next
+        End Sub
+    End Class
+#End Region
+
 End Namespace

@@ -106,6 +106,25 @@ Namespace AOHost
             Assert.Null(editing.CreateFeatures(lines, DirectCast(PolylineOf(0, 0, 1, 1), IGeometryCollection)))
         End Sub
 
+        <Fact>
+        Public Sub EditingStoresTheBagsGeometriesOfTheClassShapeTypeInTheEditOperation()
+            Dim bag As IGeometryCollection = New GeometryBagClass
+            bag.AddGeometry(SolvofenGeometry.PolylineToPolygon(SolvofenGeometry.ConstructCircle(Pt(20, 20), 2)))
+            bag.AddGeometry(PolylineOf(0, 0, 5, 5))
+            bag.AddGeometry(SolvofenGeometry.PolylineToPolygon(SolvofenGeometry.ConstructCircle(Pt(30, 20), 2)))
+            Me.Editor.StartEditing(DirectCast(Me.Workspace, IWorkspace))
+            Me.Editor.StartOperation()
+
+            Dim created As ESRI.ArcGIS.esriSystem.ISet = New SolvofenArcEditing(Me.Editor).CreateFeatures(Me.Parcels.FeatureClass, bag)
+            Me.Editor.StopOperation("Create")
+            Me.Editor.StopEditing(True)
+
+            Assert.Equal(2, created.Count)
+            Dim stored As IFeature = DirectCast(created.Next(), IFeature)
+            Assert.Equal(18, stored.Shape.Envelope.XMin, 6)
+            Assert.Equal(3, Me.Open().OpenTable("Parcels").RowCount(Nothing))
+        End Sub
+
 #End Region
 
 #Region "A9 SolvofenCogo"

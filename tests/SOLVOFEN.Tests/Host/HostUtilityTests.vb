@@ -20,6 +20,37 @@ Namespace AOHost
             End Get
         End Property
 
+#Region "A5 SolvofenGeometry"
+
+        <Fact>
+        Public Sub GeometryScalesTheToleranceWithTheScaleControlAndReadsTheClassDefinitionAndDomain()
+            Assert.Equal(-1.0, SolvofenGeometry.AdjustSearchTolerance(Nothing))
+            Me.Document.SearchTolerance = 4
+            Me.Map.MapScale = 2000
+            DirectCast(Me.Application.Display.DisplayTransformation, DisplayTransformationClass).ScaleRatio = 500
+            Dim scaleControl As New CountingCommand
+            CommandBars.RegisterCommand("esriArcMapUI.ScaleControl", scaleControl)
+            Assert.Equal(1.0, SolvofenGeometry.AdjustSearchTolerance(Me.Application))
+            scaleControl.IsEnabled = False
+            Assert.Equal(4.0, SolvofenGeometry.AdjustSearchTolerance(Me.Application))
+
+            ' The definition comes back with or without Z.
+            Me.Execute("CREATE TABLE Terrain (OBJECTID INTEGER PRIMARY KEY, Shape POLYGON Z)")
+            Assert.False(SolvofenGeometry.CheckZGeometryDef(Me.Parcels.FeatureClass).HasZ)
+            Assert.True(SolvofenGeometry.CheckZGeometryDef(Me.Open().OpenFeatureClass("Terrain")).HasZ)
+
+            Dim domain As New ProjectedCoordinateSystemClass("NAD_1983_UTM_Zone_15N", New LinearUnitClass("Meter"))
+            domain.SetDomain(0, 1000, 0, 1000)
+            DirectCast(Me.Parcels.FeatureClass, FeatureClass).SpatialReference = domain
+            Dim sketch As IEnvelope2 = New EnvelopeClass
+            sketch.PutCoords(10, 10, 1000, 500)
+            Assert.True(SolvofenGeometry.IsSketchWithinSpatialRef(sketch, Me.Parcels.FeatureClass))
+            sketch.PutCoords(-1, 10, 500, 500)
+            Assert.False(SolvofenGeometry.IsSketchWithinSpatialRef(sketch, Me.Parcels.FeatureClass))
+        End Sub
+
+#End Region
+
 #Region "A14 SolvofenUtility"
 
         <Fact>
