@@ -246,9 +246,8 @@ Public NotInheritable Class SolvofenGeometry
 
         'Create a ring.
         Dim pathColl As ISegmentCollection = CType(inPolyline, ISegmentCollection)
-        Dim path As ISegment = pathColl.Segment(0)
         Dim ring As ISegmentCollection = New RingClass
-        ring.AddSegment(path, System.Reflection.Missing.Value, System.Reflection.Missing.Value)
+        ring.AddSegmentCollection(pathColl)
 
         'Add the ring to a temporary geometry collection.
         Dim geomColl As IGeometryCollection = New PolygonClass

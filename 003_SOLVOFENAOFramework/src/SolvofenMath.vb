@@ -64,6 +64,7 @@ Public NotInheritable Class SolvofenMath
         If TypeOf inSpatialReference Is IGeographicCoordinateSystem2 Then
             Dim geoCoordSys As IGeographicCoordinateSystem2 = CType(inSpatialReference, IGeographicCoordinateSystem2)
             Dim angularUnit As IAngularUnit = geoCoordSys.CoordinateUnit
+            coordUnitName = angularUnit.Name
         ElseIf TypeOf inSpatialReference Is IProjectedCoordinateSystem5 Then
             'Obtain the coordinate system's linear unit.
             Dim projCoordSys As IProjectedCoordinateSystem5 = CType(inSpatialReference, IProjectedCoordinateSystem5)

@@ -19,9 +19,6 @@ Namespace ESRI.ArcGIS.Geodatabase
         Private _subtypes As New List(Of KeyValuePair(Of Integer, String))
         Private _defaultSubtypeCode As Integer = 0
 
-        ''' <summary>The class extension (an annotation class extension, say) a caller gives the class.</summary>
-        Public Property ClassExtension() As Object = Nothing
-
         Friend Sub New(ByVal workspace As Workspace, ByVal name As String)
             MyBase.New(name, workspace)
             Dim columns As List(Of Object()) = workspace.Columns(name)
@@ -70,7 +67,13 @@ Namespace ESRI.ArcGIS.Geodatabase
 
         ''' <summary>Rows matching the filter's where clause (and geometry), optionally only the given OIDs, by OID.</summary>
         Friend Function ReadRows(ByVal filter As IQueryFilter, ByVal oids As ICollection(Of Integer)) As List(Of Row)
-            Dim sql As String = "SELECT " & OidExpression & ", * FROM " & SqlQuote(_name)
+            ' Shapes are read as text: the provider reads "5 5" in a column declared POINT (it holds "INT") as 5.
+            Dim columns As New List(Of String)
+            For i As Integer = 0 To _fields.FieldCount - 1
+                Dim column As String = SqlQuote(_fields.Field(i).Name)
+                columns.Add(If(_fields.Field(i).Type = esriFieldType.esriFieldTypeGeometry, "CAST(" & column & " AS TEXT)", column))
+            Next
+            Dim sql As String = "SELECT " & OidExpression & ", " & String.Join(", ", columns.ToArray) & " FROM " & SqlQuote(_name)
             Dim where As String = If(filter Is Nothing, "", filter.WhereClause)
             If Not String.IsNullOrEmpty(where) AndAlso where.Trim <> "" Then sql &= " WHERE " & where
             sql &= " ORDER BY " & OidExpression
@@ -159,9 +162,10 @@ Namespace ESRI.ArcGIS.Geodatabase
             End Get
         End Property
 
-        Public ReadOnly Property Extension() As Object Implements IClass.Extension
+        ''' <summary>A table has no class extension; an annotation class has its annotation class extension.</summary>
+        Public Overridable ReadOnly Property Extension() As Object Implements IClass.Extension
             Get
-                Return ClassExtension
+                Return Nothing
             End Get
         End Property
 
@@ -250,9 +254,8 @@ Namespace ESRI.ArcGIS.Geodatabase
 
         ''' <summary>The class's spatial reference, as a caller sets it (the file holds none).</summary>
         Public Property SpatialReference() As ESRI.ArcGIS.Geometry.ISpatialReference Implements IGeoDataset.SpatialReference
-        ''' <summary>What CreateAnnotationClass was given.</summary>
+        ''' <summary>The annotation classes and symbols CreateAnnotationClass was given.</summary>
         Public Property AnnoProperties() As Object = Nothing
-        Public Property ReferenceScale() As Object = Nothing
         Public Property SymbolCollection() As Object = Nothing
 
         Friend Sub New(ByVal workspace As Workspace, ByVal name As String)
@@ -267,6 +270,13 @@ Namespace ESRI.ArcGIS.Geodatabase
                 End If
             Next
         End Sub
+
+        Public Overrides ReadOnly Property Extension() As Object
+            Get
+                If _featureType = esriFeatureType.esriFTAnnotation Then Return New AnnotationClassExtension(Me)
+                Return Nothing
+            End Get
+        End Property
 
         Friend Overrides Function NewRow(ByVal oid As Integer, ByVal values As Object()) As Row
             Return New Feature(Me, oid, values)
@@ -323,6 +333,54 @@ Namespace ESRI.ArcGIS.Geodatabase
             If _oidIndex >= 0 Then values(_oidIndex) = oid
             Return New Feature(Me, oid, values)
         End Function
+    End Class
+
+    ''' <summary>
+    ''' The annotation class extension of an annotation class: the symbols and annotation classes CreateAnnotationClass
+    ''' was given (an empty symbol collection for none), the reference scale and units the file holds in
+    ''' GDB_AnnotationClasses (0 and unknown units for none).
+    ''' </summary>
+    Public Class AnnotationClassExtension
+        Implements ESRI.ArcGIS.Carto.IAnnotationClassExtension
+
+        Private _class As FeatureClass
+        Private _referenceScale As Double = 0
+        Private _units As ESRI.ArcGIS.esriSystem.esriUnits = ESRI.ArcGIS.esriSystem.esriUnits.esriUnknownUnits
+
+        Friend Sub New(ByVal featureClass As FeatureClass)
+            _class = featureClass
+            If _class._workspace.TableExists("GDB_AnnotationClasses") Then
+                For Each row As Object() In _class._workspace.ReadRows("SELECT ReferenceScale, Units FROM GDB_AnnotationClasses WHERE upper(ClassName) = upper(@p0)", _class._name)
+                    _referenceScale = Convert.ToDouble(row(0))
+                    _units = CType(Convert.ToInt32(row(1)), ESRI.ArcGIS.esriSystem.esriUnits)
+                Next
+            End If
+        End Sub
+
+        Public ReadOnly Property SymbolCollection() As ESRI.ArcGIS.Display.ISymbolCollection Implements ESRI.ArcGIS.Carto.IAnnotationClassExtension.SymbolCollection
+            Get
+                If _class.SymbolCollection Is Nothing Then _class.SymbolCollection = New ESRI.ArcGIS.Display.SymbolCollectionClass
+                Return CType(_class.SymbolCollection, ESRI.ArcGIS.Display.ISymbolCollection)
+            End Get
+        End Property
+
+        Public ReadOnly Property ReferenceScale() As Double Implements ESRI.ArcGIS.Carto.IAnnotationClassExtension.ReferenceScale
+            Get
+                Return _referenceScale
+            End Get
+        End Property
+
+        Public ReadOnly Property ReferenceScaleUnits() As ESRI.ArcGIS.esriSystem.esriUnits Implements ESRI.ArcGIS.Carto.IAnnotationClassExtension.ReferenceScaleUnits
+            Get
+                Return _units
+            End Get
+        End Property
+
+        Public ReadOnly Property AnnoProperties() As ESRI.ArcGIS.Carto.IAnnotateLayerPropertiesCollection Implements ESRI.ArcGIS.Carto.IAnnotationClassExtension.AnnoProperties
+            Get
+                Return TryCast(_class.AnnoProperties, ESRI.ArcGIS.Carto.IAnnotateLayerPropertiesCollection)
+            End Get
+        End Property
     End Class
 #End Region
 

@@ -15,6 +15,7 @@
 '       GDB_FieldDomains(TableName, FieldName, DomainName, SubtypeCode)   SubtypeCode NULL: the field's domain
 '       GDB_Subtypes(TableName, SubtypeField, SubtypeCode, SubtypeName, IsDefault)
 '       GDB_Versions(VersionName, Owner, Access)           Access PUBLIC, PROTECTED or PRIVATE (or 2, 1, 0)
+'       GDB_AnnotationClasses(ClassName, ReferenceScale, Units)   an annotation class's reference scale (esriUnits)
 
 Imports System.Collections.Generic
 Imports System.Data.Common
@@ -270,7 +271,7 @@ Namespace ESRI.ArcGIS.Geodatabase
 #Region "IFeatureWorkspaceAnno"
         ''' <summary>
         ''' Creates a table with the given fields (the shape field declared ANNOTATION), records it in the
-        ''' feature dataset and keeps the annotation properties, reference scale and symbols on the new class.
+        ''' feature dataset and stores the reference scale and keeps the annotation properties and symbols on the new class.
         ''' </summary>
         Public Function CreateAnnotationClass(ByVal name As String, ByVal fields As IFields, ByVal CLSID As ESRI.ArcGIS.esriSystem.UID, ByVal EXTCLSID As ESRI.ArcGIS.esriSystem.UID, ByVal shapeFieldName As String, ByVal configKeyword As String, ByVal dstFeatureDataset As IFeatureDataset, ByVal srcFeatureClass As IFeatureClass, ByVal annoProperties As Object, ByVal referenceScale As Object, ByVal symbolCollection As Object, ByVal autoCreate As Boolean) As IFeatureClass Implements IFeatureWorkspaceAnno.CreateAnnotationClass
             If FindTableName(name) IsNot Nothing Then Throw New COMException("The table '" & name & "' already exists.")
@@ -290,9 +291,13 @@ Namespace ESRI.ArcGIS.Geodatabase
                 Execute("CREATE TABLE IF NOT EXISTS GDB_FeatureDatasets (DatasetName TEXT, ClassName TEXT)")
                 Execute("INSERT INTO GDB_FeatureDatasets (DatasetName, ClassName) VALUES (@p0, @p1)", dstFeatureDataset.Name, name)
             End If
+            Dim scale As ESRI.ArcGIS.Carto.IGraphicsLayerScale = TryCast(referenceScale, ESRI.ArcGIS.Carto.IGraphicsLayerScale)
+            If scale IsNot Nothing Then
+                Execute("CREATE TABLE IF NOT EXISTS GDB_AnnotationClasses (ClassName TEXT, ReferenceScale REAL, Units INTEGER)")
+                Execute("INSERT INTO GDB_AnnotationClasses (ClassName, ReferenceScale, Units) VALUES (@p0, @p1, @p2)", name, scale.ReferenceScale, CInt(scale.Units))
+            End If
             Dim result As FeatureClass = CType(OpenFeatureClass(name), FeatureClass)
             result.AnnoProperties = annoProperties
-            result.ReferenceScale = referenceScale
             result.SymbolCollection = symbolCollection
             Return result
         End Function

@@ -70,30 +70,24 @@ Namespace AOGeodatabase
             Assert.False(DirectCast(Open().OpenTable("Wells"), ISubtypes).HasSubtype)
         End Sub
 
-        ''' <summary>The annotation extension ArcMap gives an annotation class: symbols and reference scale.</summary>
-        Private Class AnnotationExtension
-            Implements ESRI.ArcGIS.Carto.IAnnotationClassExtension
-
-            Public ReadOnly Property SymbolCollection As ESRI.ArcGIS.Display.ISymbolCollection = New ESRI.ArcGIS.Display.SymbolCollectionClass Implements ESRI.ArcGIS.Carto.IAnnotationClassExtension.SymbolCollection
-            Public ReadOnly Property ReferenceScale As Double = 1200 Implements ESRI.ArcGIS.Carto.IAnnotationClassExtension.ReferenceScale
-            Public ReadOnly Property ReferenceScaleUnits As ESRI.ArcGIS.esriSystem.esriUnits = ESRI.ArcGIS.esriSystem.esriUnits.esriFeet Implements ESRI.ArcGIS.Carto.IAnnotationClassExtension.ReferenceScaleUnits
-            Public ReadOnly Property AnnoProperties As ESRI.ArcGIS.Carto.IAnnotateLayerPropertiesCollection = Nothing Implements ESRI.ArcGIS.Carto.IAnnotationClassExtension.AnnoProperties
-        End Class
-
         <Fact>
         Public Sub ExportAnnotationSchemaCreatesAnEmptyAnnotationClassInTheTargetDataset()
             Execute("CREATE TABLE ParcelAnno (OBJECTID INTEGER PRIMARY KEY, TextString VARCHAR(80), AnnotationClassID INTEGER, Shape ANNOTATION)",
-                          "INSERT INTO ParcelAnno VALUES (1, 'A-1', 0, '1 1, 4 1, 4 2, 1 2')")
+                          "INSERT INTO ParcelAnno VALUES (1, 'A-1', 0, '1 1, 4 1, 4 2, 1 2')",
+                          "CREATE TABLE GDB_AnnotationClasses (ClassName TEXT, ReferenceScale REAL, Units INTEGER)",
+                          "INSERT INTO GDB_AnnotationClasses VALUES ('ParcelAnno', 1200, 3)")
             Dim featureWorkspace As IFeatureWorkspace = Open()
             Dim source As IFeatureClass = featureWorkspace.OpenFeatureClass("ParcelAnno")
-            CType(source, FeatureClass).ClassExtension = New AnnotationExtension
 
             Dim target As IFeatureClass = SolvofenSchema.ExportAnnotationSchema(source, featureWorkspace.OpenFeatureDataset("Transport"), "RoadAnno")
 
             Assert.Equal(esriFeatureType.esriFTAnnotation, target.FeatureType)
             Assert.Equal(New String() {"OBJECTID", "TextString", "AnnotationClassID", "Shape"}, Enumerable.Range(0, target.Fields.FieldCount).Select(Function(i) target.Fields.Field(i).Name).ToArray)
             Assert.Equal(0, DirectCast(target, ITable).RowCount(Nothing))
-            Assert.Equal(1200.0, CType(CType(target, FeatureClass).ReferenceScale, ESRI.ArcGIS.Carto.IGraphicsLayerScale).ReferenceScale)
+            ' The reference scale and its units are stored with the new class.
+            Dim extension As ESRI.ArcGIS.Carto.IAnnotationClassExtension = CType(Open().OpenFeatureClass("RoadAnno").Extension, ESRI.ArcGIS.Carto.IAnnotationClassExtension)
+            Assert.Equal(1200.0, extension.ReferenceScale)
+            Assert.Equal(ESRI.ArcGIS.esriSystem.esriUnits.esriFeet, extension.ReferenceScaleUnits)
             ' The new class is inside the feature dataset.
             Dim transport As IDatasetName = DirectCast(featureWorkspace, IWorkspace).DatasetNames(esriDatasetType.esriDTFeatureDataset).Next
             Dim subsets As IEnumDatasetName = transport.SubsetNames

@@ -80,6 +80,11 @@ Namespace AOGeometry
             Dim filled As IPolygon4 = SolvofenGeometry.PolylineToPolygon(boundary, 0)
             Assert.Equal(40, filled.Length)
             Assert.Equal(10, filled.Envelope.XMax)
+            ' Without a tolerance the whole closed line becomes the one ring.
+            Dim ring As IPolygon4 = SolvofenGeometry.PolylineToPolygon(boundary)
+            Assert.Equal(1, CType(ring, IGeometryCollection).GeometryCount)
+            Assert.Equal(4, CType(ring, ISegmentCollection).SegmentCount)
+            Assert.Equal(40, ring.Length)
 
             ' A circle line becomes a disc and the disc's boundary the circle again.
             Dim disc As IPolygon4 = SolvofenGeometry.PolylineToPolygon(SolvofenGeometry.ConstructCircle(Pt(0, 0), 2))

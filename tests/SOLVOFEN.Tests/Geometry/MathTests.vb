@@ -28,12 +28,14 @@ Namespace AOGeometry
         End Sub
 
         <Fact>
-        Public Sub UnitsLabelComesFromTheProjectedUnitName()
+        Public Sub UnitsLabelComesFromTheCoordinateSystemsUnitName()
             Assert.Equal("Feet", SolvofenMath.SetUnitsLabel(New ProjectedCoordinateSystemClass("StatePlane", New LinearUnitClass("Foot_US"))))
             Assert.Equal("Meters", SolvofenMath.SetUnitsLabel(New ProjectedCoordinateSystemClass("UTM", New LinearUnitClass("Meter"))))
             Assert.Equal("Nautical Miles", SolvofenMath.SetUnitsLabel(New ProjectedCoordinateSystemClass("Sea", New LinearUnitClass("Nautical_Mile"))))
-            ' A geographic system gives no linear unit name, so its label is the unknown one.
-            Assert.Equal("Unknown Units", SolvofenMath.SetUnitsLabel(New GeographicCoordinateSystemClass("GCS_WGS_1984", New AngularUnitClass("Degree"))))
+            ' A geographic system's label comes from its angular unit; radians keep the unit's name.
+            Assert.Equal("Decimal Degrees", SolvofenMath.SetUnitsLabel(New GeographicCoordinateSystemClass("GCS_WGS_1984", New AngularUnitClass("Degrees"))))
+            Assert.Equal("Radians", SolvofenMath.SetUnitsLabel(New GeographicCoordinateSystemClass("GCS_Radian", New AngularUnitClass("Radians"))))
+            Assert.Equal("Unknown Units", SolvofenMath.SetUnitsLabel(New GeographicCoordinateSystemClass("GCS_Grad", New AngularUnitClass("Grad"))))
             Assert.Equal("", SolvofenMath.SetUnitsLabel(Nothing))
         End Sub
 

@@ -71,13 +71,14 @@ Namespace AOHost
             Me.Application.AddExtension(_extension)
             Me.SelectFeature(Me.Parcels, 1)
             Me.SelectFeature(Me.Anno, 1)
+            Me.SelectFeature(Me.Points, 1)
 
             Assert.Throws(Of ArgumentException)(Sub() Me.Map.FireSelectionChanged())
 
             Assert.Equal(1, _extension.SelectionCount(esriGeometryType.esriGeometryPolygon))
             Assert.Equal(1, _extension.SelectionCount(esriGeometryType.esriGeometryAny, esriFeatureType.esriFTAnnotation))
-            Assert.Equal(0, _extension.SelectionCount(esriGeometryType.esriGeometryPoint))
-            Assert.Equal(2, _extension.SelectionCount(esriGeometryType.esriGeometryAny))
+            Assert.Equal(1, _extension.SelectionCount(esriGeometryType.esriGeometryPoint))
+            Assert.Equal(3, _extension.SelectionCount(esriGeometryType.esriGeometryAny))
         End Sub
 
         <Fact>

@@ -169,17 +169,22 @@ Namespace AOHost
             snapping.Initialize(Me.Application)
             Dim near As IPoint = Pt(99, 1)
             Dim far As IPoint = Pt(50, 50)
+            Dim nearWell As IPoint = Pt(6, 4)
 
             snapping.GetSnapLocation(near)
             snapping.GetSnapLocation(far)
+            snapping.GetSnapLocation(nearWell)
 
             Assert.Equal(100, near.X)
             Assert.Equal(0, near.Y)
             Assert.Equal(50, far.X)
+            ' The stored point of the point layer is a vertex too.
+            Assert.Equal(5, nearWell.X)
+            Assert.Equal(5, nearWell.Y)
             Dim display As AppDisplayClass = DirectCast(Me.Application.Display, AppDisplayClass)
-            Assert.Single(display.Drawings)
+            Assert.Equal(2, display.Drawings.Count)
             snapping.Refresh(0)
-            Assert.Single(display.Drawings)
+            Assert.Equal(2, display.Drawings.Count)
 
             snapping.Uninitialize()
             Dim after As IPoint = Pt(99, 1)
