@@ -72,13 +72,9 @@ Public Class TaxAssessmentReportsClass
         Using command As DbCommand = _project.DBConnection.CreateCommand
             Dim whereClause As String = Nothing
             If CreateReportByParcel Then
-                whereClause = String.Concat(PinColumn, " >= @FromValue AND ", PinColumn, " <= @ToValue")
-                AddParameter(command, "@FromValue", FromParcel)
-                AddParameter(command, "@ToValue", ToParcel)
+                whereClause = String.Concat(PinColumn, " >= ", _project.AddParameter(command, "FromValue", FromParcel), " AND ", PinColumn, " <= ", _project.AddParameter(command, "ToValue", ToParcel))
             Else
-                whereClause = String.Concat(OverlayDateColumn, " >= @FromValue AND ", OverlayDateColumn, " <= @ToValue")
-                AddParameter(command, "@FromValue", FromDate)
-                AddParameter(command, "@ToValue", ToDate)
+                whereClause = String.Concat(OverlayDateColumn, " >= ", _project.AddParameter(command, "FromValue", FromDate), " AND ", OverlayDateColumn, " <= ", _project.AddParameter(command, "ToValue", ToDate))
             End If
             command.CommandText = String.Concat("SELECT ", String.Join(", ", {PinColumn, SoilTypeColumn, ProductivityIndexColumn, LandUseColumn, AcresColumn, OverlayDateColumn}),
                                                " FROM ", tableName, " WHERE ", whereClause, " ORDER BY ", PinColumn, ", ", SoilTypeColumn)
@@ -104,8 +100,9 @@ Public Class TaxAssessmentReportsClass
             parcel(AcresColumn) = CDbl(parcel(AcresColumn)) + acres
             parcel("WeightedPI") = CDbl(parcel("WeightedPI")) + acres * CDbl(piece(ProductivityIndexColumn))
             If withDebasements Then
-                piece("LandUseFactor") = Math.Round(LandUseFactor(Convert.ToString(piece(LandUseColumn))), 4)
-                piece("DebasedPI") = Math.Round(CDbl(piece(ProductivityIndexColumn)) * CDbl(piece("LandUseFactor")), 2)
+                Dim factor As Double = LandUseFactor(Convert.ToString(piece(LandUseColumn)))
+                piece("LandUseFactor") = Math.Round(factor, 4)
+                piece("DebasedPI") = Math.Round(CDbl(piece(ProductivityIndexColumn)) * factor, 2)
                 parcel("DebasedPI") = CDbl(parcel("DebasedPI")) + acres * CDbl(piece("DebasedPI"))
             End If
         Next
@@ -136,12 +133,5 @@ Public Class TaxAssessmentReportsClass
                 Return 1
         End Select
     End Function
-
-    Private Shared Sub AddParameter(command As DbCommand, name As String, value As Object)
-        Dim parameter As DbParameter = command.CreateParameter
-        parameter.ParameterName = name
-        parameter.Value = value
-        command.Parameters.Add(parameter)
-    End Sub
 
 End Class

@@ -250,6 +250,19 @@ Namespace Net
             End Try
         End Function
 
+        ''' <summary>
+        ''' Adds a parameter holding value (Nothing as DBNull) and returns its marker for the SQL text.
+        ''' </summary>
+        Public Function AddParameter(command As DbCommand, name As String, value As Object) As String
+            Dim marker As String = "@" & name
+            If DatabaseType = DatabaseTypes.Oracle Then marker = ":" & name
+            Dim parameter As DbParameter = command.CreateParameter()
+            parameter.ParameterName = marker
+            parameter.Value = If(value, DBNull.Value)
+            command.Parameters.Add(parameter)
+            Return marker
+        End Function
+
 #End Region
 
 #Region "Friend Methods"
@@ -268,19 +281,6 @@ Namespace Net
         ''' </summary>
         Friend Function CreateDataAdapter() As DbDataAdapter
             Return _factory.CreateDataAdapter()
-        End Function
-
-        ''' <summary>
-        ''' Adds a parameter holding value (Nothing as DBNull) and returns its marker for the SQL text.
-        ''' </summary>
-        Friend Function AddParameter(command As DbCommand, name As String, value As Object) As String
-            Dim marker As String = "@" & name
-            If DatabaseType = DatabaseTypes.Oracle Then marker = ":" & name
-            Dim parameter As DbParameter = command.CreateParameter()
-            parameter.ParameterName = marker
-            parameter.Value = If(value, DBNull.Value)
-            command.Parameters.Add(parameter)
-            Return marker
         End Function
 
 #End Region

@@ -195,17 +195,15 @@ Namespace AOHost
         <Fact>
         Public Sub SnappingShowsTheHiddenSnappingToolbarWhenNoEnvironmentIsFound()
             Dim application As New ESRI.ArcGIS.ArcMapUI.MxApplicationClass
-            If True Then
-                Dim bar As ESRI.ArcGIS.Framework.CommandBarClass = DirectCast(application.Document.CommandBars, ESRI.ArcGIS.Framework.CommandBarsClass).CreateBar("esriArcMapUI.SnappingToolBar", False)
-                Dim snapping As New SolvofenSnapping
-                snapping.Initialize(application)
-                Dim point As IPoint = Pt(1, 1)
-                snapping.GetSnapLocation(point)
+            Dim bar As ESRI.ArcGIS.Framework.CommandBarClass = DirectCast(application.Document.CommandBars, ESRI.ArcGIS.Framework.CommandBarsClass).CreateBar("esriArcMapUI.SnappingToolBar", False)
+            Dim snapping As New SolvofenSnapping
+            snapping.Initialize(application)
+            Dim point As IPoint = Pt(1, 1)
+            snapping.GetSnapLocation(point)
 
-                Assert.True(bar.IsVisible)
-                Assert.Equal(ESRI.ArcGIS.Framework.esriDockFlags.esriDockFloat, bar.DockFlags)
-                Assert.Equal(1, point.X)
-            End If
+            Assert.True(bar.IsVisible)
+            Assert.Equal(ESRI.ArcGIS.Framework.esriDockFlags.esriDockFloat, bar.DockFlags)
+            Assert.Equal(1, point.X)
         End Sub
 
 #End Region

@@ -17,7 +17,7 @@ Namespace Viewer
 
         ''' <summary>
         ''' Parcel 01-02-003-001: 10 acres of PI 120 cropland and 5 acres of PI 100 permanent pasture (2024-05-01);
-        ''' parcel 01-02-003-002: 20 acres of PI 120 cropland (2024-05-02); parcel 01-02-003-003: 6 acres of PI 90
+        ''' parcel 01-02-003-002: 20 acres of PI 120 cropland (2024-05-02); parcel 01-02-003-003: 6 acres of PI 110
         ''' other farmland (2024-06-10).
         ''' </summary>
         Friend Function CreateProject(Optional parcelMask As String = "", Optional xMask As String = "xx-xx-xxx-xxx", Optional productTransformationCode As String = "1", Optional withSetupTable As Boolean = True) As SolvofenProject
@@ -27,7 +27,7 @@ Namespace Viewer
                 "INSERT INTO Overlay VALUES ('01-02-003-001', '86A', 120, 'Cropland', 10, '2024-05-01 10:00:00')",
                 "INSERT INTO Overlay VALUES ('01-02-003-001', '152A', 100, 'Permanent Pasture', 5, '2024-05-01 10:00:00')",
                 "INSERT INTO Overlay VALUES ('01-02-003-002', '86A', 120, 'Cropland', 20, '2024-05-02 09:15:00')",
-                "INSERT INTO Overlay VALUES ('01-02-003-003', '171B', 90, 'Other Farmland', 6, '2024-06-10 14:00:00')")
+                "INSERT INTO Overlay VALUES ('01-02-003-003', '171B', 110, 'Other Farmland', 6, '2024-06-10 14:00:00')")
             If withSetupTable Then
                 With project.SetupTable
                     .InsertSetting("FARMS", "Any", "Universal", "ParcelMask", "String", parcelMask)

@@ -13,12 +13,19 @@ Namespace Viewer
 #Region "Jobs"
 
         <Fact> Public Sub V1_OpenReadsMasksAndListsReports()
+            Dim project As SolvofenProject = CreateProject()
             Dim items As String() = Nothing
             Dim mask As String = Nothing
-            RunMainForm(CreateProject(), Sub(form)
-                                             items = form.ComboBoxReportSelection.Items.Cast(Of String).ToArray
-                                             mask = form.TextBoxToParcel.Mask
-                                         End Sub)
+            Using driver As New Setup.SetupDialogDriver
+                driver.Add(Of SolvofenConnectionForm)(Sub(f) Setup.FarmsSetupJobTests.ChooseProject(f, project.DatabaseName)) _
+                      .Add(Of MainForm)(Sub(form)
+                                            items = form.ComboBoxReportSelection.Items.Cast(Of String).ToArray
+                                            mask = form.TextBoxToParcel.Mask
+                                            form.Close()
+                                        End Sub)
+                Call New FarmsReportViewer().ShowProjects()
+                Assert.True(driver.Errors.Count = 0 AndAlso driver.Messages.Count = 0, String.Join(Environment.NewLine, driver.Errors.Concat(driver.Messages)))
+            End Using
             Assert.Equal({"<Select Report>", "Final Calculation", "Final Calculation Individual", "Final Calculation With Debasements"}, items)
             Assert.Equal("00-00-000-000", mask)
         End Sub
@@ -132,7 +139,7 @@ Namespace Viewer
             Assert.Null(report)
         End Sub
 
-        <Fact> Public Sub ParcelRangeRowsHoldPiecesAndParcelTotals()
+        <Fact> Public Sub ParcelRangeRowsHoldPiecesAndParcelTotalsWithDebasedIndexes()
             Dim project As SolvofenProject = CreateProject()
             Assert.True(project.OpenConnection(""))
             Dim reports As New TaxAssessmentReportsClass(project) With {.FromParcel = "01-02-003-001", .ToParcel = "01-02-003-003"}
@@ -140,7 +147,9 @@ Namespace Viewer
             Assert.Equal(4, data.Tables("Pieces").Rows.Count)
             Assert.Equal({"01-02-003-001", 15.0, 113.33, 91.11}, data.Tables("Parcels").Rows(0).ItemArray)
             Assert.Equal({"01-02-003-002", 20.0, 120.0, 120.0}, data.Tables("Parcels").Rows(1).ItemArray)
-            Assert.Equal({"01-02-003-003", 6.0, 90.0, 15.0}, data.Tables("Parcels").Rows(2).ItemArray)
+            ' Other farmland at 1/6: 110 / 6 = 18.33, shown with the factor rounded to 4 places.
+            Assert.Equal({"01-02-003-003", 6.0, 110.0, 18.33}, data.Tables("Parcels").Rows(2).ItemArray)
+            Assert.Equal({0.1667, 18.33}, {data.Tables("Pieces").Rows(3)("LandUseFactor"), data.Tables("Pieces").Rows(3)("DebasedPI")})
         End Sub
 
 #End Region
