@@ -154,7 +154,7 @@ Partial Public Class FarmsSettingsForm
 
         Dim currentRow As DataGridViewRow = Nothing
 
-        For rowIndex = 0 To Me.DataGridViewSetup.Rows.Count - 1
+        For rowIndex = 0 To Me.BindingSourceSetup.Count - 1
 
             currentRow = Me.DataGridViewSetup.Rows.Item(rowIndex)
 

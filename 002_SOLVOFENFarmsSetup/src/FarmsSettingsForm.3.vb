@@ -310,6 +310,8 @@ Partial Public Class FarmsSettingsForm
             If DataGridViewPbaIdentities.IsCurrentCellInEditMode Then DataGridViewPbaIdentities.EndEdit()
             Dim strFarmsColumn As String = ""
             Dim strPbaColumn As String = ""
+            FarmsIdentities.Clear()
+            FarmsIdentities.AddStandard()
             For Each gridRow As DataGridViewRow In DataGridViewPbaIdentities.Rows
                 If Not gridRow.IsNewRow Then
                     strFarmsColumn = Convert.ToString(gridRow.Cells(0).Value)

@@ -143,7 +143,7 @@ Partial Public Class FarmsSettingsForm
                     For Each selectedrow As DataGridViewRow In thisgrid.SelectedRows
                         ' The identifier cell must match a key in FarmsLayers. The grid rows and
                         ' the layer dictionary are linked only through that value.
-                        thislayer = FarmsLayers(Convert.ToString(selectedrow.Cells(ColumnLayerIdentifier.Name).Value))
+                        If Not FarmsLayers.TryGetValue(Convert.ToString(selectedrow.Cells(ColumnLayerIdentifier.Name).Value), thislayer) Then Continue For
                         ' Parcel and project layers can never be removed. Remove is enabled if at
                         ' least one selected row is another layer type.
                         If Not (thislayer.LayerType = FarmsLayerType.ParcelLayer OrElse thislayer.LayerType = FarmsLayerType.PbaProjectLayer) Then

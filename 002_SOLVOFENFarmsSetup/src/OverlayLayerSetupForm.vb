@@ -364,7 +364,7 @@ Public Class OverlayLayerSetupForm
         Me.OverlayLayer.LayerIdentifier = Me.ComboBoxLayerIdentifier.Text
     End Sub
 
-    Private Sub ComboBoxVersion_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBoxVersion.TextChanged
+    Private Sub ComboBoxVersion_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBoxVersion.TextChanged, ComboBoxVersion.SelectedIndexChanged
         ' Cleared first, so blank text or the placeholder leaves the version empty for the Next
         ' check.
         Me.OverlayLayer.FeatureclassVersion = ""

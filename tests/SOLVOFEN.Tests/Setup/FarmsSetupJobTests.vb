@@ -67,19 +67,25 @@ Namespace Setup
         End Sub
 
         ''' <summary>
-        ''' Plays the overlay layer dialog: identifier, browse to the geodatabase's
-        ''' feature class, Next, the included field and the label field, Finish.
+        ''' Plays the overlay layer dialog: identifier, browse to the geodatabase's (or the remote
+        ''' geodatabase's) feature class, for a remote one its version and login, Next, the included
+        ''' field and the label field, Finish.
         ''' </summary>
-        Friend Shared Sub SetUpLayer(driver As SetupDialogDriver, data As SetupTestData, identifier As String, featureClass As String, field As String)
+        Friend Shared Sub SetUpLayer(driver As SetupDialogDriver, data As SetupTestData, identifier As String, featureClass As String, field As String, Optional remoteFile As String = Nothing)
             driver.Add(Of OverlayLayerSetupForm)(Sub(f)
                                                      f.ComboBoxLayerIdentifier.Text = identifier
                                                      f.ButtonGeodatabase.PerformClick()
+                                                     If remoteFile IsNot Nothing Then
+                                                         f.ComboBoxVersion.SelectedItem = "SDE.DEFAULT"
+                                                         f.TextBoxUsername.Text = "editor"
+                                                         f.TextBoxPassword.Text = "secret"
+                                                     End If
                                                      f.ButtonNext.PerformClick()
                                                      f.ListViewFields.Items.Cast(Of ListViewItem).First(Function(i) i.Text = field).Checked = True
                                                      f.ComboBoxLabelField.SelectedItem = field
                                                      f.ButtonNext.PerformClick()
                                                  End Sub) _
-                  .AddFileChoice(data.GeodatabaseFile) _
+                  .AddFileChoice(If(remoteFile, data.GeodatabaseFile)) _
                   .AddListChoice(featureClass)
         End Sub
 
@@ -177,15 +183,22 @@ Namespace Setup
                                                      Assert.Equal({"PIN", "Acreage"}, f.DataGridViewPbaIdentities.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) CStr(r.Cells(0).Value)))
                                                      f.DataGridViewPbaIdentities.Rows(1).Cells(1).Value = "ACRES"
                                                      f.DataGridViewPbaIdentities.Rows.Add("Owner", "OWNER")
+                                                     f.DataGridViewPbaIdentities.Rows.Add("Township", "PIN")
+                                                     ' On to the layers and back: the added identity is deleted.
+                                                     f.ButtonNext.PerformClick()
+                                                     f.ButtonBack.PerformClick()
+                                                     f.DataGridViewPbaIdentities.Rows.Remove(f.DataGridViewPbaIdentities.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(0).Value) = "Township"))
                                                      NextTo(f, 5)
                                                      f.ButtonNext.PerformClick()
                                                  End Sub)
                 RunWizard(data, driver)
+                Assert.True(driver.Messages.Count = 0, String.Join(Environment.NewLine, driver.Messages))
             End Using
             Dim identities As SolvofenFarmsPbaIdentities = SolvofenSettings.GetFarmsPbaIdentities(Settings(data))
             Assert.Equal("PIN", identities("PIN"))
             Assert.Equal("ACRES", identities("Acreage"))
             Assert.Equal("OWNER", identities("Owner"))
+            Assert.DoesNotContain("Township", identities.Keys)
         End Sub
 
         <Fact>
@@ -194,6 +207,10 @@ Namespace Setup
             data.Seed(True, data.Layer("Parcels", "Parcels", "PIN", "PIN:PIN"))
             Dim first As String() = Nothing, last As String() = Nothing
             Dim parcelsRemovable As Boolean = True
+            ' Landuse is added from a remote geodatabase: its version is chosen in the list.
+            Dim remoteFile As String = IO.Path.ChangeExtension(data.GeodatabaseFile, ".sde")
+            IO.File.Copy(data.GeodatabaseFile, remoteFile)
+            SetupTestData.Execute(remoteFile, "CREATE TABLE GDB_Versions (VersionName TEXT, Owner TEXT, Access TEXT)", "INSERT INTO GDB_Versions VALUES ('SDE.DEFAULT', 'sde', 'PUBLIC')")
             Using driver As New SetupDialogDriver
                 driver.Add(Of FarmsSettingsForm)(Sub(f)
                                                      NextTo(f, 3)
@@ -209,7 +226,7 @@ Namespace Setup
                                                      f.ButtonCancel.PerformClick()
                                                  End Sub)
                 SetUpLayer(driver, data, "Soils", "Soils", "MUSYM")
-                SetUpLayer(driver, data, "Landuse", "Landuse", "LANDUSE")
+                SetUpLayer(driver, data, "Landuse", "Landuse", "LANDUSE", remoteFile)
                 RunWizard(data, driver)
                 Assert.Equal({"Confirm: Are you sure you want to remove the selected layers from the overlay process?"}, driver.Messages)
             End Using
@@ -303,11 +320,6 @@ Namespace Setup
                                                      For Each cell As String() In {({"VBVariableName", "NewSetting"}), ({"VBVariableType", "Int32"}), ({"VBVariableValue", "12"})}
                                                          Pick(f.DataGridViewSetup, added, f.DataGridViewSetup.Columns(cell(0)).Index, cell(1))
                                                      Next
-                                                     ' Mono's grid shows a committed new row twice (it takes the data view's second
-                                                     ' ItemAdded for it as another row); choosing the component again rebinds the grid.
-                                                     SelectRow(f.DataGridViewSetup, 0)
-                                                     f.ComboBoxComponent.SelectedItem = "All"
-                                                     f.ComboBoxComponent.SelectedItem = "Overlay"
                                                      f.BindingNavigatorSaveItem.PerformClick()
                                                      f.ButtonCancel.PerformClick()
                                                  End Sub)
@@ -344,6 +356,9 @@ Namespace Setup
                 Assert.StartsWith("FARMS: ", driver.Messages(0))
                 Assert.Equal("Confirm Change Projects: Are you sure you want to change projects?", driver.Messages(1))
             End Using
+            ' The About dialog shows the running program's copyright: under the test runner the runner is that
+            ' program, so Farms Setup's own is read as the dialog reads it.
+            Assert.Equal("Copyright © Zenlalia", New ApplicationServices.AssemblyInfo(GetType(FarmsSettingsForm).Assembly).Copyright)
         End Sub
 
         ''' <summary>

@@ -123,6 +123,8 @@ Namespace Setup
             ElseIf Now > _deadline Then
                 Errors.Add(String.Concat("Time ran out on ", top.GetType.Name))
                 _steps.Clear()
+                ' "No" lets a window that asks to save refused changes close.
+                Answer = DialogResult.No
                 top.DialogResult = DialogResult.Cancel
             End If
         End Sub
