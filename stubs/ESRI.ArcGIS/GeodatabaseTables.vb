@@ -359,8 +359,7 @@ Namespace ESRI.ArcGIS.Geodatabase
 
         Public ReadOnly Property SymbolCollection() As ESRI.ArcGIS.Display.ISymbolCollection Implements ESRI.ArcGIS.Carto.IAnnotationClassExtension.SymbolCollection
             Get
-                If _class.SymbolCollection Is Nothing Then _class.SymbolCollection = New ESRI.ArcGIS.Display.SymbolCollectionClass
-                Return CType(_class.SymbolCollection, ESRI.ArcGIS.Display.ISymbolCollection)
+                Return If(TryCast(_class.SymbolCollection, ESRI.ArcGIS.Display.ISymbolCollection), New ESRI.ArcGIS.Display.SymbolCollectionClass)
             End Get
         End Property
 
