@@ -208,10 +208,10 @@ Partial Public Class FarmsSettingsForm
                         Char.Parse(value)
                     Case "DATETIME"
                         Dim culture = New CultureInfo("en-US", True)
-                        ' The hour must be two digits on the 12-hour clock (01 to 12) with no
-                        ' AM/PM designator, so an hour of 13 or more fails. Month and day may be
+                        ' The hour must be two digits on the 24-hour clock (00 to 23) with no
+                        ' AM/PM designator, so an hour of 24 or more fails. Month and day may be
                         ' one or two digits, and the year must be four.
-                        Dim format = New String() {"%M/%d/yyyy hh:mm:ss"}
+                        Dim format = New String() {"%M/%d/yyyy HH:mm:ss"}
                         DateTime.ParseExact(value, format, culture, DateTimeStyles.None)
                     Case "DECIMAL"
                         ' Numeric types without a culture argument parse with the current culture,

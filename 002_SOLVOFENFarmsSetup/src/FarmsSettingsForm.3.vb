@@ -24,7 +24,7 @@ Partial Public Class FarmsSettingsForm
         If FarmsProject Is Nothing Then Return blnReturn
 
         ' This connection stays open while the dialog runs and is closed in FormClosing. The early
-        ' return above closes it itself.
+        ' returns below close it themselves.
         FarmsProject.OpenConnection("")
         Dim strError As String = ""
         If Not FarmsProject.OpenSetupTable(strError, True) Then
@@ -64,6 +64,7 @@ Partial Public Class FarmsSettingsForm
         ' short-circuit. An empty list skips both the DDL and the reload.
         If ddlStatements IsNot Nothing AndAlso ddlStatements.Count > 0 AndAlso Not FarmsProject.PerformDDL(ddlStatements, strDdlError) Then
             MessageBox.Show(strDdlError)
+            FarmsProject.CloseConnection()
             Return blnReturn
         End If
         ' The DataTable read before the DDL ran does not reflect the new or altered columns. The
@@ -276,7 +277,7 @@ Partial Public Class FarmsSettingsForm
             ' Ensure that we have a valid parcel layer.
             PbaProject.OpenConnection("")
             If Not Me.PbaProject.OpenSetupTable(pbaError, False) Then
-                MessageBox.Show(pbaError, "Connection", MessageBoxButtons.OK, MessageBoxIcon.Information) : Exit Function
+                MessageBox.Show(pbaError, "Connection", MessageBoxButtons.OK, MessageBoxIcon.Information) : PbaProject.CloseConnection() : Exit Function
             End If
             ' An empty or missing PARCELTABLE setting stops the step before any tables are read.
             Dim strParcelTableName As String = PbaProject.SetupTable.SelectVariableValue("ParcelBuilder", "Any", "", "PARCELTABLE")
@@ -305,6 +306,7 @@ Partial Public Class FarmsSettingsForm
             For Each dataColumn As DataColumn In tbParcelTable.Columns
                 ColumnPbaColumns.Items.Add(dataColumn.ColumnName)
             Next
+            PbaProject.CloseConnection()
         ElseIf Me.TabControlMain.SelectedTab Is Me.TabPagePbaIdentities Then
             ' Ending the edit commits the value being typed, so the loop below reads it.
             If DataGridViewPbaIdentities.IsCurrentCellInEditMode Then DataGridViewPbaIdentities.EndEdit()

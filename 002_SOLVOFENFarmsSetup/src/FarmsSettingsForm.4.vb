@@ -231,7 +231,8 @@ Partial Public Class FarmsSettingsForm
             End Select
 
             ' The mapping is stored on the layer's field object, looked up by this row's layer
-            ' identifier and field name, not in the grid.
+            ' identifier and field name, not in the grid. A refused column is not stored.
+            If e.Cancel Then Exit Sub
             overlaysource.OverlayColumnName = overlaytarget.ColumnName
 
         End If
@@ -444,6 +445,8 @@ Partial Public Class FarmsSettingsForm
                         End If
 
                     Catch
+                        statusicon = My.Resources.PbaConnectionFailed
+                        validationstatus = "INVALID"
                         Exit Sub
                     Finally
 

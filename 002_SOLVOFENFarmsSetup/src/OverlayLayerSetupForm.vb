@@ -84,6 +84,9 @@ Public Class OverlayLayerSetupForm
                         Exit For
                     End If
                 Next
+                ' The handlers above wrote to the previous layer, so the placeholder clears this
+                ' layer's version here.
+                If Me.ComboBoxVersion.SelectedIndex = 0 Then layer.FeatureclassVersion = ""
             End If
         End If
 

@@ -317,10 +317,13 @@ Namespace Setup
                                                      f.BindingNavigatorDeleteItem.PerformClick()
                                                      f.BindingNavigatorAddItem.PerformClick()
                                                      Dim added As Integer = f.DataGridViewSetup.Rows.Count - 1
-                                                     For Each cell As String() In {({"VBVariableName", "NewSetting"}), ({"VBVariableType", "Int32"}), ({"VBVariableValue", "12"})}
+                                                     ' An afternoon time on the 24-hour clock is a valid DateTime.
+                                                     For Each cell As String() In {({"VBVariableName", "NewSetting"}), ({"VBVariableType", "DateTime"}), ({"VBVariableValue", "12/16/2026 14:30:00"})}
                                                          Pick(f.DataGridViewSetup, added, f.DataGridViewSetup.Columns(cell(0)).Index, cell(1))
                                                      Next
                                                      f.BindingNavigatorSaveItem.PerformClick()
+                                                     ' Changes a refused save left are not kept on closing.
+                                                     driver.Answer = DialogResult.No
                                                      f.ButtonCancel.PerformClick()
                                                  End Sub)
                 RunWizard(data, driver)
@@ -329,7 +332,7 @@ Namespace Setup
             With Settings(data).SetupTable
                 Assert.Equal("PARCELID", .SelectVariableValue("FARMS", "Any", "Overlay", "ParcelLayerPinField"))
                 Assert.Equal("", .SelectVariableValue("FARMS", "Any", "Overlay", "OldSetting"))
-                Assert.Equal("12", .SelectVariableValue("FARMS", "Any", "Overlay", "NewSetting"))
+                Assert.Equal("12/16/2026 14:30:00", .SelectVariableValue("FARMS", "Any", "Overlay", "NewSetting"))
             End With
         End Sub
 

@@ -101,8 +101,36 @@ Namespace Setup
         End Sub
 
         <Fact>
+        Public Sub EditedRemoteLayerAsksForAVersionNoLongerListed()
+            Dim data As New SetupTestData
+            Dim remoteFile As String = IO.Path.ChangeExtension(data.GeodatabaseFile, ".sde")
+            IO.File.Copy(data.GeodatabaseFile, remoteFile)
+            SetupTestData.Execute(remoteFile, "CREATE TABLE GDB_Versions (VersionName TEXT, Owner TEXT, Access TEXT)", "INSERT INTO GDB_Versions VALUES ('SDE.DEFAULT', 'sde', 'PUBLIC')")
+            data.Seed(True, data.Layer("Parcels", "Parcels", "PIN", "PIN:PIN"), New FarmsOverlayLayer With {
+                .LayerIdentifier = "Landuse", .GDBType = ESRI.ArcGIS.Geodatabase.esriWorkspaceType.esriRemoteDatabaseWorkspace, .GDBDescription = "Remote Database",
+                .ConnectionInfo = "DATABASE=" & remoteFile, .FeatureclassName = "Landuse", .FeatureclassVersion = "SDE.OLD",
+                .Username = "editor", .Password = "secret", .LabelField = "LANDUSE"})
+            Using driver As New SetupDialogDriver
+                driver.Add(Of FarmsSettingsForm)(Sub(f)
+                                                     FarmsSetupJobTests.NextTo(f, 3)
+                                                     FarmsSetupJobTests.SelectRow(f.DataGridViewOverlayLayers, f.DataGridViewOverlayLayers.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(0).Value) = "Landuse").Index)
+                                                     f.ToolStripButtonEditLayer.PerformClick()
+                                                     f.ButtonCancel.PerformClick()
+                                                 End Sub) _
+                      .Add(Of OverlayLayerSetupForm)(Sub(f)
+                                                         f.ButtonNext.PerformClick()
+                                                         f.ButtonCancel.PerformClick()
+                                                     End Sub)
+                FarmsSetupJobTests.RunWizard(data, driver)
+                Assert.Equal({"Required: You must specify a version for the polygon featureclass."}, driver.Messages)
+            End Using
+        End Sub
+
+        <Fact>
         Public Sub FieldMappingChecksTypesLengthsAndCompleteness()
             Dim layers As String()() = {New String() {"Parcels", "Parcels", "PIN", "PIN:PIN"}, New String() {"Soils", "Soils", "MUSYM", "PI", "SURVEYED"}, New String() {"Landuse", "Landuse", "LANDUSE", "LANDUSE"}}
+            ' What the refused row shows when the page is shown again: the column it had before.
+            Dim reshown As New List(Of Object)
             Dim mapping As Func(Of String, String, List(Of String)) =
                 Function(field, column)
                     Dim data As SetupTestData = Seeded(layers)
@@ -110,13 +138,19 @@ Namespace Setup
                     SetupTestData.Execute(data.FarmsFile, "CREATE TABLE Overlay (PIN VARCHAR(50), SoilType VARCHAR(8), ProductivityIndex FLOAT, Landuse VARCHAR(50), Acres FLOAT, OverlayDate DATETIME)")
                     Return Messages(data, Sub(f)
                                               FarmsSetupJobTests.NextTo(f, 4)
-                                              FarmsSetupJobTests.Pick(f.DataGridViewFieldMapping, f.DataGridViewFieldMapping.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(1).Value) = field).Index, 2, column)
+                                              Dim row As Integer = f.DataGridViewFieldMapping.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(1).Value) = field).Index
+                                              FarmsSetupJobTests.Pick(f.DataGridViewFieldMapping, row, 2, column)
+                                              f.DataGridViewFieldMapping.CancelEdit()
+                                              f.ButtonBack.PerformClick()
+                                              f.ButtonNext.PerformClick()
+                                              reshown.Add(f.DataGridViewFieldMapping.Rows(row).Cells(2).Value)
                                           End Sub)
                 End Function
             Assert.Equal({"Data Type Mismatch: Unable to set the column because the data types do not match."}, mapping("PIN", "OverlayDate"))
             Assert.Equal({"Data Type Mismatch: Unable to set the column because the data types do not match."}, mapping("SURVEYED", "Acres"))
             Assert.Equal({"Length: Unable to set the column because the target length cannot accept the source data."}, mapping("SURVEYED", "SoilType"))
             Assert.Equal({"Fields Mapped: All overlay fields must be mapped to the target overlay results table."}, Messages(Seeded(layers), Sub(f) FarmsSetupJobTests.NextTo(f, 5)))
+            Assert.Equal({"PIN", DBNull.Value, DBNull.Value}, reshown)
         End Sub
 
         <Fact>
