@@ -17,7 +17,7 @@ Public Class MainForm
     ''' <summary>
     ''' Prepares the form from the setup table and shows it modally. It returns False before showing
     ''' if the project is Nothing, the setup table fails to open, both masks are empty or the
-    ''' product code is not numeric.
+    ''' product code is not numeric, and True once it has been shown.
     ''' </summary>
     Friend Function ShowDialog(owner As IWin32Window) As Boolean
 
@@ -83,7 +83,7 @@ Public Class MainForm
         Reports.SetupReportComboBox(ComboBoxReportSelection, _productTransformationCode, False, _lblCalculateDebasement)
 
         MyBase.ShowDialog(owner)
-        Return False
+        Return True
 
     End Function
 
@@ -116,7 +116,7 @@ Public Class MainForm
         ' With no report loaded there is nothing to toggle.
         If CrystalReportViewerMain.ReportSource Is Nothing Then Return
 
-        Dim _reportFinalCalculation As New ReportDocument
+        Dim _reportFinalCalculation As ReportDocument = Nothing
 
         _reportFinalCalculation = CType(CrystalReportViewerMain.ReportSource, ReportDocument)
 
