@@ -100,7 +100,7 @@ Public NotInheritable Class SolvofenArcDisplay
             'Draw the geometry using the display object.
             Select Case geometry.Dimension
                 Case ESRI.ArcGIS.Geometry.esriGeometryDimension.esriGeometry0Dimension
-                    .DrawPoint(geometry)
+                    If geometry.GeometryType = esriGeometryType.esriGeometryMultipoint Then .DrawMultipoint(geometry) Else .DrawPoint(geometry)
                 Case ESRI.ArcGIS.Geometry.esriGeometryDimension.esriGeometry1Dimension
                     .DrawPolyline(geometry)
                 Case ESRI.ArcGIS.Geometry.esriGeometryDimension.esriGeometry2Dimension
@@ -114,7 +114,7 @@ Public NotInheritable Class SolvofenArcDisplay
             'Draw again to flash
             Select Case geometry.Dimension
                 Case ESRI.ArcGIS.Geometry.esriGeometryDimension.esriGeometry0Dimension
-                    .DrawPoint(geometry)
+                    If geometry.GeometryType = esriGeometryType.esriGeometryMultipoint Then .DrawMultipoint(geometry) Else .DrawPoint(geometry)
                 Case ESRI.ArcGIS.Geometry.esriGeometryDimension.esriGeometry1Dimension
                     .DrawPolyline(geometry)
                 Case ESRI.ArcGIS.Geometry.esriGeometryDimension.esriGeometry2Dimension
@@ -129,9 +129,10 @@ Public NotInheritable Class SolvofenArcDisplay
 
         'Redraw the geometry using the ActiveView.
         Dim envelope As IEnvelope2 = geometry.Envelope
-        ' An empty envelope has no size to scale, so it is grown by fixed amounts. Otherwise width
-        ' and height are doubled about the center: 10 by 4 becomes 20 by 8.
-        If envelope.IsEmpty Then
+        ' An empty envelope, or a point's zero-size one, has no size to scale, so it is grown by
+        ' fixed amounts. Otherwise width and height are doubled about the center: 10 by 4 becomes
+        ' 20 by 8.
+        If envelope.IsEmpty OrElse (envelope.Width = 0 AndAlso envelope.Height = 0) Then
             envelope.Expand(5, 5, False)
         Else
             envelope.Expand(2, 2, True)

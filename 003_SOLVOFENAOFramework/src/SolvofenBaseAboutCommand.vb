@@ -53,6 +53,7 @@ Public MustInherit Class SolvofenBaseAboutCommand
             ' The form is closed whether or not showing it threw, and any such exception is
             ' discarded.
             aboutForm.Close()
+            aboutForm.Dispose()
             aboutForm = Nothing
         End Try
     End Sub

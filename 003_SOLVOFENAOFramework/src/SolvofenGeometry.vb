@@ -32,6 +32,8 @@ Public NotInheritable Class SolvofenGeometry
         Dim pUID As IUID = New UIDClass
         pUID.Value = "esriArcMapUI.ScaleControl"
         Dim commandItem As ICommandItem = application.Document.CommandBars.Find(pUID, False, False)
+        ' Without the scale control on any toolbar the tolerance is returned unscaled.
+        If commandItem Is Nothing Then Return adjustedTolerance
         Dim command As ICommand = commandItem.Command
 
         'Adjust the search tolerance based on the current map scale.
@@ -73,6 +75,7 @@ Public NotInheritable Class SolvofenGeometry
         If field.Type <> esriFieldType.esriFieldTypeGeometry Then Return Nothing
 
         Dim geometryDef As IGeometryDef = field.GeometryDef
+        If Not geometryDef.HasZ Then Return Nothing
 
         Return geometryDef
     End Function

@@ -21,7 +21,7 @@ Public NotInheritable Class SolvofenSchema
     Public Shared Function ExportAnnotationSchema(ByVal sourceFC As IFeatureClass, ByVal targetFD As IFeatureDataset, ByVal targetFCName As String) As IFeatureClass
         ExportAnnotationSchema = Nothing
         ' Each early exit jumps to CleanUp, so the result stays Nothing.
-        If sourceFC Is Nothing Or targetFD Is Nothing Or targetFCName.Trim = "" Then GoTo CleanUp
+        If sourceFC Is Nothing Or targetFD Is Nothing Or Trim(targetFCName) = "" Then GoTo CleanUp
 
         If sourceFC.FeatureType <> esriFeatureType.esriFTAnnotation Then GoTo CleanUp
 

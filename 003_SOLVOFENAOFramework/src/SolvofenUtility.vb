@@ -116,8 +116,9 @@ Public NotInheritable Class SolvofenUtility
             Dim tempLine As ILine2 = New Line
             If TypeOf segment Is ICircularArc Or TypeOf segment Is IBezierCurve Or TypeOf segment Is IEllipticArc Then
                 ' Curved segments cannot be returned as ILine2, so a tangent line of length 1000
-                ' is taken instead. It is taken at distFromStart, read as a ratio along the
-                ' segment, and extended from the segment's start when needed.
+                ' is taken instead. It is taken at distFromStart, first made the ratio of oPoint
+                ' along this segment, and extended from the segment's start when needed.
+                segment.QueryPointAndDistance(esriSegmentExtension.esriNoExtension, oPoint, True, outPoint, distFromStart, distAlongCurve, bRightSide)
                 segment.QueryTangent(esriSegmentExtension.esriExtendAtFrom, distFromStart, True, 1000, tempLine)
             Else
                 ' A straight segment is passed on as it is. It belongs to the copied shape, so
@@ -326,7 +327,7 @@ Public NotInheritable Class SolvofenUtility
             ' The draw call must match the symbol type chosen above for the same dimension.
             Select Case geometry.Dimension
                 Case esriGeometryDimension.esriGeometry0Dimension
-                    .DrawPoint(geometry)
+                    If geometry.GeometryType = esriGeometryType.esriGeometryMultipoint Then .DrawMultipoint(geometry) Else .DrawPoint(geometry)
                 Case esriGeometryDimension.esriGeometry1Dimension
                     .DrawPolyline(geometry)
                 Case esriGeometryDimension.esriGeometry2Dimension
@@ -335,7 +336,7 @@ Public NotInheritable Class SolvofenUtility
             Sleep(200)
             Select Case geometry.Dimension
                 Case esriGeometryDimension.esriGeometry0Dimension
-                    .DrawPoint(geometry)
+                    If geometry.GeometryType = esriGeometryType.esriGeometryMultipoint Then .DrawMultipoint(geometry) Else .DrawPoint(geometry)
                 Case esriGeometryDimension.esriGeometry1Dimension
                     .DrawPolyline(geometry)
                 Case esriGeometryDimension.esriGeometry2Dimension
@@ -346,9 +347,9 @@ Public NotInheritable Class SolvofenUtility
         End With
         Dim flashEnvelope As IEnvelope2
         flashEnvelope = geometry.Envelope
-        ' An empty envelope grows by 5 map units on each side. Otherwise the size doubles, so 10
-        ' by 4 becomes 20 by 8.
-        If flashEnvelope.IsEmpty Then
+        ' An empty or zero-size (a point's) envelope grows by 5 map units on each side. Otherwise
+        ' the size doubles, so 10 by 4 becomes 20 by 8.
+        If flashEnvelope.IsEmpty OrElse (flashEnvelope.Width = 0 AndAlso flashEnvelope.Height = 0) Then
             flashEnvelope.Expand(5, 5, False)
         Else
             flashEnvelope.Expand(2, 2, True)
@@ -652,7 +653,7 @@ Public NotInheritable Class SolvofenUtility
                                     ' and the along-curve output is discarded. The comparison
                                     ' below therefore tests how far the point lies from the
                                     ' boundary.
-                                    polyline.QueryPointAndDistance(esriSegmentExtension.esriNoExtension, point, True, Nothing, 0, distFromStart, True)
+                                    polyline.QueryPointAndDistance(esriSegmentExtension.esriNoExtension, point, True, pPoint, 0, distFromStart, True)
                                     ' A polygon hit only counts when the point is within tolerance
                                     ' of its edge. A click well inside the polygon releases the
                                     ' boundary and moves on to the next layer.

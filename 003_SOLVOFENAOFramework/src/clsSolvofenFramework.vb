@@ -318,16 +318,19 @@ Friend Class SolvofenFieldPropertyDescriptor
           End If
       End Select
     End If
+    ' Only an operation started here is stopped or aborted here; one opened by the caller is left
+    ' to the caller.
+    Dim startedOperation As Boolean = False
     Try
       If Not _editor Is Nothing Then
         ' An operation is started only when none is open.
-        If Not _workspaceEdit.IsInEditOperation Then _editor.StartOperation()
+        If Not _workspaceEdit.IsInEditOperation Then _editor.StartOperation() : startedOperation = True
       End If
       feature.Value(_fieldIndex) = value
       feature.Store()
       If Not _editor Is Nothing Then
         ' The label "Attribute Change" names the operation.
-        If _workspaceEdit.IsInEditOperation Then _editor.StopOperation("Attribute Change")
+        If startedOperation AndAlso _workspaceEdit.IsInEditOperation Then _editor.StopOperation("Attribute Change")
       End If
     Catch ex As Exception
       Throw ex
@@ -335,7 +338,7 @@ Friend Class SolvofenFieldPropertyDescriptor
       ' If Store or StopOperation throws, the operation is still open and is aborted here. After
       ' a normal stop, IsInEditOperation is False and nothing is aborted.
       If Not _editor Is Nothing Then
-        If _workspaceEdit.IsInEditOperation Then _editor.AbortOperation()
+        If startedOperation AndAlso _workspaceEdit.IsInEditOperation Then _editor.AbortOperation()
       End If
     End Try
   End Sub

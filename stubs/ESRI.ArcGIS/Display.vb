@@ -119,6 +119,7 @@ Namespace ESRI.ArcGIS.Display
         Sub StartDrawing(hDC As Integer, cacheID As Short)
         Sub SetSymbol(sym As ISymbol)
         Sub DrawPoint(Point As IGeometry)
+        Sub DrawMultipoint(Multipoint As IGeometry)
         Sub DrawPolyline(Polyline As IGeometry)
         Sub DrawPolygon(Polygon As IGeometry)
         Sub FinishDrawing()
@@ -272,6 +273,10 @@ Namespace ESRI.ArcGIS.Display
 
         Public Sub DrawPoint(Point As IGeometry) Implements IDisplay.DrawPoint
             Record("Point", Point)
+        End Sub
+
+        Public Sub DrawMultipoint(Multipoint As IGeometry) Implements IDisplay.DrawMultipoint
+            Record("Multipoint", Multipoint)
         End Sub
 
         Public Sub DrawPolyline(Polyline As IGeometry) Implements IDisplay.DrawPolyline

@@ -79,6 +79,8 @@ Namespace ESRI.ArcGIS.Geometry
         Property YMin As Double
         Property XMax As Double
         Property YMax As Double
+        ReadOnly Property Width As Double
+        ReadOnly Property Height As Double
         Sub PutCoords(XMin As Double, YMin As Double, XMax As Double, YMax As Double)
         Sub Expand(dx As Double, dy As Double, asRatio As Boolean)
         Sub Union(inEnvelope As IEnvelope)

@@ -194,6 +194,18 @@ Namespace ESRI.ArcGIS.Geometry
         Public Property XMax As Double = Double.NaN Implements IEnvelope.XMax
         Public Property YMax As Double = Double.NaN Implements IEnvelope.YMax
 
+        Public ReadOnly Property Width As Double Implements IEnvelope.Width
+            Get
+                Return XMax - XMin
+            End Get
+        End Property
+
+        Public ReadOnly Property Height As Double Implements IEnvelope.Height
+            Get
+                Return YMax - YMin
+            End Get
+        End Property
+
         Public Sub PutCoords(XMin As Double, YMin As Double, XMax As Double, YMax As Double) Implements IEnvelope.PutCoords
             Me.XMin = Math.Min(XMin, XMax)
             Me.XMax = Math.Max(XMin, XMax)

@@ -55,10 +55,13 @@ Namespace AOHost
             ' a line of length 10 grown by half on each axis' extent
             Assert.Equal(-5, display.InvalidatedAreas(0).XMin, 6)
             Assert.Equal(15, display.InvalidatedAreas(0).XMax, 6)
+            ' a point's zero-size extent grown by 5 on each side
+            SolvofenArcDisplay.FlashGeometry(Pt(3, 4), display)
+            Assert.Equal({-2.0, 8.0}, {display.InvalidatedAreas(1).XMin, display.InvalidatedAreas(1).XMax})
 
             Dim feature As IFeature = Me.Parcels.Search(Nothing, False).NextFeature
             SolvofenArcDisplay.FlashFeature(feature, display)
-            Assert.Equal("Polygon", display.Drawings(2).Kind)
+            Assert.Equal("Polygon", display.Drawings(4).Kind)
         End Sub
 
         <Fact>
@@ -123,6 +126,25 @@ Namespace AOHost
             Dim stored As IFeature = DirectCast(created.Next(), IFeature)
             Assert.Equal(18, stored.Shape.Envelope.XMin, 6)
             Assert.Equal(3, Me.Open().OpenTable("Parcels").RowCount(Nothing))
+        End Sub
+
+#End Region
+
+#Region "A13 SolvofenTableWrapper"
+
+        <Fact>
+        Public Sub WrapperEditLeavesTheCallersOperationOpen()
+            Dim wrapper As New SolvofenTableWrapper(DirectCast(Me.Parcels.FeatureClass, ITable), Me.Editor)
+            wrapper.AddData()
+            Me.Editor.StartEditing(DirectCast(Me.Workspace, IWorkspace))
+            Me.Editor.StartOperation()
+
+            wrapper.GetItemProperties(Nothing).Find("PIN", False).SetValue(wrapper(0), "A-9")
+
+            Assert.True(DirectCast(Me.Workspace, IWorkspaceEdit2).IsInEditOperation)
+            Me.Editor.StopOperation("Mine")
+            Me.Editor.StopEditing(True)
+            Assert.Equal("A-9", Me.Open().OpenTable("Parcels").Search(Nothing, False).NextRow().Value(1))
         End Sub
 
 #End Region

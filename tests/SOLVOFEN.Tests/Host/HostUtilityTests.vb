@@ -28,15 +28,17 @@ Namespace AOHost
             Me.Document.SearchTolerance = 4
             Me.Map.MapScale = 2000
             DirectCast(Me.Application.Display.DisplayTransformation, DisplayTransformationClass).ScaleRatio = 500
+            ' No scale control on any toolbar: the tolerance is not scaled.
+            Assert.Equal(4.0, SolvofenGeometry.AdjustSearchTolerance(Me.Application))
             Dim scaleControl As New CountingCommand
             CommandBars.RegisterCommand("esriArcMapUI.ScaleControl", scaleControl)
             Assert.Equal(1.0, SolvofenGeometry.AdjustSearchTolerance(Me.Application))
             scaleControl.IsEnabled = False
             Assert.Equal(4.0, SolvofenGeometry.AdjustSearchTolerance(Me.Application))
 
-            ' The definition comes back with or without Z.
+            ' The definition comes back only with Z.
             Me.Execute("CREATE TABLE Terrain (OBJECTID INTEGER PRIMARY KEY, Shape POLYGON Z)")
-            Assert.False(SolvofenGeometry.CheckZGeometryDef(Me.Parcels.FeatureClass).HasZ)
+            Assert.Null(SolvofenGeometry.CheckZGeometryDef(Me.Parcels.FeatureClass))
             Assert.True(SolvofenGeometry.CheckZGeometryDef(Me.Open().OpenFeatureClass("Terrain")).HasZ)
 
             Dim domain As New ProjectedCoordinateSystemClass("NAD_1983_UTM_Zone_15N", New LinearUnitClass("Meter"))
@@ -99,6 +101,8 @@ Namespace AOHost
             utility.FlashFeature(parcel)
             Dim display As ScreenDisplayClass = DirectCast(Me.Map.ScreenDisplay, ScreenDisplayClass)
             Assert.Equal("Polygon", display.Drawings.Single.Kind)
+            utility.FlashGeometry(Pt(3, 4))
+            Assert.Equal({-2.0, 8.0}, {display.InvalidatedAreas.Last.XMin, display.InvalidatedAreas.Last.XMax})
         End Sub
 
         ''' <summary>
