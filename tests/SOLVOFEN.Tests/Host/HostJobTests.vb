@@ -7,7 +7,7 @@ Imports SOLVOFEN.AO.Framework
 Namespace AOHost
 
     ''' <summary>
-    ''' Jobs A4, A7, A8, A9, A12, A14, A16, A17 and A18 of the AO framework, run with the stand-in
+    ''' Jobs A4, A7, A8, A9, A12, A13 (with the editor), A14, A16, A17 and A18 of the AO framework, run with the stand-in
     ''' playing ArcMap (see HostScene).
     ''' </summary>
     Public Class HostJobTests
