@@ -30,11 +30,11 @@ Public Class MainForm
         If Not FarmsProject.OpenSetupTable(_message, False) Then Return False
         Setup.ReadSetupTable(FarmsProject)
 
-        Dim _string As String = Setup.ParcelMask
-        If String.IsNullOrEmpty(_string) OrElse String.IsNullOrEmpty(_string.Trim) Then
-            _string = Setup.XMask
+        Dim _parcelMask As String = Setup.ParcelMask
+        If String.IsNullOrEmpty(_parcelMask) OrElse String.IsNullOrEmpty(_parcelMask.Trim) Then
+            _parcelMask = Setup.XMask
 
-            If String.IsNullOrEmpty(_string) OrElse String.IsNullOrEmpty(_string.Trim) Then
+            If String.IsNullOrEmpty(_parcelMask) OrElse String.IsNullOrEmpty(_parcelMask.Trim) Then
 
                 MessageBox.Show("Both the ParcelMask and XMask values in the Setup table are empty.", "Main Form", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Return False
@@ -52,9 +52,9 @@ Public Class MainForm
         ' Each lowercase "x" in the setup mask becomes "0", which the masked text box treats as a
         ' required digit, so "xx-xx" turns into "00-00" and MaskCompleted stays false until every
         ' such position holds a digit.
-        _string = Replace(_string, "x", "0")
-        TextBoxFromParcel.Mask = _string
-        TextBoxToParcel.Mask = _string
+        _parcelMask = Replace(_parcelMask, "x", "0")
+        TextBoxFromParcel.Mask = _parcelMask
+        TextBoxToParcel.Mask = _parcelMask
 
         Dim _productTransformationCodeStr As String = FarmsProject.SetupTable.SelectVariableValue("REPORTING", "Any", "Universal", "ProductTransformationCode")
         ' An empty code becomes -1 and parses, so only non-numeric text stops the form from
@@ -69,10 +69,10 @@ Public Class MainForm
 
         Dim _calcDebasements As String = FarmsProject.SetupTable.SelectVariableValue("FARMS", "Any", "TaxAssessment", "CalcDebasements")
 
-        Dim _lblCalculateDebasement As Boolean = False
+        Dim _calculateDebasement As Boolean = False
         ' Only "True" in any letter case turns the flag on. Any other text leaves it off.
         If _calcDebasements.Equals("True", StringComparison.CurrentCultureIgnoreCase) Then
-            _lblCalculateDebasement = True
+            _calculateDebasement = True
         End If
 
         ComboBoxReportSelection.Items.Clear()
@@ -80,7 +80,7 @@ Public Class MainForm
         ' 0 test and the resets to 0 after failed checks rely on this.
         ComboBoxReportSelection.SelectedIndex = ComboBoxReportSelection.Items.Add("<Select Report>")
 
-        Reports.SetupReportComboBox(ComboBoxReportSelection, _productTransformationCode, False, _lblCalculateDebasement)
+        Reports.SetupReportComboBox(ComboBoxReportSelection, _productTransformationCode, False, _calculateDebasement)
 
         MyBase.ShowDialog(owner)
         Return True
@@ -90,13 +90,13 @@ Public Class MainForm
     Private Sub MainForm_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
 
         ' The report document is closed and disposed before the viewer that shows it.
-        Dim _reportFinalCalculation As ReportDocument = CType(CrystalReportViewerMain.ReportSource, ReportDocument)
+        Dim _currentReport As ReportDocument = CType(CrystalReportViewerMain.ReportSource, ReportDocument)
 
-        If _reportFinalCalculation IsNot Nothing Then
-            _reportFinalCalculation.Close()
-            _reportFinalCalculation.Dispose()
+        If _currentReport IsNot Nothing Then
+            _currentReport.Close()
+            _currentReport.Dispose()
         End If
-        _reportFinalCalculation = Nothing
+        _currentReport = Nothing
 
         CrystalReportViewerMain.ReportSource = Nothing
         CrystalReportViewerMain.Dispose()
@@ -116,18 +116,18 @@ Public Class MainForm
         ' With no report loaded there is nothing to toggle.
         If CrystalReportViewerMain.ReportSource Is Nothing Then Return
 
-        Dim _reportFinalCalculation As ReportDocument = Nothing
+        Dim _currentReport As ReportDocument = Nothing
 
-        _reportFinalCalculation = CType(CrystalReportViewerMain.ReportSource, ReportDocument)
+        _currentReport = CType(CrystalReportViewerMain.ReportSource, ReportDocument)
 
-        If _reportFinalCalculation.ReportDefinition.Sections("GroupFooterSection1").SectionFormat.EnableNewPageAfter Then
-            _reportFinalCalculation.ReportDefinition.Sections("GroupFooterSection1").SectionFormat.EnableNewPageAfter = False
+        If _currentReport.ReportDefinition.Sections("GroupFooterSection1").SectionFormat.EnableNewPageAfter Then
+            _currentReport.ReportDefinition.Sections("GroupFooterSection1").SectionFormat.EnableNewPageAfter = False
         Else
-            _reportFinalCalculation.ReportDefinition.Sections("GroupFooterSection1").SectionFormat.EnableNewPageAfter = True
+            _currentReport.ReportDefinition.Sections("GroupFooterSection1").SectionFormat.EnableNewPageAfter = True
         End If
 
         ' The source is assigned again so the viewer shows the changed page breaks.
-        CrystalReportViewerMain.ReportSource = _reportFinalCalculation
+        CrystalReportViewerMain.ReportSource = _currentReport
 
 
     End Sub
@@ -162,14 +162,14 @@ Public Class MainForm
     Private Sub ComboBoxReportSelection_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles ComboBoxReportSelection.SelectionChangeCommitted
         ' The previous report is closed and disposed before any checks, so a placeholder pick or a
         ' failed check leaves the viewer empty.
-        Dim _reportFinalCalculation As ReportDocument = CType(CrystalReportViewerMain.ReportSource, ReportDocument)
+        Dim _currentReport As ReportDocument = CType(CrystalReportViewerMain.ReportSource, ReportDocument)
 
-        If _reportFinalCalculation IsNot Nothing Then
-            _reportFinalCalculation.Close()
-            _reportFinalCalculation.Dispose()
+        If _currentReport IsNot Nothing Then
+            _currentReport.Close()
+            _currentReport.Dispose()
         End If
 
-        _reportFinalCalculation = Nothing
+        _currentReport = Nothing
 
         If CrystalReportViewerMain.ParameterFieldInfo IsNot Nothing Then CrystalReportViewerMain.ParameterFieldInfo.Clear()
         CrystalReportViewerMain.ParameterFieldInfo = Nothing
