@@ -148,7 +148,7 @@ Partial Public MustInherit Class SolvofenBaseExtension
             AddHandler _focusMapEvents.ItemAdded, AddressOf AVEvent_ItemAddedDeleted
             AddHandler _focusMapEvents.ItemDeleted, AddressOf AVEvent_ItemAddedDeleted
             AddHandler _focusMapEvents.SelectionChanged, AddressOf AVEvent_SelectionChanged
-            AddHandler _focusMapEvents.AfterDraw, AddressOf AVEVent_AfterDraw
+            AddHandler _focusMapEvents.AfterDraw, AddressOf AVEvent_AfterDraw
         End If
 
         _mapEvents = TryCast(_mxDocument.FocusMap, IMapEvents_Event)
@@ -178,7 +178,7 @@ Partial Public MustInherit Class SolvofenBaseExtension
             RemoveHandler _focusMapEvents.ItemAdded, AddressOf AVEvent_ItemAddedDeleted
             RemoveHandler _focusMapEvents.ItemDeleted, AddressOf AVEvent_ItemAddedDeleted
             RemoveHandler _focusMapEvents.SelectionChanged, AddressOf AVEvent_SelectionChanged
-            RemoveHandler _focusMapEvents.AfterDraw, AddressOf AVEVent_AfterDraw
+            RemoveHandler _focusMapEvents.AfterDraw, AddressOf AVEvent_AfterDraw
             _focusMapEvents = Nothing
         End If
         If Not _mapEvents Is Nothing Then

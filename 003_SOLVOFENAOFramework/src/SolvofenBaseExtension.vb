@@ -315,35 +315,35 @@ Partial Public MustInherit Class SolvofenBaseExtension
 
                     ' obtain a reference to the GxDatabaseContextMenu
                     Dim menuUID As ESRI.ArcGIS.esriSystem.UID = Nothing
-                    Dim gxDatabaseContextMenu As ESRI.ArcGIS.Framework.ICommandBar = Nothing
+                    Dim contextMenu As ESRI.ArcGIS.Framework.ICommandBar = Nothing
                     Dim commandItem As ESRI.ArcGIS.Framework.ICommandItem = Nothing
 
                     ' get gxdatabasecontext menu
                     menuUID = New ESRI.ArcGIS.esriSystem.UIDClass
                     menuUID.Value = "esriCatalogUI.GxDatabaseContextMenu"
-                    gxDatabaseContextMenu = _application.Document.CommandBars.Find(menuUID, False, False)
-                    If Not gxDatabaseContextMenu Is Nothing Then
+                    contextMenu = _application.Document.CommandBars.Find(menuUID, False, False)
+                    If Not contextMenu Is Nothing Then
                         ' Count - 1 inserts the command before the menu's last item. Group =
                         ' True starts a new group at this item.
-                        commandItem = gxDatabaseContextMenu.Add(unregisterCartographyToolUID, gxDatabaseContextMenu.Count - 1)
+                        commandItem = contextMenu.Add(unregisterCartographyToolUID, contextMenu.Count - 1)
                         commandItem.Group = True
                     End If
 
                     ' get gxremotedatabasecontext menu
                     menuUID = New ESRI.ArcGIS.esriSystem.UIDClass
                     menuUID.Value = "esriCatalogUI.GxRemoteDatabaseContextMenu"
-                    gxDatabaseContextMenu = _application.Document.CommandBars.Find(menuUID, False, False)
-                    If Not gxDatabaseContextMenu Is Nothing Then
-                        commandItem = gxDatabaseContextMenu.Add(unregisterCartographyToolUID, gxDatabaseContextMenu.Count - 1)
+                    contextMenu = _application.Document.CommandBars.Find(menuUID, False, False)
+                    If Not contextMenu Is Nothing Then
+                        commandItem = contextMenu.Add(unregisterCartographyToolUID, contextMenu.Count - 1)
                         commandItem.Group = True
                     End If
 
                     ' get gxgdsgeodatabasecontext menu
                     menuUID = New ESRI.ArcGIS.esriSystem.UIDClass
                     menuUID.Value = "esriCatalogUI.GxGDSGeodatabaseContextMenu"
-                    gxDatabaseContextMenu = _application.Document.CommandBars.Find(menuUID, False, False)
-                    If Not gxDatabaseContextMenu Is Nothing Then
-                        commandItem = gxDatabaseContextMenu.Add(unregisterCartographyToolUID, gxDatabaseContextMenu.Count - 1)
+                    contextMenu = _application.Document.CommandBars.Find(menuUID, False, False)
+                    If Not contextMenu Is Nothing Then
+                        commandItem = contextMenu.Add(unregisterCartographyToolUID, contextMenu.Count - 1)
                         commandItem.Group = True
                     End If
 
@@ -355,18 +355,18 @@ Partial Public MustInherit Class SolvofenBaseExtension
                     ' obtain a reference to the GxFeatureClassContextMenu
                     menuUID = New ESRI.ArcGIS.esriSystem.UIDClass
                     menuUID.Value = "esriCatalogUI.GxFeatureClassContextMenu"
-                    gxDatabaseContextMenu = _application.Document.CommandBars.Find(menuUID, False, False)
-                    If Not gxDatabaseContextMenu Is Nothing Then
-                        commandItem = gxDatabaseContextMenu.Add(registerCartographyToolUID, gxDatabaseContextMenu.Count - 1)
+                    contextMenu = _application.Document.CommandBars.Find(menuUID, False, False)
+                    If Not contextMenu Is Nothing Then
+                        commandItem = contextMenu.Add(registerCartographyToolUID, contextMenu.Count - 1)
                         commandItem.Group = True
                     End If
 
                     ' get gxenterprisefeatureclasscontext menu
                     menuUID = New ESRI.ArcGIS.esriSystem.UIDClass
                     menuUID.Value = "esriCatalogUI.GxEnterpriseFeatureClassContextMenu"
-                    gxDatabaseContextMenu = _application.Document.CommandBars.Find(menuUID, False, False)
-                    If Not gxDatabaseContextMenu Is Nothing Then
-                        commandItem = gxDatabaseContextMenu.Add(registerCartographyToolUID, gxDatabaseContextMenu.Count - 1)
+                    contextMenu = _application.Document.CommandBars.Find(menuUID, False, False)
+                    If Not contextMenu Is Nothing Then
+                        commandItem = contextMenu.Add(registerCartographyToolUID, contextMenu.Count - 1)
                         commandItem.Group = True
                     End If
                 ElseIf (_solvofenProductCode = solvofenSystem.SolvofenProductCode.CartographyTools) Then
@@ -391,9 +391,9 @@ Partial Public MustInherit Class SolvofenBaseExtension
                     validateBoundariesToolUID.Value = "solvofenCbmTools.ValidateSyncBoundariesCommand"
 
                     ' setup boundary feature classes...
-                    Dim testForSynchronizationUID As ESRI.ArcGIS.esriSystem.UIDClass
-                    testForSynchronizationUID = New ESRI.ArcGIS.esriSystem.UIDClass
-                    testForSynchronizationUID.Value = "solvofenCbmTools.RegisterAsCBMLineCommand"
+                    Dim registerCbmLineUID As ESRI.ArcGIS.esriSystem.UIDClass
+                    registerCbmLineUID = New ESRI.ArcGIS.esriSystem.UIDClass
+                    registerCbmLineUID.Value = "solvofenCbmTools.RegisterAsCBMLineCommand"
 
                     ' remove setup of boundary feature classes...
                     Dim unregisterCbmLineUID As ESRI.ArcGIS.esriSystem.UIDClass
@@ -402,62 +402,62 @@ Partial Public MustInherit Class SolvofenBaseExtension
 
                     ' obtain a reference to the GxDatabaseContextMenu
                     Dim menuUID As ESRI.ArcGIS.esriSystem.UID = Nothing
-                    Dim gxDatabaseContextMenu As ESRI.ArcGIS.Framework.ICommandBar = Nothing
+                    Dim contextMenu As ESRI.ArcGIS.Framework.ICommandBar = Nothing
                     Dim commandItem As ESRI.ArcGIS.Framework.ICommandItem = Nothing
 
                     ' get gxdatabasecontext menu; custom menu items at top [group]
                     menuUID = New ESRI.ArcGIS.esriSystem.UIDClass
                     menuUID.Value = "esriCatalogUI.GxDatabaseContextMenu"
-                    gxDatabaseContextMenu = _application.Document.CommandBars.Find(menuUID, False, False)
-                    If Not gxDatabaseContextMenu Is Nothing Then
+                    contextMenu = _application.Document.CommandBars.Find(menuUID, False, False)
+                    If Not contextMenu Is Nothing Then
                         ' Each Add at Count - 1 goes after the previous one and before the
                         ' original last item. For a menu of 5 items: administrator lands at
                         ' index 4, validate at 5, unregister at 6, and the old last item ends
                         ' at 7. Only the first item starts a group, so the three share one
                         ' group.
-                        commandItem = gxDatabaseContextMenu.Add(administratorToolUID, gxDatabaseContextMenu.Count - 1)
+                        commandItem = contextMenu.Add(administratorToolUID, contextMenu.Count - 1)
                         commandItem.Group = True
-                        commandItem = gxDatabaseContextMenu.Add(validateBoundariesToolUID, gxDatabaseContextMenu.Count - 1)
-                        commandItem = gxDatabaseContextMenu.Add(unregisterCbmLineUID, gxDatabaseContextMenu.Count - 1)
+                        commandItem = contextMenu.Add(validateBoundariesToolUID, contextMenu.Count - 1)
+                        commandItem = contextMenu.Add(unregisterCbmLineUID, contextMenu.Count - 1)
                     End If
 
                     ' get gxremotedatabasecontext menu; custom menu items at top [group]
                     menuUID = New ESRI.ArcGIS.esriSystem.UIDClass
                     menuUID.Value = "esriCatalogUI.GxRemoteDatabaseContextMenu"
-                    gxDatabaseContextMenu = _application.Document.CommandBars.Find(menuUID, False, False)
-                    If Not gxDatabaseContextMenu Is Nothing Then
-                        commandItem = gxDatabaseContextMenu.Add(administratorToolUID, gxDatabaseContextMenu.Count - 1)
+                    contextMenu = _application.Document.CommandBars.Find(menuUID, False, False)
+                    If Not contextMenu Is Nothing Then
+                        commandItem = contextMenu.Add(administratorToolUID, contextMenu.Count - 1)
                         commandItem.Group = True
-                        commandItem = gxDatabaseContextMenu.Add(validateBoundariesToolUID, gxDatabaseContextMenu.Count - 1)
-                        commandItem = gxDatabaseContextMenu.Add(unregisterCbmLineUID, gxDatabaseContextMenu.Count - 1)
+                        commandItem = contextMenu.Add(validateBoundariesToolUID, contextMenu.Count - 1)
+                        commandItem = contextMenu.Add(unregisterCbmLineUID, contextMenu.Count - 1)
                     End If
 
                     ' get gxgdsgeodatabasecontext menu; custom menu items at top [group]
                     menuUID = New ESRI.ArcGIS.esriSystem.UIDClass
                     menuUID.Value = "esriCatalogUI.GxGDSGeodatabaseContextMenu"
-                    gxDatabaseContextMenu = _application.Document.CommandBars.Find(menuUID, False, False)
-                    If Not gxDatabaseContextMenu Is Nothing Then
-                        commandItem = gxDatabaseContextMenu.Add(administratorToolUID, gxDatabaseContextMenu.Count - 1)
+                    contextMenu = _application.Document.CommandBars.Find(menuUID, False, False)
+                    If Not contextMenu Is Nothing Then
+                        commandItem = contextMenu.Add(administratorToolUID, contextMenu.Count - 1)
                         commandItem.Group = True
-                        commandItem = gxDatabaseContextMenu.Add(validateBoundariesToolUID, gxDatabaseContextMenu.Count - 1)
-                        commandItem = gxDatabaseContextMenu.Add(unregisterCbmLineUID, gxDatabaseContextMenu.Count - 1)
+                        commandItem = contextMenu.Add(validateBoundariesToolUID, contextMenu.Count - 1)
+                        commandItem = contextMenu.Add(unregisterCbmLineUID, contextMenu.Count - 1)
                     End If
 
                     ' obtain a reference to the GxFeatureClassContextMenu
                     menuUID = New ESRI.ArcGIS.esriSystem.UIDClass
                     menuUID.Value = "esriCatalogUI.GxFeatureClassContextMenu"
-                    gxDatabaseContextMenu = _application.Document.CommandBars.Find(menuUID, False, False)
-                    If Not gxDatabaseContextMenu Is Nothing Then
-                        commandItem = gxDatabaseContextMenu.Add(testForSynchronizationUID, gxDatabaseContextMenu.Count - 1)
+                    contextMenu = _application.Document.CommandBars.Find(menuUID, False, False)
+                    If Not contextMenu Is Nothing Then
+                        commandItem = contextMenu.Add(registerCbmLineUID, contextMenu.Count - 1)
                         commandItem.Group = True
                     End If
 
                     ' get gxenterprisefeatureclasscontext menu
                     menuUID = New ESRI.ArcGIS.esriSystem.UIDClass
                     menuUID.Value = "esriCatalogUI.GxEnterpriseFeatureClassContextMenu"
-                    gxDatabaseContextMenu = _application.Document.CommandBars.Find(menuUID, False, False)
-                    If Not gxDatabaseContextMenu Is Nothing Then
-                        commandItem = gxDatabaseContextMenu.Add(testForSynchronizationUID, gxDatabaseContextMenu.Count - 1)
+                    contextMenu = _application.Document.CommandBars.Find(menuUID, False, False)
+                    If Not contextMenu Is Nothing Then
+                        commandItem = contextMenu.Add(registerCbmLineUID, contextMenu.Count - 1)
                         commandItem.Group = True
                     End If
                 End If
@@ -540,7 +540,7 @@ Partial Public MustInherit Class SolvofenBaseExtension
         RaiseEvent NewOpenDocument()
     End Sub
 
-    Private Sub AVEVent_AfterDraw(ByVal Display As ESRI.ArcGIS.Display.IDisplay, ByVal phase As ESRI.ArcGIS.Carto.esriViewDrawPhase)
+    Private Sub AVEvent_AfterDraw(ByVal Display As ESRI.ArcGIS.Display.IDisplay, ByVal phase As ESRI.ArcGIS.Carto.esriViewDrawPhase)
         RaiseEvent AfterDraw(Display, phase)
     End Sub
 
@@ -973,7 +973,7 @@ Partial Public MustInherit Class SolvofenBaseExtension
                             Select Case featureClass.ShapeType
                                 Case ESRI.ArcGIS.Geometry.esriGeometryType.esriGeometryMultiPatch
                                     _tocContainsMultipatch = True
-                                    If featureLayer.Selectable = True Then
+                                    If featureLayer.Selectable Then
                                         _tocContainsSelectableMultipatch = True
                                     End If
                                     If layer.Visible Then
@@ -1284,7 +1284,7 @@ Partial Public MustInherit Class SolvofenBaseExtension
     Function EditSelectionCount(ByVal shapeType As ESRI.ArcGIS.Geometry.esriGeometryType, _
                                 Optional ByVal featureType As ESRI.ArcGIS.Geodatabase.esriFeatureType = esriFeatureType.esriFTSimple) As Int32 Implements ISolvofenExtension.EditSelectionCount
         Select Case featureType
-            ' capture all annotation edit selections
+            ' annotation template layer
             Case ESRI.ArcGIS.Geodatabase.esriFeatureType.esriFTAnnotation
                 Return _editAnnotationFeatureCount
 
@@ -1330,7 +1330,7 @@ Partial Public MustInherit Class SolvofenBaseExtension
     Function IsEditTemplateLayer(ByVal shapeType As ESRI.ArcGIS.Geometry.esriGeometryType, _
                                  Optional ByVal featureType As ESRI.ArcGIS.Geodatabase.esriFeatureType = esriFeatureType.esriFTSimple) As Boolean Implements ISolvofenExtension.IsEditTemplateLayer
         Select Case featureType
-            ' capture all annotation edit selections
+            ' annotation template layer
             Case ESRI.ArcGIS.Geodatabase.esriFeatureType.esriFTAnnotation
                 Return _editTemplateIsAnnotation
 

@@ -24,7 +24,7 @@ Imports SOLVOFEN.solvofenSystem
 
         If project Is Nothing Then Return textResult
         If project.SetupTable Is Nothing Then Return textResult
-        Select Case project.projecttype
+        Select Case project.ProjectType
             Case SolvofenProductCode.ParcelBuilder
                 textResult = project.SetupTable.SelectVariableValue("ParcelBuilder", "Any", "", "COUNTY")
             Case SolvofenProductCode.FARMS
@@ -57,17 +57,17 @@ Imports SOLVOFEN.solvofenSystem
 
     Public Shared Function GetFarmsOverlayLayers(farmsProject As solvofenSystem.Net.SolvofenProject) As Dictionary(Of String, Farms.FarmsOverlayLayer)
         Dim layer As Farms.FarmsOverlayLayer
-        Dim dct As New Dictionary(Of String, Farms.FarmsOverlayLayer)
+        Dim overlayLayers As New Dictionary(Of String, Farms.FarmsOverlayLayer)
         Dim components() As String = Nothing
         Dim parts() As String = Nothing
         Dim delimiter As Char = Nothing
         Dim serializer As System.Xml.Serialization.XmlSerializer = Nothing
 
-        If farmsProject Is Nothing Then Return dct
+        If farmsProject Is Nothing Then Return overlayLayers
         With farmsProject
-            If Not .ProjectType = solvofenSystem.SolvofenProductCode.FARMS Then Return dct
-            If .SetupTable Is Nothing Then Return dct
-            Dim bViewAll As Boolean = False
+            If Not .ProjectType = solvofenSystem.SolvofenProductCode.FARMS Then Return overlayLayers
+            If .SetupTable Is Nothing Then Return overlayLayers
+            Dim readUserOverrides As Boolean = False
 
             ' Each component is split on delimiter. parts(0) is the layer identifier and parts(2)
             ' holds the settings, so every component needs at least three parts.
@@ -90,17 +90,17 @@ Imports SOLVOFEN.solvofenSystem
                     ' A remote-database layer that does not use OS authentication turns on the
                     ' per-user override pass below.
                     If layer.GDBType = ESRI.ArcGIS.Geodatabase.esriWorkspaceType.esriRemoteDatabaseWorkspace Then
-                        If Not layer.IsOSAuthentication Then bViewAll = True
+                        If Not layer.IsOSAuthentication Then readUserOverrides = True
                     End If
                     ' Dictionary.Add throws on a duplicate LayerIdentifier, and a clone is stored
                     ' rather than the parsed layer.
-                    dct.Add(layer.LayerIdentifier, layer.Clone)
+                    overlayLayers.Add(layer.LayerIdentifier, layer.Clone)
                 Next
             End If
 
             ' The per-user rows are read only when at least one such layer exists; otherwise every
             ' layer keeps its shared "Any" values.
-            If bViewAll Then
+            If readUserOverrides Then
                 Dim username As String = Environment.UserName
                 Dim userDomain As String = Environment.UserDomainName
                 ' The lookup key is "DOMAIN\name" when a domain is present, or the bare user name
@@ -108,7 +108,7 @@ Imports SOLVOFEN.solvofenSystem
                 If Not userDomain.Equals("") Then
                     username = userDomain & "\" & username
                 End If
-                Dim password As String = ""
+                Dim decryptedLayerXml As String = ""
                 Dim overlaySettings As System.IO.StringReader = Nothing
 
                 'override parts with data has won't be stored in Arcgis (userdependent)
@@ -117,18 +117,18 @@ Imports SOLVOFEN.solvofenSystem
                     For index As Integer = 0 To components.Length - 1
                         parts = components(index).Split(delimiter)
                         ' User rows whose identifier was not loaded in the "Any" pass are skipped.
-                        If dct.ContainsKey(parts(0)) Then
+                        If overlayLayers.ContainsKey(parts(0)) Then
                             layer = New Farms.FarmsOverlayLayer
                             ' The decrypted text is a whole layer XML document, not just a
                             ' password; the product code name is the decryption key.
-                            password = solvofenSystem.Net.SolvofenEncryption.Decrypt(parts(2), SolvofenProductCode.FARMS.ToString)
-                            overlaySettings = New System.IO.StringReader(password)
+                            decryptedLayerXml = solvofenSystem.Net.SolvofenEncryption.Decrypt(parts(2), SolvofenProductCode.FARMS.ToString)
+                            overlaySettings = New System.IO.StringReader(decryptedLayerXml)
                             serializer = New System.Xml.Serialization.XmlSerializer(layer.GetType)
                             layer = CType(serializer.Deserialize(overlaySettings), Farms.FarmsOverlayLayer)
 
                             ' Only the user name, password and feature class version are copied
                             ' onto the shared layer; every other field in the user row is ignored.
-                            With dct.Item(parts(0))
+                            With overlayLayers.Item(parts(0))
                                 .Username = layer.Username
                                 .Password = layer.Password
                                 .FeatureclassVersion = layer.FeatureclassVersion
@@ -139,7 +139,7 @@ Imports SOLVOFEN.solvofenSystem
             End If
         End With
 
-        Return dct
+        Return overlayLayers
     End Function
 
     Public Shared Function GetParcelTableName(pbaProject As solvofenSystem.Net.SolvofenProject) As String
@@ -199,7 +199,7 @@ Imports SOLVOFEN.solvofenSystem
     End Function
 
     Public Shared Function GetPbaProject(farmsProject As solvofenSystem.Net.SolvofenProject, ByRef message As String) As solvofenSystem.Net.SolvofenProject
-        Dim obj As solvofenSystem.Net.SolvofenProject = Nothing
+        Dim pbaProject As solvofenSystem.Net.SolvofenProject = Nothing
 
         ' The failure message is set first and cleared only after all checks pass, so Nothing with
         ' a non-empty message means an early exit.
@@ -210,27 +210,26 @@ Imports SOLVOFEN.solvofenSystem
             If .SetupTable Is Nothing Then Exit Function
 
             message = ""
-            obj = New solvofenSystem.Net.SolvofenProject
+            pbaProject = New solvofenSystem.Net.SolvofenProject
             Dim reader As TextReader = Nothing
             Dim serializer As System.Xml.Serialization.XmlSerializer = Nothing
             Dim strSerializedProject As String = .SetupTable.SelectVariableValue("FARMS", "Any", "FARMS", "PBAConnection")
             ' An empty PBAConnection value returns a new default project with an empty message,
             ' not Nothing.
             If Not strSerializedProject.Equals("") Then
-                strSerializedProject = strSerializedProject
                 reader = New System.IO.StringReader(strSerializedProject)
-                serializer = New System.Xml.Serialization.XmlSerializer(obj.GetType)
+                serializer = New System.Xml.Serialization.XmlSerializer(pbaProject.GetType)
                 Try
-                    obj = CType(serializer.Deserialize(reader), solvofenSystem.Net.SolvofenProject)
+                    pbaProject = CType(serializer.Deserialize(reader), solvofenSystem.Net.SolvofenProject)
                 Catch ex As Exception
                     message = "There was an issue with loading " & solvofenSystem.Net.SolvofenProductInformation.GetProductName(SolvofenProductCode.ParcelBuilder) & "'s project settings." & _
                        System.Environment.NewLine & ex.Message
-                    obj = Nothing
+                    pbaProject = Nothing
                 End Try
             End If
         End With
 
-        Return obj
+        Return pbaProject
     End Function
 
     ''' <summary>
@@ -243,7 +242,7 @@ Imports SOLVOFEN.solvofenSystem
         If project Is Nothing Then Return textResult
         If project.SetupTable Is Nothing Then Return textResult
 
-        Select Case project.projecttype
+        Select Case project.ProjectType
             Case SolvofenProductCode.ParcelBuilder
                 textResult = project.SetupTable.SelectVariableValue("ParcelBuilder", "Any", "", "STATE")
             Case SolvofenProductCode.FARMS

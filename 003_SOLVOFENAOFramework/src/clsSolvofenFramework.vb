@@ -71,7 +71,6 @@ Friend Class SolvofenFieldPropertyDescriptor
   Private _field As IField2
   Private _fieldIndex As Integer
   Private _dotNetType As System.Type
-  Private _actualType As System.Type
   Private _esriType As esriFieldType
   Private _isEditable As Boolean = True
   Private _editor As IEditor3
@@ -95,10 +94,9 @@ Friend Class SolvofenFieldPropertyDescriptor
     _esriType = field.Type
     ' Blob, raster, geometry and XML stay read-only even when the field allows edits, because
     ' GetValue shows only a placeholder or type name for them.
-    _isEditable = field.Editable AndAlso _esriType <> esriFieldType.esriFieldTypeBlob AndAlso _esriType <> esriFieldType.esriFieldTypeRaster AndAlso _esriType <> esriFieldType.esriFieldTypeGeometry AndAlso Not (_esriType = esriFieldType.esriFieldTypeXML)
+    _isEditable = field.Editable AndAlso _esriType <> esriFieldType.esriFieldTypeBlob AndAlso _esriType <> esriFieldType.esriFieldTypeRaster AndAlso _esriType <> esriFieldType.esriFieldTypeGeometry AndAlso _esriType <> esriFieldType.esriFieldTypeXML
     ' Date maps to String, so the grid edits dates as text and SetValue checks them with IsDate.
-    _actualType = EsriFieldTypeToSystemType(_esriType)
-    _dotNetType = _actualType
+    _dotNetType = EsriFieldTypeToSystemType(_esriType)
   End Sub
 #End Region
 
