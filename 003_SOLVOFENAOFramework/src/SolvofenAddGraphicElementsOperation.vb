@@ -30,8 +30,8 @@ Public Class SolvofenAddGraphicElementsOperation
         ' construction time.
         _refreshEnvelope = New EnvelopeClass
 
-        For eachIn As Integer = 0 To _elementColl.Count - 1
-            _elementColl.QueryItem(eachIn, inputEle, 0, 0, Nothing)
+        For eachElement As Integer = 0 To _elementColl.Count - 1
+            _elementColl.QueryItem(eachElement, inputEle, 0, 0, Nothing)
             refreshEnv = New EnvelopeClass
             inputEle.QueryBounds(_mxActiveView.ScreenDisplay, refreshEnv)
             _refreshEnvelope.Union(refreshEnv)

@@ -89,8 +89,8 @@ Public NotInheritable Class SolvofenArcDisplay
         Dim originalReferenceScale As Double = 0
         With screenDisplay
             originalReferenceScale = .DisplayTransformation.ReferenceScale
-            ' -1 means no screen cache, so the flash draws straight to the window.
-            .StartDrawing(screenDisplay.hDC, -1)
+            ' No screen cache, so the flash draws straight to the window.
+            .StartDrawing(screenDisplay.hDC, esriScreenCache.esriNoScreenCache)
 
             'Setting the ReferenceScale to zero seems to ensure that the same sized symbol is always 
             'flashed, regardless of the map's current scale.
@@ -168,7 +168,7 @@ Public NotInheritable Class SolvofenArcDisplay
         Dim originalReferenceScale As Double = 0
         With screenDisplay
             originalReferenceScale = .DisplayTransformation.ReferenceScale
-            .StartDrawing(screenDisplay.hDC, -1)
+            .StartDrawing(screenDisplay.hDC, esriScreenCache.esriNoScreenCache)
 
             'Setting the ReferenceScale to zero seems to ensure that the same sized symbol is always 
             'flashed, regardless of the map's current scale.
@@ -275,7 +275,7 @@ Public NotInheritable Class SolvofenArcDisplay
                 If featClass.ShapeType = esriGeometryType.esriGeometryPolyline Then
                     featSelect = featLayer
                     With featSelect
-                        .SelectionSymbol() = lineSymbol
+                        .SelectionSymbol = lineSymbol
                         .SetSelectionSymbol = useSymbol
                     End With
                 End If

@@ -91,11 +91,11 @@ Public NotInheritable Class SolvofenGeometry
         ' If either reference is missing, the result is False rather than an exception.
         If sourceSR Is Nothing Or targetSR Is Nothing Then Return isEqual
 
-        Dim targetClone As IClone = CType(sourceSR, IClone)
-        Dim sourceClone As IClone = CType(targetSR, IClone)
+        Dim sourceClone As IClone = CType(sourceSR, IClone)
+        Dim targetClone As IClone = CType(targetSR, IClone)
         ' The comparison goes through IClone.IsEqual. It differs from
         ' CompareSpatialReference2, which ignores the vertical coordinate system.
-        isEqual = targetClone.IsEqual(sourceClone)
+        isEqual = sourceClone.IsEqual(targetClone)
 
         Return isEqual
     End Function
@@ -110,10 +110,10 @@ Public NotInheritable Class SolvofenGeometry
         Dim isEqual As Boolean = False
         If sourceSR Is Nothing Or targetSR Is Nothing Then Return isEqual
 
-        Dim targetClone As ICompareCoordinateSystems = CType(sourceSR, ICompareCoordinateSystems)
+        Dim sourceComparer As ICompareCoordinateSystems = CType(sourceSR, ICompareCoordinateSystems)
         ' Two references that differ only in their vertical coordinate system count as equal
         ' here.
-        isEqual = targetClone.IsEqualNoVCS(targetSR)
+        isEqual = sourceComparer.IsEqualNoVCS(targetSR)
         Return isEqual
     End Function
 
@@ -338,9 +338,8 @@ Public NotInheritable Class SolvofenGeometry
         If inSegment.IsEmpty Or inSegment.Length = 0.0 Then Return resultPolyline
 
         'Add the segment to a segment collection. This collection will become a polyline object.
-        Dim segment As ISegment = inSegment
         Dim segmentCollection As ISegmentCollection = New PolylineClass
-        segmentCollection.AddSegment(segment, System.Reflection.Missing.Value, System.Reflection.Missing.Value)
+        segmentCollection.AddSegment(inSegment, System.Reflection.Missing.Value, System.Reflection.Missing.Value)
 
         'A segment collection is a polyline. Return the segment collection as a polyline. 
         resultPolyline = CType(segmentCollection, IPolyline5)
@@ -368,10 +367,10 @@ Public NotInheritable Class SolvofenGeometry
 
         Dim targetEnvelope As IEnvelope2 = New EnvelopeClass
         targetEnvelope.PutCoords(minXDomain, minYDomain, maxXDomain, maxYDomain)
-        Dim spatialRef As IRelationalOperator2 = CType(targetEnvelope, IRelationalOperator2)
+        Dim relationalOperator As IRelationalOperator2 = CType(targetEnvelope, IRelationalOperator2)
         ' True only when the sketch envelope lies inside the envelope built from the XY
         ' domain.
-        isWithinSR = spatialRef.Contains(CType(sketchEnvelope, IGeometry))
+        isWithinSR = relationalOperator.Contains(CType(sketchEnvelope, IGeometry))
 
         Return isWithinSR
     End Function

@@ -12,7 +12,7 @@ Public Class SolvofenProgressDialog
     Private _progressDialogFact As IProgressDialogFactory = Nothing
     Private _stepProgressor As IStepProgressor = Nothing
     Private _progressDialog As IProgressDialog2 = Nothing
-    Private _isVisible As Boolean = Nothing
+    Private _isVisible As Boolean = False
 
     Public Sub Cancel()
         If _cancelTracker IsNot Nothing Then

@@ -46,8 +46,6 @@ Public NotInheritable Class SolvofenSchema
         End With
         Dim annoPropsCol As IAnnotateLayerPropertiesCollection2
         annoPropsCol = CType(annoClassExt.AnnoProperties, IAnnotateLayerPropertiesCollection2)
-        Dim classID As Integer
-        classID = -1
 
 
         'Create annotation Feature Class
@@ -55,15 +53,15 @@ Public NotInheritable Class SolvofenSchema
         annoDescriptor = New AnnotationFeatureClassDescription()
         Dim fcDescriptor As IFeatureClassDescription
         fcDescriptor = annoDescriptor
-        Dim sourceWSAnno As IFeatureWorkspaceAnno
+        Dim targetWSAnno As IFeatureWorkspaceAnno
         ' The class is created in the workspace of the target dataset, so it lands in the same
         ' geodatabase as targetFD.
-        sourceWSAnno = CType(targetFD.Workspace, IFeatureWorkspaceAnno)
-        Dim fields2 As IFields2
-        fields2 = CType(sourceFC.Fields, IFields2)
+        targetWSAnno = CType(targetFD.Workspace, IFeatureWorkspaceAnno)
+        Dim sourceFields As IFields2
+        sourceFields = CType(sourceFC.Fields, IFields2)
         ' The source fields are passed as they are, with "DEFAULT" as the configuration keyword.
-        ExportAnnotationSchema = sourceWSAnno.CreateAnnotationClass(targetFCName, _
-                                                                    fields2, _
+        ExportAnnotationSchema = targetWSAnno.CreateAnnotationClass(targetFCName, _
+                                                                    sourceFields, _
                                                                     sourceFC.CLSID, _
                                                                     sourceFC.EXTCLSID, _
                                                                     sourceFC.ShapeFieldName, _
@@ -77,8 +75,8 @@ Public NotInheritable Class SolvofenSchema
 
 ' Only local references are cleared here; the return value set above is kept.
 CleanUp:
-        fields2 = Nothing
-        sourceWSAnno = Nothing
+        sourceFields = Nothing
+        targetWSAnno = Nothing
         fcDescriptor = Nothing
         annoDescriptor = Nothing
         annoPropsCol = Nothing

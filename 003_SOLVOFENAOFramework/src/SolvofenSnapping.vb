@@ -21,7 +21,7 @@ Public NotInheritable Class SolvofenSnapping
 
         Dim snapResult As ISnappingResult
         snapResult = _pointSnapper.Snap(curPoint)
-        _snappingFeedback.Update(snapResult, CInt(0))
+        _snappingFeedback.Update(snapResult, 0)
 
         If Not snapResult Is Nothing Then
             curPoint = snapResult.Location
@@ -36,7 +36,7 @@ Public NotInheritable Class SolvofenSnapping
 
         Dim snapResult As ISnappingResult
         snapResult = _pointSnapper.Snap(curPoint)
-        _snappingFeedback.Update(snapResult, CInt(hDC))
+        _snappingFeedback.Update(snapResult, hDC)
 
         If Not snapResult Is Nothing Then
             curPoint = snapResult.Location
@@ -77,8 +77,8 @@ Public NotInheritable Class SolvofenSnapping
             Exit Sub
         End If
 
-        _snappingFeedback.Update(Nothing, CInt(hDC))
-        _snappingFeedback.Refresh(CInt(hDC))
+        _snappingFeedback.Update(Nothing, hDC)
+        _snappingFeedback.Refresh(hDC)
     End Sub
 
     ''' <summary>

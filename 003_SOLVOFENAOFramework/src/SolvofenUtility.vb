@@ -30,11 +30,11 @@ Public NotInheritable Class SolvofenUtility
         ' geomColl is ByRef, so a caller passing Nothing receives the new polyline. Each call
         ' appends one new path to the collection.
         If geomColl Is Nothing Then geomColl = New Polyline
-        Dim globalSegmentCollection As ISegmentCollection
-        globalSegmentCollection = New Path
-        globalSegmentCollection.AddSegment(inputLine)
+        Dim segPath As ISegmentCollection
+        segPath = New Path
+        segPath.AddSegment(inputLine)
 
-        geomColl.AddGeometry(globalSegmentCollection)
+        geomColl.AddGeometry(segPath)
     End Sub
 
     ''' <summary>
@@ -46,14 +46,14 @@ Public NotInheritable Class SolvofenUtility
 
         If geomColl Is Nothing Then geomColl = New Polyline
 
-        Dim segmentArray As ISegmentCollection = Nothing
+        Dim segPath As ISegmentCollection = Nothing
         Dim line As ILine2 = Nothing
         ' Each line becomes its own path, so n lines give n parts. An empty array adds nothing.
         For i = LBound(inputLines) To UBound(inputLines)
             line = inputLines(i)
-            segmentArray = New Path
-            segmentArray.AddSegment(line)
-            geomColl.AddGeometry(segmentArray)
+            segPath = New Path
+            segPath.AddSegment(line)
+            geomColl.AddGeometry(segPath)
         Next
     End Sub
 
@@ -72,11 +72,11 @@ Public NotInheritable Class SolvofenUtility
         ' Points and multipoints return Nothing. Only line and area shapes have segments.
         If Not (feaGeo.Dimension = esriGeometryDimension.esriGeometry1Dimension) And Not (feaGeo.Dimension = esriGeometryDimension.esriGeometry2Dimension) Then Exit Function
 
-        Dim searchTor As Double = GetSearchTolerance()
-        Dim oPoint As IPoint = New Point
+        Dim searchTolerance As Double = GetSearchTolerance()
+        Dim nearestPoint As IPoint = New Point
         Dim polyline As IPolyline = Nothing
         Dim distFromStart As Double = 0
-        Dim distAlongCurve As Double = 0
+        Dim distFromCurve As Double = 0
         Dim bRightSide As Boolean = False
 
         If feaGeo.GeometryType = esriGeometryType.esriGeometryPolygon Then
@@ -84,17 +84,17 @@ Public NotInheritable Class SolvofenUtility
             Dim topoOper As ITopologicalOperator = polygon
             Dim boundary As IPolyline = topoOper.Boundary
             ' With asRatio True, distFromStart receives the position of the nearest point as a 0
-            ' to 1 ratio along the boundary. distAlongCurve receives the distance from inPoint to
-            ' the boundary, and oPoint receives the nearest point on it.
-            boundary.QueryPointAndDistance(esriSegmentExtension.esriNoExtension, inPoint, True, oPoint, distFromStart, distAlongCurve, bRightSide)
+            ' to 1 ratio along the boundary. distFromCurve receives the distance from inPoint to
+            ' the boundary, and nearestPoint receives the nearest point on it.
+            boundary.QueryPointAndDistance(esriSegmentExtension.esriNoExtension, inPoint, True, nearestPoint, distFromStart, distFromCurve, bRightSide)
             polyline = boundary
             ' A click on a polygon that lies farther from its boundary than the tolerance (for
             ' example, deep inside the interior) returns Nothing. Polylines get no distance check
             ' here.
-            If distAlongCurve - searchTor > 0 Then Exit Function
+            If distFromCurve - searchTolerance > 0 Then Exit Function
         ElseIf feaGeo.GeometryType = esriGeometryType.esriGeometryPolyline Then
             polyline = curFeature.ShapeCopy
-            polyline.QueryPointAndDistance(esriSegmentExtension.esriNoExtension, inPoint, True, oPoint, distFromStart, distAlongCurve, bRightSide)
+            polyline.QueryPointAndDistance(esriSegmentExtension.esriNoExtension, inPoint, True, nearestPoint, distFromStart, distFromCurve, bRightSide)
         End If
 
         If polyline Is Nothing Then Exit Function
@@ -105,9 +105,9 @@ Public NotInheritable Class SolvofenUtility
         Dim outDistFromStart As Double = Nothing
         Dim geomColl As IGeometryCollection = polyline
         Dim hitTest As IHitTest = geomColl
-        ' The hit test starts from oPoint, which already lies on the curve. Its only job is to
+        ' The hit test starts from nearestPoint, which already lies on the curve. Its only job is to
         ' recover which part and which segment hold that point.
-        Dim hasHit As Boolean = hitTest.HitTest(oPoint, searchTor, esriGeometryHitPartType.esriGeometryPartBoundary, outPoint, outDistFromStart, partIndex, segmentIndex, bRightSide)
+        Dim hasHit As Boolean = hitTest.HitTest(nearestPoint, searchTolerance, esriGeometryHitPartType.esriGeometryPartBoundary, outPoint, outDistFromStart, partIndex, segmentIndex, bRightSide)
 
         If hasHit Then
             Dim segmentCollection As ISegmentCollection = geomColl.Geometry(partIndex)
@@ -116,9 +116,9 @@ Public NotInheritable Class SolvofenUtility
             Dim tempLine As ILine2 = New Line
             If TypeOf segment Is ICircularArc Or TypeOf segment Is IBezierCurve Or TypeOf segment Is IEllipticArc Then
                 ' Curved segments cannot be returned as ILine2, so a tangent line of length 1000
-                ' is taken instead. It is taken at distFromStart, first made the ratio of oPoint
+                ' is taken instead. It is taken at distFromStart, first made the ratio of nearestPoint
                 ' along this segment, and extended from the segment's start when needed.
-                segment.QueryPointAndDistance(esriSegmentExtension.esriNoExtension, oPoint, True, outPoint, distFromStart, distAlongCurve, bRightSide)
+                segment.QueryPointAndDistance(esriSegmentExtension.esriNoExtension, nearestPoint, True, outPoint, distFromStart, distFromCurve, bRightSide)
                 segment.QueryTangent(esriSegmentExtension.esriExtendAtFrom, distFromStart, True, 1000, tempLine)
             Else
                 ' A straight segment is passed on as it is. It belongs to the copied shape, so
@@ -142,11 +142,11 @@ Public NotInheritable Class SolvofenUtility
     Public Sub ConvertToPolyline(ByRef geomColl As IGeometryCollection, inSegment As ISegment)
 
         If geomColl Is Nothing Then geomColl = New Polyline
-        Dim globalSegmentCollection As ISegmentCollection
-        globalSegmentCollection = New Path
-        globalSegmentCollection.AddSegment(inSegment)
+        Dim segPath As ISegmentCollection
+        segPath = New Path
+        segPath.AddSegment(inSegment)
 
-        geomColl.AddGeometry(globalSegmentCollection)
+        geomColl.AddGeometry(segPath)
     End Sub
 
     ''' <summary>
@@ -177,14 +177,14 @@ Public NotInheritable Class SolvofenUtility
         If inSegment.IsEmpty = True Or inSegment.Length = 0 Then Exit Sub
 
         'convert segment to polyline
-        Dim globalSegmentCollection As ISegmentCollection
+        Dim segPath As ISegmentCollection
         ' The segment is wrapped in a path and polyline because DrawPolyline takes a polyline.
-        globalSegmentCollection = New Path
-        globalSegmentCollection.AddSegment(inSegment)
+        segPath = New Path
+        segPath.AddSegment(inSegment)
 
         Dim geomcoll As IGeometryCollection
         geomcoll = New Polyline
-        geomcoll.AddGeometry(globalSegmentCollection)
+        geomcoll.AddGeometry(segPath)
 
         Dim line As IPolyline5
         line = geomcoll
@@ -388,15 +388,15 @@ Public NotInheritable Class SolvofenUtility
             curMapScale = map.MapScale
             curScaleRatio = mxApp2.Display.DisplayTransformation.ScaleRatio
         End If
-        Dim realScale As Double = 0.0
+        Dim scaledTolerance As Double = 0.0
         If curMapScale > 0 Then
             ' The tolerance is rescaled by display scale ratio over map scale. For example, a
             ' tolerance of 5 with ScaleRatio 2000 and MapScale 1000 gives 10.
-            realScale = searchTolerance * (curScaleRatio / curMapScale)
+            scaledTolerance = searchTolerance * (curScaleRatio / curMapScale)
         Else
-            realScale = searchTolerance
+            scaledTolerance = searchTolerance
         End If
-        Return realScale
+        Return scaledTolerance
     End Function
 
     ''' <summary>
@@ -435,7 +435,7 @@ Public NotInheritable Class SolvofenUtility
         Dim annoFeatLayer As IFeatureLayer2 = Nothing
         Dim featureClass As IFeatureClass = Nothing
         Dim shapeFieldName As String = ""
-        Dim featureTable As IFeatureCursor = Nothing
+        Dim featureCursor As IFeatureCursor = Nothing
         layers.Reset()
         Dim layer As ILayer = layers.Next
         Do Until layer Is Nothing
@@ -457,11 +457,11 @@ Public NotInheritable Class SolvofenUtility
                             End With
                             ' With a non-recycling cursor the returned feature stays usable after
                             ' the cursor is released.
-                            featureTable = featureClass.Search(spatialFilter, False)
-                            locatedFeature = featureTable.NextFeature
+                            featureCursor = featureClass.Search(spatialFilter, False)
+                            locatedFeature = featureCursor.NextFeature
                             ' The cursor is released right away because only the first row is
                             ' needed.
-                            Marshal.ReleaseComObject(featureTable)
+                            Marshal.ReleaseComObject(featureCursor)
                             ' Layers are visited in map order, so the first layer with a hit wins.
                             If Not locatedFeature Is Nothing Then Exit Do
                         End If
@@ -507,7 +507,7 @@ Public NotInheritable Class SolvofenUtility
         Dim featLayer As IFeatureLayer2 = Nothing
         Dim featureClass As IFeatureClass = Nothing
         Dim shapeFieldName As String = ""
-        Dim featureTable As IFeatureCursor = Nothing
+        Dim featureCursor As IFeatureCursor = Nothing
         layers.Reset()
         Dim layer As ILayer = layers.Next
         Do Until layer Is Nothing
@@ -525,9 +525,9 @@ Public NotInheritable Class SolvofenUtility
                                 .OutputSpatialReference(shapeFieldName) = map.SpatialReference
                                 .GeometryField = shapeFieldName
                             End With
-                            featureTable = featureClass.Search(spatialFilter, False)
-                            locatedFeature = featureTable.NextFeature
-                            Marshal.ReleaseComObject(featureTable)
+                            featureCursor = featureClass.Search(spatialFilter, False)
+                            locatedFeature = featureCursor.NextFeature
+                            Marshal.ReleaseComObject(featureCursor)
                             If Not locatedFeature Is Nothing Then Exit Do
                         End If
                     End If
@@ -578,10 +578,10 @@ Public NotInheritable Class SolvofenUtility
 
         ' Unlike the other locate methods, this one searches through the layer rather than the
         ' feature class.
-        Dim featureTable As IFeatureCursor = featureLayer.Search(spatialFilter, False)
-        locatedFeature = featureTable.NextFeature
+        Dim featureCursor As IFeatureCursor = featureLayer.Search(spatialFilter, False)
+        locatedFeature = featureCursor.NextFeature
 
-        Marshal.ReleaseComObject(featureTable)
+        Marshal.ReleaseComObject(featureCursor)
 
         Return locatedFeature
     End Function
@@ -619,7 +619,7 @@ Public NotInheritable Class SolvofenUtility
         Dim featLayer As IFeatureLayer = Nothing
         Dim featureClass As IFeatureClass = Nothing
         Dim shapeFieldName As String = ""
-        Dim featureTable As IFeatureCursor = Nothing
+        Dim featureCursor As IFeatureCursor = Nothing
         Dim feature As IFeature = Nothing
         layers.Reset()
         Dim layer As ILayer = layers.Next
@@ -639,25 +639,23 @@ Public NotInheritable Class SolvofenUtility
                                 .GeometryField = shapeFieldName
                             End With
                             ' This cursor is recycling, and only the first row is used.
-                            featureTable = featureClass.Search(spatialFilter, True)
-                            feature = featureTable.NextFeature
-                            Marshal.ReleaseComObject(featureTable)
+                            featureCursor = featureClass.Search(spatialFilter, True)
+                            feature = featureCursor.NextFeature
+                            Marshal.ReleaseComObject(featureCursor)
                             If Not feature Is Nothing Then
                                 If featureClass.ShapeType = esriGeometryType.esriGeometryPolygon Then
                                     Dim polygon As IPolygon4 = feature.ShapeCopy
                                     Dim topoOper As ITopologicalOperator4 = polygon
                                     polyline = topoOper.Boundary
                                     Dim pPoint As IPoint = New Point
-                                    Dim distFromStart As Double = -1
-                                    ' Here the distance from the curve goes into distFromStart,
-                                    ' and the along-curve output is discarded. The comparison
-                                    ' below therefore tests how far the point lies from the
-                                    ' boundary.
-                                    polyline.QueryPointAndDistance(esriSegmentExtension.esriNoExtension, point, True, pPoint, 0, distFromStart, True)
+                                    Dim distFromCurve As Double = -1
+                                    ' The along-curve output is discarded, so the comparison
+                                    ' below tests how far the point lies from the boundary.
+                                    polyline.QueryPointAndDistance(esriSegmentExtension.esriNoExtension, point, True, pPoint, 0, distFromCurve, True)
                                     ' A polygon hit only counts when the point is within tolerance
                                     ' of its edge. A click well inside the polygon releases the
                                     ' boundary and moves on to the next layer.
-                                    If distFromStart - searchTolerance <= 0 Then
+                                    If distFromCurve - searchTolerance <= 0 Then
                                         Exit Do
                                     Else
                                         Marshal.ReleaseComObject(polyline)
@@ -713,7 +711,7 @@ Public NotInheritable Class SolvofenUtility
         Dim featLayer As IFeatureLayer2 = Nothing
         Dim featureClass As IFeatureClass = Nothing
         Dim shapeFieldName As String = ""
-        Dim featureTable As IFeatureCursor = Nothing
+        Dim featureCursor As IFeatureCursor = Nothing
         layers.Reset()
         Dim layer As ILayer = layers.Next
         Do Until layer Is Nothing
@@ -728,9 +726,9 @@ Public NotInheritable Class SolvofenUtility
                                 .OutputSpatialReference(shapeFieldName) = map.SpatialReference
                                 .GeometryField = shapeFieldName
                             End With
-                            featureTable = featureClass.Search(spatialFilter, False)
-                            locatedFeature = featureTable.NextFeature
-                            Marshal.ReleaseComObject(featureTable)
+                            featureCursor = featureClass.Search(spatialFilter, False)
+                            locatedFeature = featureCursor.NextFeature
+                            Marshal.ReleaseComObject(featureCursor)
                             If Not locatedFeature Is Nothing Then Exit Do
                         End If
                     End If
@@ -772,7 +770,7 @@ Public NotInheritable Class SolvofenUtility
         Dim featLayer As IFeatureLayer2 = Nothing
         Dim featureClass As IFeatureClass = Nothing
         Dim shapeFieldName As String = ""
-        Dim featureTable As IFeatureCursor = Nothing
+        Dim featureCursor As IFeatureCursor = Nothing
         layers.Reset()
         Dim layer As ILayer = layers.Next
         Do Until layer Is Nothing
@@ -787,9 +785,9 @@ Public NotInheritable Class SolvofenUtility
                                 .OutputSpatialReference(shapeFieldName) = map.SpatialReference
                                 .GeometryField = shapeFieldName
                             End With
-                            featureTable = featureClass.Search(spatialFilter, False)
-                            locatedFeature = featureTable.NextFeature
-                            Marshal.ReleaseComObject(featureTable)
+                            featureCursor = featureClass.Search(spatialFilter, False)
+                            locatedFeature = featureCursor.NextFeature
+                            Marshal.ReleaseComObject(featureCursor)
                             If Not locatedFeature Is Nothing Then Exit Do
                         End If
                     End If
@@ -835,7 +833,7 @@ Public NotInheritable Class SolvofenUtility
         Dim featLayer As IFeatureLayer2 = Nothing
         Dim featureClass As IFeatureClass = Nothing
         Dim shapeFieldName As String = ""
-        Dim featureTable As IFeatureCursor = Nothing
+        Dim featureCursor As IFeatureCursor = Nothing
         layers.Reset()
         Dim layer As ILayer = layers.Next
         Do Until layer Is Nothing
@@ -850,9 +848,9 @@ Public NotInheritable Class SolvofenUtility
                                 .OutputSpatialReference(shapeFieldName) = map.SpatialReference
                                 .GeometryField = shapeFieldName
                             End With
-                            featureTable = featureClass.Search(spatialFilter, False)
-                            locatedFeature = featureTable.NextFeature
-                            Marshal.ReleaseComObject(featureTable)
+                            featureCursor = featureClass.Search(spatialFilter, False)
+                            locatedFeature = featureCursor.NextFeature
+                            Marshal.ReleaseComObject(featureCursor)
                             If Not locatedFeature Is Nothing Then
                                 ' featureLayer is assigned only on a hit. With no hit it keeps
                                 ' whatever value the caller passed.
@@ -900,7 +898,7 @@ Public NotInheritable Class SolvofenUtility
         Dim featLayer As IFeatureLayer2 = Nothing
         Dim featureClass As IFeatureClass = Nothing
         Dim shapeFieldName As String = ""
-        Dim featureTable As IFeatureCursor = Nothing
+        Dim featureCursor As IFeatureCursor = Nothing
         layers.Reset()
         Dim layer As ILayer = layers.Next
         Do Until layer Is Nothing
@@ -915,9 +913,9 @@ Public NotInheritable Class SolvofenUtility
                                 .OutputSpatialReference(shapeFieldName) = map.SpatialReference
                                 .GeometryField = shapeFieldName
                             End With
-                            featureTable = featureClass.Search(spatialFilter, False)
-                            locatedFeature = featureTable.NextFeature
-                            Marshal.ReleaseComObject(featureTable)
+                            featureCursor = featureClass.Search(spatialFilter, False)
+                            locatedFeature = featureCursor.NextFeature
+                            Marshal.ReleaseComObject(featureCursor)
                             If Not locatedFeature Is Nothing Then
                                 ' featureLayer is assigned only on a hit. With no hit it keeps
                                 ' whatever value the caller passed.
@@ -982,8 +980,8 @@ Public NotInheritable Class SolvofenUtility
         End If
 
         ' The bookmark is used only to zoom the given map to the computed extent.
-        Dim aoiTool As IAOIBookmark = New AOIBookmark()
-        With aoiTool
+        Dim aoiBookmark As IAOIBookmark = New AOIBookmark()
+        With aoiBookmark
             .Location = zoomExtent
             .ZoomTo(inMap)
         End With
@@ -1016,8 +1014,8 @@ Public NotInheritable Class SolvofenUtility
         'zoom to features
         zoomExtent.Expand(1.2, 1.2, True)
 
-        Dim aoiTool As IAOIBookmark = New AOIBookmark()
-        With aoiTool
+        Dim aoiBookmark As IAOIBookmark = New AOIBookmark()
+        With aoiBookmark
             .Location = zoomExtent
             .ZoomTo(inMap)
         End With

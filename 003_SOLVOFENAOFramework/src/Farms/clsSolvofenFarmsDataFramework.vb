@@ -26,7 +26,7 @@ Namespace Farms
     StateLayer = 10
     PbaProjectLayer = 11
     ''' <summary>
-    ''' Values 0 to 9 are consecutive. Other is 99, so the highest value is not a count of layer
+    ''' Values 0 to 11 are consecutive. Other is 99, so the highest value is not a count of layer
     ''' types.
     ''' </summary>
     Other = 99
