@@ -18,7 +18,7 @@ Partial Class FarmsSettingsForm
     Friend WithEvents MenuStripMain As System.Windows.Forms.MenuStrip
     Friend WithEvents MenuItemHelpMenu As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuItemHelp As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents MeuItemAbout As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuItemAbout As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents BindingNavigatorSaveItem As System.Windows.Forms.ToolStripButton
     Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents MenuItemChangeProject As System.Windows.Forms.ToolStripMenuItem

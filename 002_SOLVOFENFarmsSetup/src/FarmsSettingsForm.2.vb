@@ -1,13 +1,10 @@
 Imports System.Globalization
 
-Imports ESRI.ArcGIS.Version
 Imports ESRI.ArcGIS.Catalog
 Imports ESRI.ArcGIS.CatalogUI
 Imports ESRI.ArcGIS.Geodatabase
 
 Imports SOLVOFEN
-Imports SOLVOFEN.Views
-Imports SOLVOFEN.Extensions
 Imports SOLVOFEN.solvofenSystem
 Imports SOLVOFEN.solvofenSystem.Net
 Imports SOLVOFEN.AO.Framework
@@ -20,7 +17,7 @@ Partial Public Class FarmsSettingsForm
     Private Property PbaProject As SolvofenProject = Nothing
 
     Private Property FarmsLayers As Dictionary(Of String, FarmsOverlayLayer) = Nothing
-    Private Property RemoveLayers As List(Of String) = New List(Of String)
+    Private Property RemovedLayerIdentifiers As List(Of String) = New List(Of String)
     Private Property FarmsDataset As DataSet = Nothing
     Private Property OverlayTable As FarmsOverlayTable = Nothing
     Private Property FarmsIdentities As SolvofenFarmsPbaIdentities = Nothing
@@ -48,11 +45,11 @@ Partial Public Class FarmsSettingsForm
 
         Dim parcelLayerFound As Boolean = False
         Dim soilLayerFound As Boolean = False
-        Dim farmsOverlayLayer As FarmsOverlayLayer = Nothing
+        Dim overlayLayer As FarmsOverlayLayer = Nothing
 
-        For Each farmsOverlayLayer In
+        For Each overlayLayer In
                 FarmsLayers.Values
-            If (farmsOverlayLayer.LayerType = FarmsLayerType.ParcelLayer) Then
+            If (overlayLayer.LayerType = FarmsLayerType.ParcelLayer) Then
                 parcelLayerFound = True
                 Exit For
             End If
@@ -60,18 +57,18 @@ Partial Public Class FarmsSettingsForm
 
         If Not parcelLayerFound Then
 
-            farmsOverlayLayer = New FarmsOverlayLayer()
-            farmsOverlayLayer.LayerIdentifier = "Parcels"
+            overlayLayer = New FarmsOverlayLayer()
+            overlayLayer.LayerIdentifier = "Parcels"
 
             ' Dictionary.Add throws if the key "Parcels" is already held by a layer whose type is
             ' not ParcelLayer.
-            FarmsLayers.Add(farmsOverlayLayer.LayerIdentifier, farmsOverlayLayer)
+            FarmsLayers.Add(overlayLayer.LayerIdentifier, overlayLayer)
 
         End If
 
-        For Each farmsOverlayLayer In
+        For Each overlayLayer In
                 FarmsLayers.Values
-            If (farmsOverlayLayer.LayerType = FarmsLayerType.SoilsLayer) Then
+            If (overlayLayer.LayerType = FarmsLayerType.SoilsLayer) Then
                 soilLayerFound = True
                 Exit For
             End If
@@ -79,12 +76,12 @@ Partial Public Class FarmsSettingsForm
 
         If Not soilLayerFound Then
 
-            farmsOverlayLayer = New FarmsOverlayLayer()
-            farmsOverlayLayer.LayerIdentifier = "Soils"
+            overlayLayer = New FarmsOverlayLayer()
+            overlayLayer.LayerIdentifier = "Soils"
 
             ' Same rule as for parcels: Add throws if the key "Soils" is already held by a
             ' non-soil layer.
-            FarmsLayers.Add(farmsOverlayLayer.LayerIdentifier, farmsOverlayLayer)
+            FarmsLayers.Add(overlayLayer.LayerIdentifier, overlayLayer)
 
         End If
 
@@ -94,17 +91,17 @@ Partial Public Class FarmsSettingsForm
     ''' Only a stored value of "Y", in any letter case, returns True. Any other value, another
     ''' project type or no setup table gives False.
     ''' </summary>
-    Private Function GetUseFarmsPinGlyph(ByVal farmsProject As SolvofenProject) As Boolean
+    Private Function GetUseFarmsParcelGlyph(ByVal project As SolvofenProject) As Boolean
 
         Dim useFarmsGlyph = False
 
-        If Not farmsProject Is Nothing AndAlso
-            (farmsProject.ProjectType = SolvofenProductCode.Farms) AndAlso
-            Not farmsProject.SetupTable Is Nothing Then
+        If Not project Is Nothing AndAlso
+            (project.ProjectType = SolvofenProductCode.Farms) AndAlso
+            Not project.SetupTable Is Nothing Then
 
-            Dim blnSelectUseFarmsParcelGlyph = farmsProject.SetupTable.SelectVariableValue("FARMS", "Any", "Overlay", "UseFarmsParcelGlyph")
+            Dim storedUseFarmsParcelGlyph = project.SetupTable.SelectVariableValue("FARMS", "Any", "Overlay", "UseFarmsParcelGlyph")
 
-            If blnSelectUseFarmsParcelGlyph.Equals("Y", StringComparison.CurrentCultureIgnoreCase) Then
+            If storedUseFarmsParcelGlyph.Equals("Y", StringComparison.CurrentCultureIgnoreCase) Then
                 useFarmsGlyph = True
             End If
 
@@ -119,14 +116,14 @@ Partial Public Class FarmsSettingsForm
         ' With nothing selected (index -1), the binding and filter stay as they were.
         If Me.ComboBoxComponent.SelectedIndex >= 0 Then
 
-            Dim varTarget = Convert.ToString(Me.ComboBoxComponent.SelectedItem)
+            Dim componentTarget = Convert.ToString(Me.ComboBoxComponent.SelectedItem)
 
             Try
 
                 If Not Me.DataGridViewSetup.AutoGenerateColumns Then Me.DataGridViewSetup.AutoGenerateColumns = True
                 ' The filter is set before the data source, so rows from other components are not
                 ' shown in the grid.
-                Me.BindingSourceSetup.Filter = "ComponentTarget = '" & varTarget & "'"
+                Me.BindingSourceSetup.Filter = "ComponentTarget = '" & componentTarget & "'"
 
                 Me.BindingSourceSetup.DataSource = Me.FarmsProject.SetupTable.Table
 

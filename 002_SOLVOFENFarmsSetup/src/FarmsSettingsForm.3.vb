@@ -35,14 +35,13 @@ Partial Public Class FarmsSettingsForm
 
         ' Load the state codes.
         ComboBoxState.Items.Clear()
-        Dim stateCodes As List(Of String) = SolvofenUnitedStates.StateCodes
-        ComboBoxState.DataSource = stateCodes
+        ComboBoxState.DataSource = SolvofenUnitedStates.StateCodes
         ' "IL" is only the default. It is replaced when the stored state code is in the list.
         ComboBoxState.SelectedItem = "IL"
 
         ' Make sure the overlay results table exists and has a valid schema.
         FarmsDataset = FarmsProject.NonSystemTables(FarmsProject.DefaultSchema, False, False, "")
-        Dim strOverlayTableName As String = "Overlay"
+        Dim strOverlayTableName As String = FarmsOverlayTable.TableName
         ' With a schema the name becomes, for example, "dbo.Overlay". It must match how
         ' NonSystemTables names its tables, or the Contains check treats the table as missing and
         ' tries to create it again.
@@ -108,7 +107,7 @@ Partial Public Class FarmsSettingsForm
             MessageBox.Show(strError, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Information)
         End If
 
-        ButtonUseFarmsGlyph.Checked = GetUseFarmsPinGlyph(FarmsProject)
+        ButtonUseFarmsGlyph.Checked = GetUseFarmsParcelGlyph(FarmsProject)
         FarmsIdentities = SolvofenSettings.GetFarmsPbaIdentities(FarmsProject)
         FarmsLayers = SolvofenSettings.GetFarmsOverlayLayers(FarmsProject)
         AddRequiredOverlayLayers()
@@ -151,7 +150,7 @@ Partial Public Class FarmsSettingsForm
         FarmsProject.SetupTable.InsertSetting("FARMS", "Any", "FARMS", "CountyName", "String", TextBoxCountyName.Text)
         ' Store the county's state code.
         FarmsProject.SetupTable.InsertSetting("FARMS", "Any", "FARMS", "StateCode", "String", ComboBoxState.SelectedItem.ToString)
-        ' Store the use FarmsPinGlyph setting.
+        ' Store the use FarmsParcelGlyph setting.
         strVariableValue = "N"
         ' The flag is stored as "Y" or "N", not as a Boolean.
         If ButtonUseFarmsGlyph.Checked Then strVariableValue = "Y"
@@ -174,16 +173,16 @@ Partial Public Class FarmsSettingsForm
         If Not strUserDomain.Equals("") Then strUserName = String.Concat(strUserDomain, "\", strUserName)
 
         Dim strEncryptedXml As String = ""
-        Dim strOSUserName As String = ""
-        Dim strOSPassword As String = ""
+        Dim strLayerUsername As String = ""
+        Dim strLayerPassword As String = ""
 
-        Dim str_OverlayLayerName As String
+        Dim strLayerIdentifier As String
         ' Removed layers are deleted under both this user and "Any". Otherwise the shared entry
         ' would bring the layer back on the next load.
-        For Each str_OverlayLayerName In RemoveLayers
-            FarmsProject.SetupTable.DeleteSetting("FARMS", strUserName, "OverlayLayers", str_OverlayLayerName)
+        For Each strLayerIdentifier In RemovedLayerIdentifiers
+            FarmsProject.SetupTable.DeleteSetting("FARMS", strUserName, "OverlayLayers", strLayerIdentifier)
             ' We won't check if an overlay layer has been set under username "Any".
-            FarmsProject.SetupTable.DeleteSetting("FARMS", "Any", "OverlayLayers", str_OverlayLayerName)
+            FarmsProject.SetupTable.DeleteSetting("FARMS", "Any", "OverlayLayers", strLayerIdentifier)
         Next
         For Each overlayLayer As FarmsOverlayLayer In FarmsLayers.Values
             ' Check for the delete existing OS layer toggle.
@@ -204,7 +203,7 @@ Partial Public Class FarmsSettingsForm
 
             ' Save the conntection information of the the layer for all users
             ' except for the name and password of the configured user.
-            strOSUserName = overlayLayer.Username : strOSPassword = overlayLayer.Password
+            strLayerUsername = overlayLayer.Username : strLayerPassword = overlayLayer.Password
             overlayLayer.Username = "" : overlayLayer.Password = ""
             strWriter = New StringWriter
             serializer = New XmlSerializer(overlayLayer.GetType)
@@ -213,7 +212,7 @@ Partial Public Class FarmsSettingsForm
             ' workspace type. It holds the connection details with an empty username and password.
             FarmsProject.SetupTable.InsertSetting("FARMS", "Any", "OverlayLayers", overlayLayer.LayerIdentifier, "String", strWriter.ToString)
             strWriter.Close()
-            overlayLayer.Username = strOSUserName : overlayLayer.Password = strOSPassword
+            overlayLayer.Username = strLayerUsername : overlayLayer.Password = strLayerPassword
         Next
         FarmsProject.SetupTable.InsertSetting("FARMS", "Any", "Overlay", "ParcelLayerPinField", "String", ParcelPinField)
         ' Save the PBA identities.
@@ -316,8 +315,8 @@ Partial Public Class FarmsSettingsForm
             FarmsIdentities.AddStandard()
             For Each gridRow As DataGridViewRow In DataGridViewPbaIdentities.Rows
                 If Not gridRow.IsNewRow Then
-                    strFarmsColumn = Convert.ToString(gridRow.Cells(0).Value)
-                    strPbaColumn = Convert.ToString(gridRow.Cells(1).Value)
+                    strFarmsColumn = Convert.ToString(gridRow.Cells(ColumnFarmsIdentifier.Name).Value)
+                    strPbaColumn = Convert.ToString(gridRow.Cells(ColumnPbaColumns.Name).Value)
                     If Me.FarmsIdentities.IsRequiredIdentity(strFarmsColumn) AndAlso String.IsNullOrEmpty(strPbaColumn) Then
                         MessageBox.Show(String.Concat("The identity, ", strFarmsColumn, ", requires a ", SolvofenProductInformation.GetProductName(SolvofenProductCode.PBA), _
                                                       " column to continue."), "Required", MessageBoxButtons.OK, MessageBoxIcon.Information) : Exit Function

@@ -3,7 +3,6 @@ Imports System.Security.Policy
 Imports System.Security.Principal
 Imports SOLVOFEN
 Imports SOLVOFEN.Farms
-Imports SOLVOFEN.IO
 Imports SOLVOFEN.solvofenSystem
 Imports SOLVOFEN.solvofenSystem.Net
 Imports SOLVOFEN.AO.Framework.Farms
@@ -80,7 +79,7 @@ Partial Public Class FarmsSettingsForm
         End If
 
     End Sub
-    Private Sub ComboBoxComponents_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBoxComponent.SelectedIndexChanged
+    Private Sub ComboBoxComponent_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBoxComponent.SelectedIndexChanged
 
         SetupGridBinding()
 
@@ -134,7 +133,7 @@ Partial Public Class FarmsSettingsForm
 
                 ToolStripButtonEditLayer.Enabled = (thisgrid.SelectedRows.Count = 1)
 
-                Dim overlaytypecount As Integer = 0
+                Dim removablelayercount As Integer = 0
 
                 If (thisgrid.SelectedRows.Count > 0) Then
 
@@ -147,13 +146,13 @@ Partial Public Class FarmsSettingsForm
                         ' Parcel and project layers can never be removed. Remove is enabled if at
                         ' least one selected row is another layer type.
                         If Not (thislayer.LayerType = FarmsLayerType.ParcelLayer OrElse thislayer.LayerType = FarmsLayerType.PbaProjectLayer) Then
-                            overlaytypecount += 1
+                            removablelayercount += 1
                         End If
                     Next
 
                 End If
 
-                ToolStripButtonRemoveLayer.Enabled = (overlaytypecount > 0)
+                ToolStripButtonRemoveLayer.Enabled = (removablelayercount > 0)
 
         End Select
 
@@ -249,14 +248,12 @@ Partial Public Class FarmsSettingsForm
     End Sub
     Private Sub DataGridViewPbaIdentities_CellValidating(sender As Object, e As DataGridViewCellValidatingEventArgs) Handles DataGridViewPbaIdentities.CellValidating
 
-        Dim thisdefaultvalue As String = DataGridViewFieldMapping.Columns(e.ColumnIndex).DefaultCellStyle.NullValue.ToString
-
-        Dim targetcolumnname As String = Convert.ToString(e.FormattedValue)
+        Dim enteredvalue As String = Convert.ToString(e.FormattedValue)
 
         If (e.ColumnIndex = 0) Then
 
             ' An empty identity name is rejected.
-            If (String.IsNullOrEmpty(targetcolumnname)) Then
+            If (String.IsNullOrEmpty(enteredvalue)) Then
                 MessageBox.Show(SolvofenProductInformation.GetProductName(SolvofenProductCode.FARMS) & " identity is required.", "Required", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 e.Cancel = True
             End If
@@ -265,7 +262,7 @@ Partial Public Class FarmsSettingsForm
                 If Not otherrow.IsNewRow AndAlso (Not otherrow.Index = e.RowIndex) Then
                     ' Identity names are compared case-insensitively in the current culture. The
                     ' new-row placeholder and the row being edited are skipped.
-                    If Convert.ToString(otherrow.Cells(e.ColumnIndex).Value).Equals(targetcolumnname, StringComparison.CurrentCultureIgnoreCase) Then ' this is the other row
+                    If Convert.ToString(otherrow.Cells(e.ColumnIndex).Value).Equals(enteredvalue, StringComparison.CurrentCultureIgnoreCase) Then ' this is the other row
                         MessageBox.Show(SolvofenProductInformation.GetProductName(SolvofenProductCode.FARMS) & " identity already exists.", "Duplicate", MessageBoxButtons.OK, MessageBoxIcon.Information)
                         e.Cancel = True
                     End If
@@ -278,7 +275,7 @@ Partial Public Class FarmsSettingsForm
                 If Not otherrow.IsNewRow AndAlso (Not otherrow.Index = e.RowIndex) Then
                     ' Column mappings are compared with an ordinal, case-sensitive Equals, unlike
                     ' identity names.
-                    If Convert.ToString(otherrow.Cells(e.ColumnIndex).Value).Equals(targetcolumnname) Then ' this is the other row
+                    If Convert.ToString(otherrow.Cells(e.ColumnIndex).Value).Equals(enteredvalue) Then ' this is the other row
                         MessageBox.Show("The " & SolvofenProductInformation.GetProductName(SolvofenProductCode.ESRI_GIS) & " column has already been mapped to a " & SolvofenProductInformation.GetProductName(SolvofenProductCode.FARMS) & " identity.", "Duplicate", MessageBoxButtons.OK, MessageBoxIcon.Information)
                         e.Cancel = True
                     End If
@@ -318,9 +315,9 @@ Partial Public Class FarmsSettingsForm
         ' Save stays disabled until a cell edit, add or delete enables it again.
         Me.BindingNavigatorSaveItem.Enabled = False
 
-        Dim updatesetuppable As DataTable = CType(Me.BindingSourceSetup.DataSource, DataTable)
+        Dim updatesetuptable As DataTable = CType(Me.BindingSourceSetup.DataSource, DataTable)
 
-        FarmsProject.SetupTable.Update(updatesetuppable)
+        FarmsProject.SetupTable.Update(updatesetuptable)
 
         ' The grid is rebound after the update, so it reflects what was written.
         SetupGridBinding()
@@ -398,15 +395,14 @@ Partial Public Class FarmsSettingsForm
 
         Try
 
-            Dim intHelpTopicID As Integer = Me.Handle.ToInt32
-            HtmlHelp(intHelpTopicID, "FARMS.chm", 0, 0)
+            HtmlHelp(Me.Handle.ToInt32, "FARMS.chm", 0, 0)
 
         Catch ex As Exception
             SolvofenLog.LogError(ex, Nothing, True)
         End Try
 
     End Sub
-    Private Sub MeuItemAbout_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MeuItemAbout.Click
+    Private Sub MenuItemAbout_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItemAbout.Click
 
         Dim aboutform As New SOLVOFEN.solvofenSystem.SolvofenAboutForm(SolvofenProductCode.FARMS)
         aboutform.ShowDialog(Me)
@@ -427,7 +423,7 @@ Partial Public Class FarmsSettingsForm
 
             Case TabPagePbaConnection.Name '--------------------------------------------------------------------------------------------------------------------------------
 
-                Dim setuptablename As String = ""
+                Dim setuptablemessage As String = ""
 
                 If Not (PbaProject Is Nothing) Then
 
@@ -437,9 +433,9 @@ Partial Public Class FarmsSettingsForm
                         validationstatus = "VALID"
 
                         PbaProject.OpenConnection("")
-                        ' Whatever OpenSetupTable leaves in setuptablename becomes the status
+                        ' Whatever OpenSetupTable leaves in setuptablemessage becomes the status
                         ' cell's tooltip.
-                        If Not PbaProject.OpenSetupTable(setuptablename, False) Then
+                        If Not PbaProject.OpenSetupTable(setuptablemessage, False) Then
                             statusicon = My.Resources.PbaConnectionFailed
                             validationstatus = "INVALID"
                         End If
@@ -454,7 +450,7 @@ Partial Public Class FarmsSettingsForm
                             ' Cell 2 of row 0 is the status column of the single connection row.
                             Me.DataGridViewPbaConnection.Rows(0).Cells(2).Value = statusicon
                             Me.DataGridViewPbaConnection.Rows(0).Tag = validationstatus
-                            Me.DataGridViewPbaConnection.Rows(0).Cells(2).ToolTipText = setuptablename
+                            Me.DataGridViewPbaConnection.Rows(0).Cells(2).ToolTipText = setuptablemessage
                         End If
 
                         ' The connection is only open for this test and is closed on every tab
@@ -652,9 +648,9 @@ Partial Public Class FarmsSettingsForm
                     If Not (layer.LayerType = FarmsLayerType.ParcelLayer OrElse layer.LayerType = FarmsLayerType.PbaProjectLayer) Then
                         FarmsLayers.Remove(LayerIdentifier)
                         DataGridViewOverlayLayers.Rows.Remove(row)
-                        ' Removed identifiers are kept in RemoveLayers, since the layer is no
+                        ' Removed identifiers are kept in RemovedLayerIdentifiers, since the layer is no
                         ' longer in FarmsLayers.
-                        RemoveLayers.Add(LayerIdentifier)
+                        RemovedLayerIdentifiers.Add(LayerIdentifier)
                     End If
 
                 Next

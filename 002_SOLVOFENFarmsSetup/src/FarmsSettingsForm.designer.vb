@@ -98,7 +98,7 @@ Partial Class FarmsSettingsForm
         Me.MenuItemHelpMenu = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuItemHelp = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStripSeparator1 = New System.Windows.Forms.ToolStripSeparator()
-        Me.MeuItemAbout = New System.Windows.Forms.ToolStripMenuItem()
+        Me.MenuItemAbout = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuItemChangeProject = New System.Windows.Forms.ToolStripMenuItem()
         CType(Me.DataGridViewSetup, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.BindingNavigatorSetup, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -1015,7 +1015,7 @@ Partial Class FarmsSettingsForm
         'MenuItemHelpMenu
         '
         Me.MenuItemHelpMenu.Alignment = System.Windows.Forms.ToolStripItemAlignment.Right
-        Me.MenuItemHelpMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuItemHelp, Me.ToolStripSeparator1, Me.MeuItemAbout})
+        Me.MenuItemHelpMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MenuItemHelp, Me.ToolStripSeparator1, Me.MenuItemAbout})
         Me.MenuItemHelpMenu.Image = My.Resources.Resources.Help
         Me.MenuItemHelpMenu.Name = "MenuItemHelpMenu"
         Me.MenuItemHelpMenu.Size = New System.Drawing.Size(60, 20)
@@ -1033,12 +1033,12 @@ Partial Class FarmsSettingsForm
         Me.ToolStripSeparator1.Name = "ToolStripSeparator1"
         Me.ToolStripSeparator1.Size = New System.Drawing.Size(145, 6)
         '
-        'MeuItemAbout
+        'MenuItemAbout
         '
-        Me.MeuItemAbout.Image = My.Resources.Resources.About
-        Me.MeuItemAbout.Name = "MeuItemAbout"
-        Me.MeuItemAbout.Size = New System.Drawing.Size(148, 22)
-        Me.MeuItemAbout.Text = "About FARMS"
+        Me.MenuItemAbout.Image = My.Resources.Resources.About
+        Me.MenuItemAbout.Name = "MenuItemAbout"
+        Me.MenuItemAbout.Size = New System.Drawing.Size(148, 22)
+        Me.MenuItemAbout.Text = "About FARMS"
         '
         'MenuItemChangeProject
         '

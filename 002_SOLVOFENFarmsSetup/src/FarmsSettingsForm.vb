@@ -6,7 +6,6 @@ Imports ESRI.ArcGIS.Framework
 Imports ESRI.ArcGIS.esriSystem
 Imports SOLVOFEN.AO.Framework.Farms
 Imports SOLVOFEN.AO.Framework
-Imports SOLVOFEN.Farms.Setup.solvofenArcUtils
 Imports System.Runtime.InteropServices.ComTypes
 
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _

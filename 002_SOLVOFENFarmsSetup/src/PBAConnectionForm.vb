@@ -18,7 +18,7 @@ Friend Class PBAConnectionForm
 
         project.ProjectType = ProjectType
         FormProject = project.Clone
-        MyBase.TextBoxProjectName.Text() = projectName
+        MyBase.TextBoxProjectName.Text = projectName
         MyBase.ComboBoxDatabaseType.DataSource = project.SupportedDatabaseTypeNames
 
         ' With no supported database types the dialog is skipped and the bare new project is

@@ -343,7 +343,7 @@ Namespace Setup
             Using driver As New SetupDialogDriver
                 driver.Add(Of SolvofenConnectionForm)(Sub(f) ChooseProject(f, data.FarmsFile)) _
                       .Add(Of FarmsSettingsForm)(Sub(f)
-                                                     f.MeuItemAbout.PerformClick()
+                                                     f.MenuItemAbout.PerformClick()
                                                      f.MenuItemHelp.PerformClick()
                                                      f.MenuItemChangeProject.PerformClick()
                                                  End Sub) _
