@@ -239,7 +239,7 @@ Partial Public Class FarmsSettingsForm
     Private Sub DataGridViewPbaIdentities_CellBeginEdit(sender As Object, e As DataGridViewCellCancelEventArgs) Handles DataGridViewPbaIdentities.CellBeginEdit
         ' Column 0 holds the identity name. Standard identities cannot be renamed; only their
         ' mapped column can be edited.
-        If (e.ColumnIndex = 0) Then
+        If (e.ColumnIndex = ColumnFarmsIdentifier.Index) Then
             Dim thisidentity As String = Convert.ToString(DataGridViewPbaIdentities.Rows(e.RowIndex).Cells(e.ColumnIndex).Value)
             If FarmsIdentities.IsStandardIdentity(thisidentity) Then
                 e.Cancel = True
@@ -250,7 +250,7 @@ Partial Public Class FarmsSettingsForm
 
         Dim enteredvalue As String = Convert.ToString(e.FormattedValue)
 
-        If (e.ColumnIndex = 0) Then
+        If (e.ColumnIndex = ColumnFarmsIdentifier.Index) Then
 
             ' An empty identity name is rejected.
             If (String.IsNullOrEmpty(enteredvalue)) Then
@@ -291,7 +291,7 @@ Partial Public Class FarmsSettingsForm
     End Sub
     Private Sub DataGridViewPbaIdentities_UserDeletingRow(sender As Object, e As DataGridViewRowCancelEventArgs) Handles DataGridViewPbaIdentities.UserDeletingRow
 
-        Dim thisidentity As String = e.Row.Cells(0).Value.ToString
+        Dim thisidentity As String = e.Row.Cells(ColumnFarmsIdentifier.Name).Value.ToString
 
         If Not String.IsNullOrEmpty(thisidentity) Then
             ' Standard identities can never be deleted; only user-added ones can.
@@ -447,10 +447,10 @@ Partial Public Class FarmsSettingsForm
                     Finally
 
                         If Me.DataGridViewPbaConnection.RowCount > 0 Then
-                            ' Cell 2 of row 0 is the status column of the single connection row.
-                            Me.DataGridViewPbaConnection.Rows(0).Cells(2).Value = statusicon
+                            ' Row 0 is the single connection row.
+                            Me.DataGridViewPbaConnection.Rows(0).Cells(ColumnConnectionStatus.Name).Value = statusicon
                             Me.DataGridViewPbaConnection.Rows(0).Tag = validationstatus
-                            Me.DataGridViewPbaConnection.Rows(0).Cells(2).ToolTipText = setuptablemessage
+                            Me.DataGridViewPbaConnection.Rows(0).Cells(ColumnConnectionStatus.Name).ToolTipText = setuptablemessage
                         End If
 
                         ' The connection is only open for this test and is closed on every tab
